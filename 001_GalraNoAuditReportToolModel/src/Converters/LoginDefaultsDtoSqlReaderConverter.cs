@@ -1,0 +1,46 @@
+using System;
+using System.Collections;
+using System.Collections.Generic;
+using System.Data.SqlClient;
+using GalraNo.AuditReportTool.Model.Dependencies;
+using GalraNo.AuditReportTool.Model.Dto;
+using Newtonsoft.Json;
+
+namespace GalraNo.AuditReportTool.Model.Converters
+{
+    /// <summary>
+    /// A null item_value gives a DTO with defaults; otherwise the JSON text supplies the fields
+    /// before the audit columns overwrite them.
+    /// </summary>
+    public class LoginDefaultsDtoSqlReaderConverter : ISqlReaderConverter
+    {
+        public IEnumerable ConvertReader(SqlDataReader reader)
+        {
+            var objects = new List<LoginDefaultsDto>();
+
+            while (reader.Read())
+            {
+                LoginDefaultsDto newMemo;
+
+                if (reader["item_value"] == DBNull.Value)
+                {
+                    newMemo = new LoginDefaultsDto();
+                }
+                else
+                {
+                    newMemo = JsonConvert.DeserializeObject<LoginDefaultsDto>(reader["item_value"].ToString());
+                }
+                // Direct casts throw if any of these columns is DBNull or of another type.
+                newMemo.user_id = (int)reader["user_id"];
+                newMemo.created_by = (int)reader["created_by"];
+                newMemo.create_timestamp = (DateTime)reader["create_timestamp"];
+                newMemo.modified_by = (int)reader["modified_by"];
+                newMemo.modify_timestamp = (DateTime)reader["modify_timestamp"];
+
+                objects.Add(newMemo);
+            }
+
+            return objects;
+        }
+    }
+}

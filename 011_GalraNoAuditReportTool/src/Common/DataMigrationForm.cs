@@ -1,0 +1,8 @@
+using System.Windows.Forms;
+
+namespace GalraNo.AuditReportTool.Common
+{
+    public partial class DataMigrationForm : BaseToolForm
+    {
+    }
+}

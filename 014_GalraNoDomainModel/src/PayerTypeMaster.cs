@@ -1,0 +1,21 @@
+using NPoco;
+
+namespace GalraNo.DomainModel
+{
+    /// <summary>
+    /// The PayerType property holds the payer name column.
+    /// </summary>
+    [TableName("payer_name")]
+    [PrimaryKey("payer_id")]
+    public class PayerTypeMaster
+    {
+        [Column("payer_id")]
+        public System.Guid PayerId { get; set; }
+
+        [Column("delete_ind")]
+        public string DeleteInd { get; set; }
+
+        [Column("payer_name")]
+        public string PayerType { get; set; }
+    }
+}

@@ -1,0 +1,748 @@
+Imports GalraNo.Epm.Components.Misc
+
+Partial Public Class MITAREXApp
+
+    '**************************************************************************
+    '* Declarations which apply to the run time caching of configuration data
+    '**************************************************************************
+
+    ''' <summary>
+    ''' Practice, user and enterprise values are copied into the filter text. A later change to any
+    ''' of them takes effect only after this runs again. Entry 12 is not set here; ResetCache is the
+    ''' shown way to mark it for reload.
+    ''' </summary>
+    Public Sub InitWhere()
+        '**************************************************************************
+        '* Purpose: Loads/Initializes cache tables where conditions.
+        '*
+        '* Inputs:  none
+        '* Returns:
+        '**************************************************************************
+
+        'Set the default practice and user Id's
+
+        msPracticeID = mcMisc.PracticeID
+        msUserID = mcMisc.User
+
+        ' Entries 1 to 9, 19, 22, 23, 24 and 26 share this practice-only filter. ResetCache resets
+        ' exactly this group under mmCacheIDPracMstrPrefs.
+        With matCache(1)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
+        End With
+        With matCache(2)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
+        End With
+        With matCache(23)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
+        End With
+        With matCache(3)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
+        End With
+        With matCache(4)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
+        End With
+        With matCache(5)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
+        End With
+        With matCache(6)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
+        End With
+        With matCache(7)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
+        End With
+        With matCache(8)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
+        End With
+        With matCache(9)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
+        End With
+        With matCache(19)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
+        End With
+        With matCache(22)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
+        End With
+        With matCache(26)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
+        End With
+        With matCache(24)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
+        End With
+
+        ' Entries 10, 27 and 21 filter on user only. ResetCache resets 27 separately from 10 and
+        ' 21.
+        With matCache(10)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            .sWhere = "Where user_id = '" & mcMisc.User & "'"
+        End With
+        With matCache(27)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            .sWhere = "Where user_id = '" & mcMisc.User & "'"
+        End With
+        With matCache(21)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            .sWhere = "Where user_id = '" & mcMisc.User & "'"
+        End With
+        With matCache(15)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            .sWhere = "where enterprise_id = '" & mcMisc.EnterpriseID & "'"
+        End With
+        With matCache(11)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "' and user_id = '" & mcMisc.User & "'"
+        End With
+        With matCache(20)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "' and user_id = '" & mcMisc.User & "'"
+        End With
+        With matCache(13)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            ' The clause names provider_practice_mstr and provider_mstr in full, so the table list
+            ' for this entry must include both under those names. Entries 13 and 18 share this
+            ' text and are reset together.
+            .sWhere = "where practice_id = '" & mcMisc.PracticeID & "' and attending_ind = 'Y' and provider_practice_mstr.provider_id = provider_mstr.provider_id and (provider_practice_mstr.delete_ind IS NULL OR provider_practice_mstr.delete_ind <> 'Y') And (provider_mstr.delete_ind IS NULL OR provider_mstr.delete_ind <> 'Y') "
+        End With
+        With matCache(18)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            .sWhere = "where practice_id = '" & mcMisc.PracticeID & "' and attending_ind = 'Y' and provider_practice_mstr.provider_id = provider_mstr.provider_id and (provider_practice_mstr.delete_ind IS NULL OR provider_practice_mstr.delete_ind <> 'Y') And (provider_mstr.delete_ind IS NULL OR provider_mstr.delete_ind <> 'Y') "
+        End With
+        With matCache(14)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            ' Uses the aliases l and lpx, so the table list for this entry must define them under
+            ' those names.
+            .sWhere = "where l.location_id = lpx.location_id  and lpx.practice_id = '" & mcMisc.PracticeID & "' and (l.delete_ind IS NULL OR l.delete_ind <> 'Y') "
+        End With
+        With matCache(17)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            'TFS3262
+            If mcMisc.PracticeID <> Nothing Then
+                ' The practice and user conditions sit in the left join, so a schedulable location
+                ' with no preference row for the user still appears. Its ulp columns come back
+                ' null.
+                .sTable = "location_mstr l left join user_location_preferences ulp on ulp.practice_id = '" & mcMisc.PracticeID & "' and ulp.location_id = l.location_id and ulp.user_id = " & mcMisc.User & "AND (ulp.delete_ind IS NULL OR ulp.delete_ind <> 'Y') " &
+                            "join practice_location_xref lpx on lpx.practice_id = '" & mcMisc.PracticeID & "' AND lpx.location_id = l.location_id "
+                .sWhere = "where l.location_schedulable_ind='Y' and (l.delete_ind IS NULL OR l.delete_ind <> 'Y') "
+                'END TFS3262
+            Else
+                ' sTable is not assigned in this branch and keeps its previous value. The clause
+                ' must fit whatever table list the entry already holds.
+                .sWhere = "         WHERE   lpx.practice_id = '" & mcMisc.PracticeID & "' "
+                .sWhere = .sWhere & "AND    lpx.location_id = l.location_id "
+                .sWhere = .sWhere & "AND    lpx.location_id = ulp.location_id "
+                .sWhere = .sWhere & "AND    lpx.practice_id = ulp.practice_id "
+                .sWhere = .sWhere & "and     (l.delete_ind IS NULL OR l.delete_ind <> 'Y') "
+                .sWhere = .sWhere & "and     l.location_schedulable_ind = 'Y' "
+                .sWhere = .sWhere & "and     ulp.user_id = " & mcMisc.User & " "
+                .sWhere = .sWhere & "AND    (ulp.delete_ind IS NULL OR ulp.delete_ind <> 'Y') "
+                ' The text after UNION is a complete second SELECT, so this clause works only as
+                ' the last part of the statement. The second select returns seq_nbr 1 for its
+                ' rows.
+                .sWhere = .sWhere & "UNION "
+                .sWhere = .sWhere & "select l.location_name, "
+                .sWhere = .sWhere & "       l.location_id, "
+                .sWhere = .sWhere & "       1 as 'seq_nbr',l.zip,l.address_line_1,l.address_line_2,l.city,l.state,l.zip,l.country_id,l.phone,l.ud_directions "
+                .sWhere = .sWhere & "from   location_mstr l,"
+                .sWhere = .sWhere & "       practice_location_xref lpx "
+                .sWhere = .sWhere & "where  lpx.practice_id = '" & mcMisc.PracticeID & "' "
+                .sWhere = .sWhere & "AND    lpx.location_id = l.location_id "
+                .sWhere = .sWhere & "and    (l.delete_ind IS NULL OR l.delete_ind <> 'Y') "
+                .sWhere = .sWhere & "and    l.location_schedulable_ind = 'Y' "
+                .sWhere = .sWhere & "and    l.location_id not IN (  select l.location_id "
+                .sWhere = .sWhere & "                               from    user_location_preferences ulp "
+                .sWhere = .sWhere & "                               where   lpx.practice_id = '" & mcMisc.PracticeID & "' "
+                .sWhere = .sWhere & "                               AND     lpx.practice_id = ulp.practice_id "
+                .sWhere = .sWhere & "                               and     (l.delete_ind IS NULL OR l.delete_ind <> 'Y') "
+                .sWhere = .sWhere & "                               AND     (ulp.delete_ind IS NULL OR ulp.delete_ind <> 'Y') "
+                .sWhere = .sWhere & "                               and     l.location_schedulable_ind = 'Y' "
+                .sWhere = .sWhere & "                               and     ulp.user_id = " & mcMisc.User & ")"
+            End If
+        End With
+        'set PreferredLocations cache
+        With matCache(16)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            ' Unlike entries 17 and 25, this filter quotes user_id and places every preference
+            ' condition in the where clause, so it returns only locations with a matching
+            ' preference row.
+            .sWhere = "where l.location_id = lpx.location_id and ulp.practice_id = '" & mcMisc.PracticeID & "' and ulp.practice_id = lpx.practice_id and (l.delete_ind IS NULL OR l.delete_ind <> 'Y') and " &
+                        "(ulp.practice_id = '" & mcMisc.PracticeID & "' and ulp.user_id = '" & mcMisc.User & "' and ulp.location_id = l.location_id ) AND (ulp.delete_ind IS NULL OR ulp.delete_ind <> 'Y')"
+
+        End With
+        With matCache(25)
+            .sLastTimestamp = mmInitTimestamp
+            .lLastTimer = 0
+            If mcMisc.PracticeID <> Nothing Then
+                ' An inner join, unlike entry 17's left join. Only locations the user has a
+                ' non-deleted preference row for are returned.
+                .sTable = "location_mstr l inner join user_location_preferences ulp on ulp.practice_id = '" & mcMisc.PracticeID & "' and ulp.location_id = l.location_id and ulp.user_id = " & mcMisc.User & "AND (ulp.delete_ind IS NULL OR ulp.delete_ind <> 'Y') " &
+                            "join practice_location_xref lpx on lpx.practice_id = '" & mcMisc.PracticeID & "' AND lpx.location_id = l.location_id "
+                .sWhere = "where l.location_schedulable_ind='Y' and (l.delete_ind IS NULL OR l.delete_ind <> 'Y') "
+            Else
+                ' There is no UNION here, so this branch also returns only preferred locations.
+                .sWhere = "         WHERE   lpx.practice_id = '" & mcMisc.PracticeID & "' "
+                .sWhere = .sWhere & "AND    lpx.location_id = l.location_id "
+                .sWhere = .sWhere & "AND    lpx.location_id = ulp.location_id "
+                .sWhere = .sWhere & "AND    lpx.practice_id = ulp.practice_id "
+                .sWhere = .sWhere & "and     (l.delete_ind IS NULL OR l.delete_ind <> 'Y') "
+                .sWhere = .sWhere & "and     l.location_schedulable_ind = 'Y' "
+                .sWhere = .sWhere & "and     ulp.user_id = " & mcMisc.User & " "
+                .sWhere = .sWhere & "AND    (ulp.delete_ind IS NULL OR ulp.delete_ind <> 'Y') "
+            End If
+        End With
+    End Sub
+
+    ''' <summary>
+    ''' Only marks entries for reload; no data is fetched here. There is no Case Else, so an
+    ''' unlisted id leaves every entry unchanged.
+    ''' </summary>
+    Public Sub ResetCache(ByRef eCacheID As PrefCacheID)
+        '**************************************************************************
+        '* Purpose: Forces a recache of specified cache data during next
+        '*          retrieval request for the same data.
+        '*
+        '* Inputs:  eCacheID      (Input Required) Identifies the data to be
+        '*                        recached.
+        '*
+        '* Returns:
+        '**************************************************************************
+
+        Select Case eCacheID
+            Case PrefCacheID.mmCacheIDPracMstrPrefs
+                matCache(1).sLastTimestamp = mmInitTimestamp
+                matCache(1).lLastTimer = 0
+                matCache(2).sLastTimestamp = mmInitTimestamp
+                matCache(2).lLastTimer = 0
+                matCache(23).sLastTimestamp = mmInitTimestamp
+                matCache(23).lLastTimer = 0
+                matCache(3).sLastTimestamp = mmInitTimestamp
+                matCache(3).lLastTimer = 0
+                matCache(4).sLastTimestamp = mmInitTimestamp
+                matCache(4).lLastTimer = 0
+                matCache(5).sLastTimestamp = mmInitTimestamp
+                matCache(5).lLastTimer = 0
+                matCache(6).sLastTimestamp = mmInitTimestamp
+                matCache(6).lLastTimer = 0
+                matCache(7).sLastTimestamp = mmInitTimestamp
+                matCache(7).lLastTimer = 0
+                matCache(8).sLastTimestamp = mmInitTimestamp
+                matCache(8).lLastTimer = 0
+                matCache(9).sLastTimestamp = mmInitTimestamp
+                matCache(9).lLastTimer = 0
+                matCache(19).sLastTimestamp = mmInitTimestamp
+                matCache(19).lLastTimer = 0
+                matCache(22).sLastTimestamp = mmInitTimestamp
+                matCache(22).lLastTimer = 0
+                matCache(26).sLastTimestamp = mmInitTimestamp
+                matCache(26).lLastTimer = 0
+                matCache(24).sLastTimestamp = mmInitTimestamp
+                matCache(24).lLastTimer = 0
+            ' Entry 27 is not reset here; it has its own id, mmCacheIDUserBasePrefs.
+            Case PrefCacheID.mmCacheIDUserPrefs
+                matCache(10).sLastTimestamp = mmInitTimestamp
+                matCache(10).lLastTimer = 0
+                matCache(21).sLastTimestamp = mmInitTimestamp
+                matCache(21).lLastTimer = 0
+            Case PrefCacheID.mmCacheIDUserBasePrefs
+                matCache(27).sLastTimestamp = mmInitTimestamp
+                matCache(27).lLastTimer = 0
+            Case PrefCacheID.mmCacheIDASPrefs
+                matCache(11).sLastTimestamp = mmInitTimestamp
+                matCache(11).lLastTimer = 0
+            Case PrefCacheID.mmCacheIDASTooltipPrefs
+                matCache(20).sLastTimestamp = mmInitTimestamp
+                matCache(20).lLastTimer = 0
+            Case PrefCacheID.mmCacheIDTranCodeMstr
+                matCache(12).sLastTimestamp = mmInitTimestamp
+                matCache(12).lLastTimer = 0
+            ' Entries 13 and 18 share one filter and feed the two modes of LoadRenderingProviders,
+            ' so both are reset together.
+            Case PrefCacheID.mmCacheIDAttendingProviders
+                matCache(13).sLastTimestamp = mmInitTimestamp
+                matCache(13).lLastTimer = 0
+                matCache(18).sLastTimestamp = mmInitTimestamp
+                matCache(18).lLastTimer = 0
+            Case PrefCacheID.mmCacheIDLocations
+                matCache(14).sLastTimestamp = mmInitTimestamp
+                matCache(14).lLastTimer = 0
+            Case PrefCacheID.mmCacheIDSchedulingLocations
+                matCache(17).sLastTimestamp = mmInitTimestamp
+                matCache(17).lLastTimer = 0
+            Case PrefCacheID.mmCacheIDPreferredLocations
+                matCache(16).sLastTimestamp = mmInitTimestamp
+                matCache(16).lLastTimer = 0
+            Case PrefCacheID.mmCacheIDPreferredSchedulingLocations
+                matCache(25).sLastTimestamp = mmInitTimestamp
+                matCache(25).lLastTimer = 0
+            Case PrefCacheID.mmCacheIDEnterprise
+                matCache(15).sLastTimestamp = mmInitTimestamp
+                matCache(15).lLastTimer = 0
+
+        End Select
+
+    End Sub
+
+    ''' <summary>
+    ''' Reads entry 12 exactly as it is cached and never reloads it. Output is indexed (column, row)
+    ''' from 1, and slot 0 of each dimension stays unused. With no cached rows, no match or an
+    ''' unlisted mode, the result is a 0 by 0 array.
+    ''' </summary>
+    Public Sub LoadTranCodeMstr(ByRef asCacheData(,) As String, ByRef eCacheMode As CacheMode, ByRef sParm1 As String, ByRef sParm2 As String, Optional ByRef sParm3 As String = "")
+        '**************************************************************************
+        '* Purpose: loads the tran_code_mstr
+        '*
+        '* Inputs:  asCacheData()  (Output Required) Array to return tran codes
+        '*                           based on the inputs below
+        '*         eCacheMode      (Input Required) Indicates the form of the
+        '*                           retrieved data (mmCacheModeTranCodeMstr0
+        '*                           through mmCacheModeTranCodeMstr6)
+        '*         sParm1    (Input) first filter value
+        '*         sParm2    (Input) second filter value
+        '*         sParm3    (Input Optional) third filter value
+        '*
+        '* Returns:
+        '**************************************************************************
+
+        Dim lRows As Short
+        ' Row counters are Short, so at most 32767 cached rows can be walked.
+        Dim lRow As Short
+        Dim lColumn As Short
+        Dim lCurrentRow As Short
+        Dim iValueColumns As Short
+
+        lRows = matCache(12).iLastRows
+        lCurrentRow = 0
+        If lRows > 0 Then
+
+            Select Case eCacheMode
+
+                ' Mode 0 applies no filter and copies every cached row.
+                Case CacheMode.mmCacheModeTranCodeMstr0
+                    iValueColumns = 2
+                    ' Sized for the worst case, every cached row matching. It is trimmed to the
+                    ' real count after the Select.
+                    ReDim asCacheData(iValueColumns, lRows)
+
+                    'for all the rows fetched by the API, loop through and
+                    'store the appropriate columns of data into the Array
+
+                    For lRow = 1 To lRows
+                        lCurrentRow = lCurrentRow + 1
+
+                        asCacheData(1, lCurrentRow) = matCache(12).asRaw(1, lRow)
+                        asCacheData(2, lCurrentRow) = matCache(12).asRaw(4, lRow)
+                    Next lRow
+
+                Case CacheMode.mmCacheModeTranCodeMstr1
+                    iValueColumns = 2
+                    ReDim asCacheData(iValueColumns, lRows)
+
+                    'for all the rows fetched by the API, loop through and
+                    'store the appropriate columns of data into the Array
+
+                    For lRow = 1 To lRows
+                        ' With sParm3 "P", sParm1 is compared whole, and rows flagged "Y" in raw
+                        ' column 12 are also excluded.
+                        If sParm3 = "P" Then
+                            ' All modes except 0 drop rows whose raw column 7 is "Y".
+                            If matCache(12).asRaw(2, lRow) = sParm1 And matCache(12).asRaw(3, lRow) = sParm2 And matCache(12).asRaw(7, lRow) <> "Y" And matCache(12).asRaw(12, lRow) <> "Y" Then
+                                lCurrentRow = lCurrentRow + 1
+
+                                asCacheData(1, lCurrentRow) = matCache(12).asRaw(1, lRow)
+                                asCacheData(2, lCurrentRow) = matCache(12).asRaw(4, lRow)
+                            End If
+                        Else
+                            ' sParm1 must not be Nothing here, because Length is read. A
+                            ' two-character value is a pair of alternatives: "AB" matches rows
+                            ' whose raw column 2 is "A" or "B".
+                            If sParm1.Length = 2 Then
+                                If (matCache(12).asRaw(2, lRow) = sParm1.Substring(0, 1) Or matCache(12).asRaw(2, lRow) = sParm1.Substring(1, 1)) And matCache(12).asRaw(3, lRow) = sParm2 And matCache(12).asRaw(7, lRow) <> "Y" Then
+                                    lCurrentRow = lCurrentRow + 1
+
+                                    asCacheData(1, lCurrentRow) = matCache(12).asRaw(1, lRow)
+                                    asCacheData(2, lCurrentRow) = matCache(12).asRaw(4, lRow)
+                                End If
+                            Else
+                                If matCache(12).asRaw(2, lRow) = sParm1 And matCache(12).asRaw(3, lRow) = sParm2 And matCache(12).asRaw(7, lRow) <> "Y" Then
+                                    lCurrentRow = lCurrentRow + 1
+
+                                    asCacheData(1, lCurrentRow) = matCache(12).asRaw(1, lRow)
+                                    asCacheData(2, lCurrentRow) = matCache(12).asRaw(4, lRow)
+                                End If
+
+                            End If
+
+                        End If
+                    Next lRow
+
+                Case CacheMode.mmCacheModeTranCodeMstr2
+                    iValueColumns = 8
+                    ReDim asCacheData(iValueColumns, lRows)
+
+                    'for all the rows fetched by the API, loop through and
+                    'store the appropriate columns of data into the Array
+
+                    For lRow = 1 To lRows
+                        ' Mode 2 keeps rows whose raw columns 2 and 3 equal sParm1 and sParm2.
+                        If matCache(12).asRaw(2, lRow) = sParm1 And matCache(12).asRaw(3, lRow) = sParm2 And matCache(12).asRaw(7, lRow) <> "Y" Then
+                            lCurrentRow = lCurrentRow + 1
+
+                            asCacheData(1, lCurrentRow) = matCache(12).asRaw(1, lRow)
+                            asCacheData(2, lCurrentRow) = matCache(12).asRaw(4, lRow)
+                            asCacheData(3, lCurrentRow) = matCache(12).asRaw(5, lRow)
+                            asCacheData(4, lCurrentRow) = matCache(12).asRaw(6, lRow)
+                            asCacheData(5, lCurrentRow) = matCache(12).asRaw(8, lRow)
+                            asCacheData(6, lCurrentRow) = matCache(12).asRaw(12, lRow)
+                            asCacheData(7, lCurrentRow) = matCache(12).asRaw(10, lRow)
+                            asCacheData(8, lCurrentRow) = matCache(12).asRaw(15, lRow)
+                        End If
+                    Next lRow
+
+                Case CacheMode.mmCacheModeTranCodeMstr3
+                    iValueColumns = 14
+                    ReDim asCacheData(iValueColumns, lRows)
+
+                    'for all the rows fetched by the API, loop through and
+                    'store the appropriate columns of data into the Array
+
+                    For lRow = 1 To lRows
+                        ' Modes 3 and 4 are inverse on column 2: they keep rows whose raw column 2
+                        ' differs from sParm1. Column 2 is also returned, in output column 3, so
+                        ' callers can tell the rows apart.
+                        If matCache(12).asRaw(2, lRow) <> sParm1 And matCache(12).asRaw(3, lRow) = sParm2 And matCache(12).asRaw(7, lRow) <> "Y" Then
+                            lCurrentRow = lCurrentRow + 1
+
+                            asCacheData(1, lCurrentRow) = matCache(12).asRaw(1, lRow)
+                            asCacheData(2, lCurrentRow) = matCache(12).asRaw(4, lRow)
+                            asCacheData(3, lCurrentRow) = matCache(12).asRaw(2, lRow)
+                            asCacheData(4, lCurrentRow) = matCache(12).asRaw(5, lRow)
+                            asCacheData(5, lCurrentRow) = matCache(12).asRaw(6, lRow)
+                            asCacheData(6, lCurrentRow) = matCache(12).asRaw(8, lRow)
+                            asCacheData(7, lCurrentRow) = matCache(12).asRaw(9, lRow)
+                            asCacheData(8, lCurrentRow) = matCache(12).asRaw(10, lRow)
+                            asCacheData(9, lCurrentRow) = matCache(12).asRaw(11, lRow)
+                            asCacheData(10, lCurrentRow) = matCache(12).asRaw(12, lRow)
+                            ' Output columns 8 and 11 both carry raw column 10.
+                            asCacheData(11, lCurrentRow) = matCache(12).asRaw(10, lRow)
+                            asCacheData(12, lCurrentRow) = matCache(12).asRaw(13, lRow)
+                            asCacheData(13, lCurrentRow) = matCache(12).asRaw(14, lRow)
+                            asCacheData(14, lCurrentRow) = matCache(12).asRaw(15, lRow)
+                        End If
+                    Next lRow
+
+                Case CacheMode.mmCacheModeTranCodeMstr4
+                    iValueColumns = 3
+                    ReDim asCacheData(iValueColumns, lRows)
+
+                    'for all the rows fetched by the API, loop through and
+                    'store the appropriate columns of data into the Array
+
+                    For lRow = 1 To lRows
+                        If matCache(12).asRaw(2, lRow) <> sParm1 And matCache(12).asRaw(3, lRow) = sParm2 And matCache(12).asRaw(7, lRow) <> "Y" Then
+                            lCurrentRow = lCurrentRow + 1
+
+                            asCacheData(1, lCurrentRow) = matCache(12).asRaw(1, lRow)
+                            asCacheData(2, lCurrentRow) = matCache(12).asRaw(4, lRow)
+                            asCacheData(3, lCurrentRow) = matCache(12).asRaw(2, lRow)
+                        End If
+                    Next lRow
+
+                Case CacheMode.mmCacheModeTranCodeMstr5
+                    iValueColumns = 2
+                    ReDim asCacheData(iValueColumns, lRows)
+
+                    'for all the rows fetched by the API, loop through and
+                    'store the appropriate columns of data into the Array
+
+                    For lRow = 1 To lRows
+                        ' Mode 5 also requires raw column 8 to equal sParm3, so an empty sParm3
+                        ' matches only rows whose column 8 is empty.
+                        If matCache(12).asRaw(2, lRow) = sParm1 And matCache(12).asRaw(3, lRow) = sParm2 And matCache(12).asRaw(7, lRow) <> "Y" And matCache(12).asRaw(8, lRow) = sParm3 Then
+                            lCurrentRow = lCurrentRow + 1
+
+                            asCacheData(1, lCurrentRow) = matCache(12).asRaw(1, lRow)
+                            asCacheData(2, lCurrentRow) = matCache(12).asRaw(4, lRow)
+                        End If
+                    Next lRow
+
+                Case CacheMode.mmCacheModeTranCodeMstr6  'TFS3262
+                    iValueColumns = 5
+                    ReDim asCacheData(iValueColumns, lRows)
+
+                    'for all the rows fetched by the API, loop through and
+                    'store the appropriate columns of data into the Array
+
+                    For lRow = 1 To lRows
+                        ' Mode 6 filters on raw columns 3 and 5, not 2 and 3. Because Nothing
+                        ' compares equal to "", both tests reject the same values.
+                        If sParm3 <> Nothing AndAlso sParm3 <> vbNullString Then
+                            ' When sParm3 is given, raw column 6 must match it, and five output
+                            ' columns are filled.
+                            If matCache(12).asRaw(3, lRow) = sParm1 And matCache(12).asRaw(5, lRow) = sParm2 And matCache(12).asRaw(6, lRow) = sParm3 And matCache(12).asRaw(7, lRow) <> "Y" Then
+                                lCurrentRow = lCurrentRow + 1
+
+                                asCacheData(1, lCurrentRow) = matCache(12).asRaw(1, lRow)
+                                asCacheData(2, lCurrentRow) = matCache(12).asRaw(4, lRow)
+                                asCacheData(3, lCurrentRow) = matCache(12).asRaw(5, lRow)
+                                asCacheData(4, lCurrentRow) = matCache(12).asRaw(6, lRow)
+                                asCacheData(5, lCurrentRow) = matCache(12).asRaw(8, lRow)
+                            End If
+                        Else
+                            ' Without sParm3, only four output columns are filled. Raw column 8
+                            ' lands in output column 4 and column 5 is left unset.
+                            If matCache(12).asRaw(3, lRow) = sParm1 And matCache(12).asRaw(5, lRow) = sParm2 And matCache(12).asRaw(7, lRow) <> "Y" Then
+                                lCurrentRow = lCurrentRow + 1
+
+                                asCacheData(1, lCurrentRow) = matCache(12).asRaw(1, lRow)
+                                asCacheData(2, lCurrentRow) = matCache(12).asRaw(4, lRow)
+                                asCacheData(3, lCurrentRow) = matCache(12).asRaw(5, lRow)
+                                asCacheData(4, lCurrentRow) = matCache(12).asRaw(8, lRow)
+                            End If
+                        End If
+                        'END TFS3262
+                    Next lRow
+            End Select
+        End If
+
+        ' ReDim Preserve can change only the last dimension. Rows are the last dimension, so this
+        ' trim keeps the copied data. For example, 10 cached rows with 3 matches become
+        ' (iValueColumns, 3).
+        If lCurrentRow > 0 Then
+            ReDim Preserve asCacheData(iValueColumns, lCurrentRow)
+        Else
+            ' A row upper bound of 0 is how callers see "no rows".
+            ReDim asCacheData(0, 0)
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' Mode 0 reads entry 13 and mode 1 reads entry 18. An unlisted mode returns a 0 by 0 array.
+    ''' </summary>
+    Public Sub LoadRenderingProviders(ByRef asCacheData(,) As String, ByRef eCacheMode As CacheMode)
+        '**************************************************************************
+        '* Purpose: loads the providers rendering/attending array and returns to
+        '*         the caller
+        '*
+        '* Inputs:  asCacheData()  (Output Required) Array to return rendering
+        '*                           providers based on
+        '*                           above inputs
+        '*         eCacheMode      (Input Required) Indicates the form of the
+        '*                           retrieved data in the following cases:
+        '*                           mmCacheModeAttendingProviders0 - attending providers
+        '*                              for a specific practice
+        '*                           mmCacheModeAttendingProviders1 - attending providers
+        '*                              for the triage provider search screen
+        '*
+        '* Returns:
+        '**************************************************************************
+
+        Dim lRows As Short
+        Dim lRow As Short
+        Dim lColumn As Short
+        Dim iValueColumns As Short
+        Dim lCurrentRow As Short
+        lCurrentRow = 0
+
+
+        ' Each mode reads its own row count, so an empty entry for one mode does not affect the
+        ' other.
+        Select Case eCacheMode
+
+            Case CacheMode.mmCacheModeAttendingProviders0
+                lRows = matCache(13).iLastRows
+                If lRows > 0 Then
+
+                    iValueColumns = 2
+                    ReDim asCacheData(iValueColumns, lRows)
+
+                    'for all the rows fetched by the API, loop through and
+                    'store the appropriate columns of data into the Array
+
+                    For lRow = 1 To lRows
+                        ' No filter is applied, so the output row always equals the cached row.
+                        lCurrentRow = lCurrentRow + 1
+
+                        asCacheData(1, lCurrentRow) = matCache(13).asRaw(1, lRow)
+                        asCacheData(2, lCurrentRow) = matCache(13).asRaw(2, lRow)
+                    Next lRow
+                End If
+
+            Case CacheMode.mmCacheModeAttendingProviders1
+                lRows = matCache(18).iLastRows
+                If lRows > 0 Then
+
+                    iValueColumns = 3
+                    ReDim asCacheData(iValueColumns, lRows)
+
+                    'for all the rows fetched by the API, loop through and
+                    'store the appropriate columns of data into the Array
+
+                    For lRow = 1 To lRows
+                        lCurrentRow = lCurrentRow + 1
+
+                        asCacheData(1, lCurrentRow) = matCache(18).asRaw(1, lRow)
+                        asCacheData(2, lCurrentRow) = matCache(18).asRaw(2, lRow)
+                    Next lRow
+                End If
+
+        End Select
+
+        ' Trimming keeps the data because rows are the last dimension.
+        If lCurrentRow > 0 Then
+            ReDim Preserve asCacheData(iValueColumns, lCurrentRow)
+        Else
+            ReDim asCacheData(0, 0)
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' Reads entry 14 as cached. Only mmCacheModeLocations0 is handled, and any other mode returns
+    ''' a 0 by 0 array.
+    ''' </summary>
+    Public Sub LoadLocations(ByRef asCacheData(,) As String, ByRef eCacheMode As CacheMode)
+        '**************************************************************************
+        '* Purpose: loads the location table
+        '*
+        '* Inputs:  asCacheData()  (Output Required) Array to return location based on
+        '*                           above inputs
+        '*         eCacheMode      (Input Required) Indicates the form of the
+        '*                           retrieved data in the following cases:
+        '*                           mmCacheModeLocations0 - all info for location
+        '*
+        '* Returns:
+        '**************************************************************************
+
+        Dim lRows As Short
+        Dim lRow As Short
+        Dim lColumn As Short
+        Dim lCurrentRow As Short
+        Dim iValueColumns As Short
+
+        lRows = matCache(14).iLastRows
+        lCurrentRow = 0
+
+        If lRows > 0 Then
+
+            Select Case eCacheMode
+
+                Case CacheMode.mmCacheModeLocations0
+                    iValueColumns = 3
+                    ReDim asCacheData(iValueColumns, lRows)
+
+                    'for all the rows fetched by the API, loop through and
+                    'store the appropriate columns of data into the Array
+
+                    For lRow = 1 To lRows
+                        ' Every cached row is copied, taking raw columns 1 to 3 in order.
+                        lCurrentRow = lCurrentRow + 1
+                        asCacheData(1, lCurrentRow) = matCache(14).asRaw(1, lRow)
+                        asCacheData(2, lCurrentRow) = matCache(14).asRaw(2, lRow)
+                        asCacheData(3, lCurrentRow) = matCache(14).asRaw(3, lRow)
+                    Next lRow
+            End Select
+        End If
+
+        ' The trim is a no-op in size here, since every row is copied.
+        If lCurrentRow > 0 Then
+            ReDim Preserve asCacheData(iValueColumns, lCurrentRow)
+        Else
+            ReDim asCacheData(0, 0)
+        End If
+
+    End Sub
+
+    ''' <summary>
+    ''' Reads entry 16 as cached. Only mmCacheModePreferredLocations is handled, and any other mode
+    ''' returns a 0 by 0 array.
+    ''' </summary>
+    Public Sub LoadPreferredLocations(ByRef asCacheData(,) As String, ByRef eCacheMode As CacheMode)
+        '**************************************************************************
+        '* Purpose: loads the location table
+        '*
+        '* Inputs:  asCacheData()  (Output Required) Array to return location based on
+        '*                           above inputs
+        '*         eCacheMode      (Input Required) Indicates the form of the
+        '*                           retrieved data in the following cases:
+        '*                           mmCacheModePreferredLocations - all the locations for
+        '*                                                              the user
+        '*
+        '* Returns:
+        '**************************************************************************
+
+        Dim lRows As Short
+        Dim lRow As Short
+        Dim lColumn As Short
+        Dim lCurrentRow As Short
+        Dim iValueColumns As Short
+
+        lRows = matCache(16).iLastRows
+        lCurrentRow = 0
+
+        If lRows > 0 Then
+
+            Select Case eCacheMode
+
+                Case CacheMode.mmCacheModePreferredLocations
+                    iValueColumns = 3
+                    ReDim asCacheData(iValueColumns, lRows)
+
+                    'for all the rows fetched by the API, loop through and
+                    'store the appropriate columns of data into the Array
+
+                    For lRow = 1 To lRows
+                        ' Every cached row is copied, taking raw columns 1 to 3 in order.
+                        lCurrentRow = lCurrentRow + 1
+                        asCacheData(1, lCurrentRow) = matCache(16).asRaw(1, lRow)
+                        asCacheData(2, lCurrentRow) = matCache(16).asRaw(2, lRow)
+                        asCacheData(3, lCurrentRow) = matCache(16).asRaw(3, lRow)
+                    Next lRow
+            End Select
+        End If
+
+        If lCurrentRow > 0 Then
+            ReDim Preserve asCacheData(iValueColumns, lCurrentRow)
+        Else
+            ReDim asCacheData(0, 0)
+        End If
+
+    End Sub
+End Class
