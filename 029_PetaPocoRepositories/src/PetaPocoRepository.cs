@@ -125,9 +125,9 @@ namespace PetaPoco.Repositories
         {
             //Get the primary key value so we can determine if this is an inser or an update
             object primaryKeyValue = 0;
-            // Looks the key property up by the table's primary key column name, using only
-            // BindingFlags.IgnoreCase with no Instance or Public flag.
-            var pk = pocoType.GetProperty(tableInfo.PrimaryKey, BindingFlags.IgnoreCase);
+            // Looks the public instance key property up by the table's primary key column name,
+            // ignoring case.
+            var pk = pocoType.GetProperty(tableInfo.PrimaryKey, BindingFlags.IgnoreCase | BindingFlags.Instance | BindingFlags.Public);
             // If no property is found the default of 0 is returned and the caller decides on that
             // value.
             if (pk != null)

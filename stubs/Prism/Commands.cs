@@ -1,0 +1,38 @@
+// Stand-in for Prism's Prism.Commands.DelegateCommand.
+using System;
+using System.Windows.Input;
+
+namespace Prism.Commands
+{
+    public class DelegateCommand : ICommand
+    {
+        private readonly Action _executeMethod;
+
+        public DelegateCommand(Action executeMethod)
+        {
+            _executeMethod = executeMethod ?? throw new ArgumentNullException(nameof(executeMethod));
+        }
+
+        public event EventHandler CanExecuteChanged;
+
+        public void Execute()
+        {
+            _executeMethod();
+        }
+
+        public bool CanExecute()
+        {
+            return true;
+        }
+
+        bool ICommand.CanExecute(object parameter)
+        {
+            return CanExecute();
+        }
+
+        void ICommand.Execute(object parameter)
+        {
+            Execute();
+        }
+    }
+}
