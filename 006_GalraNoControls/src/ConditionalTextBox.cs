@@ -5,7 +5,7 @@ using System.Windows.Forms;
 
 namespace GalraNo.Controls
 {
-    public class ConditionalTextBox : TextBox
+    public class ConditionalTextBox : System.Windows.Forms.TextBox
     {
         private bool _useNgColors;
 

@@ -127,7 +127,7 @@ namespace GalraNo.AuditReportTool.Model.Common
             if (null != source)
             {
                 // search for DatabaseValue attributed members
-                var enumValue = enumType.GetFields(BindingFlags.Public | BindingFlags.Static).Select(f => new { f, a = f.GetCustomAttribute<DatabaseValueAttribute>(false) }).Where(a => a != null)
+                var enumValue = enumType.GetFields(BindingFlags.Public | BindingFlags.Static).Select(f => new { f, a = f.GetCustomAttribute<DatabaseValueAttribute>(false) }).Where(a => a.a != null && Equals(a.a.Value, source))
                     .Select(a => a.f.Name).FirstOrDefault();
 
                 if (enumValue == null)

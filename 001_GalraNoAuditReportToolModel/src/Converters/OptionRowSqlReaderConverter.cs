@@ -99,7 +99,7 @@ namespace GalraNo.AuditReportTool.Model.Converters
         }
 
         /// <summary>
-        /// Example: " Pay-Rate (A/B). " becomes "pay_rate_a_b": trimmed, lower-cased, spaces and
+        /// Example: " Pay-Rate (A/B). " becomes "payrate_a_b": trimmed, lower-cased, spaces and
         /// slashes to underscores, and dots, hyphens and brackets dropped.
         /// </summary>
         private static string CleanName(string value)

@@ -1,9 +1,11 @@
 using System;
+using System.Collections;
 using System.Collections.Concurrent;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.Data;
 using System.Data.SqlClient;
+using System.Linq;
 using GalraNo.AuditReportTool.Model.Configuration;
 
 namespace GalraNo.AuditReportTool.Model.Dependencies
@@ -21,6 +23,8 @@ namespace GalraNo.AuditReportTool.Model.Dependencies
         }
 
         protected ConcurrentDictionary<string, CacheableData> CacheableData { get; }
+
+        private readonly ConcurrentDictionary<string, object> m_Data = new ConcurrentDictionary<string, object>();
 
         public abstract void RegisterCacheableData(CacheableData cacheableData);
 
@@ -61,14 +65,28 @@ namespace GalraNo.AuditReportTool.Model.Dependencies
         }
 
         /// <summary>
-        /// The key and ignoreCache are not consulted; every call returns a new empty list,
-        /// including when an exception is caught.
+        /// Runs the load command registered under the key, unless a loaded copy exists and
+        /// ignoreCache is false. An unknown key or an exception gives a new empty list.
         /// </summary>
         public List<T> GetData<T>(string key, bool ignoreCache = false)
         {
             try
             {
-                return new List<T>();
+                if (!ignoreCache && m_Data.TryGetValue(key, out var cached)) return ((IEnumerable)cached).Cast<T>().ToList();
+                if (!CacheableData.TryGetValue(key, out var cacheableData)) return new List<T>();
+                using (var connection = new SqlConnection(Helpers.ConnectionHelper.CoreDBConnectionString))
+                using (var command = cacheableData.CreateLoadDataCommand())
+                {
+                    command.Connection = connection;
+                    command.CommandTimeout = Helpers.ConnectionHelper.SqlCommandTimeout;
+                    connection.Open();
+                    using (var reader = command.ExecuteReader())
+                    {
+                        var data = cacheableData.Converter.ConvertReader(reader).Cast<T>().ToList();
+                        m_Data[key] = data;
+                        return data;
+                    }
+                }
             }
             catch (Exception)
             {

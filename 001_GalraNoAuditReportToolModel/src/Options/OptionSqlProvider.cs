@@ -177,10 +177,10 @@ namespace GalraNo.AuditReportTool.Model.Options
                 if (m_OptionSqlQueries != null) return;
 
                 var optionSetInterface = typeof(Interfaces.IOptionSet);
-                // Only assemblies already loaded whose name starts with "GalraNo.Api" are
-                // scanned. Option classes in assemblies loaded later are not seen.
+                // Only assemblies already loaded whose name starts with "GalraNo.AuditReportTool"
+                // are scanned. Option classes in assemblies loaded later are not seen.
                 List<Type> optionSetClasses = AppDomain.CurrentDomain.GetAssemblies()
-                    .Where(a => a.FullName.StartsWith("GalraNo.Api", StringComparison.OrdinalIgnoreCase))
+                    .Where(a => a.FullName.StartsWith("GalraNo.AuditReportTool", StringComparison.OrdinalIgnoreCase))
                     .SelectMany(s => s.GetTypes())
                     .Where(a => optionSetInterface.IsAssignableFrom(a) && !a.IsInterface)
                     .ToList();
@@ -311,6 +311,18 @@ namespace GalraNo.AuditReportTool.Model.Options
 
         private void ExecuteSingleColumnQuery(string sqlQuery, List<string> result)
         {
+            using (var connection = new SqlConnection(Helpers.ConnectionHelper.CoreDBConnectionString))
+            using (var command = new SqlCommand(sqlQuery, connection) { CommandTimeout = Helpers.ConnectionHelper.SqlCommandTimeout })
+            {
+                connection.Open();
+                using (var reader = command.ExecuteReader())
+                {
+                    while (reader.Read())
+                    {
+                        result.Add(reader[0].ToString());
+                    }
+                }
+            }
         }
     }
 }

@@ -105,10 +105,4 @@ namespace GalraNo.AuditReportTool.Model.Security
             return (m_RequestContext.AuthContext.AccessRights[component] & accessLevel) != AccessLevel.None;
         }
     }
-
-
-    public static class System
-    {
-        public static readonly Permission AllowApiAccess = new Permission(PermissionCategory.System, 413, true);
-    }
 }

@@ -26,7 +26,8 @@ namespace GalraNo.Shared.Contract.Model
     public enum AuthenticationType : byte
     {
         Anonymous = 0,
-        Basic
+        Basic,
+        Windows
     }
 
     public enum MailType : byte

@@ -19,6 +19,7 @@ namespace GalraNo.Controls.Drawing
         Centered,
         CenterReverse,
         CenterWide,
-        Custom
+        Custom,
+        Graduated
     }
 }

@@ -3,6 +3,13 @@ using System.Collections;
 namespace GalraNo.Controls.Grids
 {
    /// <summary>
+   /// Owner of the DataSourceRow objects built for one bound data source.
+   /// </summary>
+   internal class DataSourceManager
+   {
+   }
+
+   /// <summary>
    /// Sorts rows by their bound items through the wrapped comparer; arguments that are not
    /// DataSourceRow throw on the cast.
    /// </summary>

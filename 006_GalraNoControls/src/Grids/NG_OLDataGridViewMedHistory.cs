@@ -7,7 +7,6 @@ namespace GalraNo.Controls.Grids
   using System.Linq;
   using System.Windows.Forms;
   using Microsoft.Win32;
-  using GalraNo.Controls.Utility;
   using GalraNo.Util.Troubleshoot;
 
   /// <summary>

@@ -270,7 +270,7 @@ namespace GalraNo.Controls.MacControls
                 // picSearch
                 // 
                 this.picSearch.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None;
-                this.picSearch.Image = ((System.Drawing.Image)(resources.GetObject("picSearch.Image")));
+                this.picSearch.Image = new System.Drawing.Bitmap(13, 13); // blank placeholder: EditSearch.resx, which held the search image, is absent
                 this.picSearch.Location = new System.Drawing.Point(7, 4);
                 this.picSearch.Name = "picSearch";
                 this.picSearch.Size = new System.Drawing.Size(13, 13);

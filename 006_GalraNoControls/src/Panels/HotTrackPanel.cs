@@ -9,7 +9,7 @@ namespace GalraNo.Controls.Panels
 	/// <summary>
 	/// Summary description for HotTrackPanel.
 	/// </summary>
-	public class HotTrackPanel : GalraNo.Controls.Panels.GradientPanel
+	public class HotTrackPanel : GalraNo.Controls.GradientPanel
 	{
 		private System.ComponentModel.Container components = null;
 		private Color			_hBackColor = Color.Empty;

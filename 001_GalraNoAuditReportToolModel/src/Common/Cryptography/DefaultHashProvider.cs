@@ -1,4 +1,5 @@
 using System.Security.Cryptography;
+using GalraNo.AuditReportTool.Model.Extensions;
 using System.Text;
 
 namespace GalraNo.AuditReportTool.Model.Common.Cryptography

@@ -2,6 +2,7 @@ using GalraNo.AuditReportTool.Model.Blowfish;
 using System;
 using System.IO;
 using System.Security.Cryptography;
+using GalraNo.AuditReportTool.Model.Extensions;
 using System.Text;
 
 namespace GalraNo.AuditReportTool.Model.Common.Cryptography

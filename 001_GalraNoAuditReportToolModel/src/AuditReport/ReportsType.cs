@@ -1,0 +1,7 @@
+namespace GalraNo.AuditReportTool.Model.AuditReport
+{
+    public enum ReportsType
+    {
+        AuditLog
+    }
+}

@@ -1,0 +1,4 @@
+// Imported by Common/Common.cs; the namespace holds no types.
+namespace GalraNo.AuditReportTool.Model.Common.Enums
+{
+}

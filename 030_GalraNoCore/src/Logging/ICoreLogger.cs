@@ -1,0 +1,7 @@
+namespace GalraNo.Core.Logging
+{
+    public interface ICoreLogger
+    {
+        void Error(string message);
+    }
+}

@@ -1,0 +1,14 @@
+namespace GalraNo.Core.Logging
+{
+    public enum LogLevel
+    {
+        Critical,
+        Error,
+        Warning,
+        Info,
+        Trace,
+        SQL,
+        Diagnostic,
+        VerboseDebug
+    }
+}

@@ -1,0 +1,55 @@
+using System;
+using System.Globalization;
+
+namespace GalraNo.Core
+{
+    /// <summary>
+    /// A value read from a database column or a configuration entry, with DBNull and null read as empty.
+    /// </summary>
+    public class NGValue
+    {
+        public NGValue(object value)
+        {
+            Value = value;
+        }
+
+        public object Value { get; set; }
+
+        public bool IsDBNull => Value == null || Value is DBNull;
+
+        public bool IsNullOrEmpty => IsDBNull || Convert.ToString(Value, CultureInfo.InvariantCulture).Length == 0;
+
+        public string GetString()
+        {
+            return IsDBNull ? string.Empty : Convert.ToString(Value, CultureInfo.InvariantCulture);
+        }
+
+        public object GetValue()
+        {
+            return Value;
+        }
+
+        public DateTime GetDateTime()
+        {
+            return Convert.ToDateTime(Value, CultureInfo.CurrentCulture);
+        }
+
+        public int GetInt32()
+        {
+            return Convert.ToInt32(Value, CultureInfo.InvariantCulture);
+        }
+
+        /// <summary>Zero for null, DBNull or text that is not a number.</summary>
+        public int GetInt32Safe()
+        {
+            if (IsDBNull) return 0;
+            if (Value is IConvertible && !(Value is string)) return Convert.ToInt32(Value, CultureInfo.InvariantCulture);
+            return int.TryParse(GetString().Trim(), NumberStyles.Integer, CultureInfo.InvariantCulture, out int result) ? result : 0;
+        }
+
+        public override string ToString()
+        {
+            return GetString();
+        }
+    }
+}

@@ -1,0 +1,9 @@
+namespace GalraNo.Data
+{
+    public enum DatabaseDriver
+    {
+        None,
+        SqlServer,
+        SqlServerDb
+    }
+}

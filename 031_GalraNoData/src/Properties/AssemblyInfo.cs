@@ -1,0 +1,4 @@
+using System.Runtime.CompilerServices;
+
+[assembly: InternalsVisibleTo("GalraNoData.Tests")]
+[assembly: InternalsVisibleTo("GalraNoAuditReportToolModel.Tests")]

@@ -1,0 +1,33 @@
+namespace GalraNo.Contract.Audit.Common
+{
+    /// <summary>
+    /// Audited actions. Each value is its AuditCategory times 1000 plus its number within it.
+    /// </summary>
+    public enum AuditAction
+    {
+        None = 0,
+        Undefined = 0,
+
+        SuccessfulLogOn = 1001,
+
+        PrintAuditReport = 2001,
+        ViewAuditReport = 2002,
+
+        HealthMaintenanceResolveDataElement = 3001,
+        HealthMaintenanceResolveExceptionList = 3002,
+        HealthMaintenanceResolveTestResultList = 3003,
+        HealthMaintenanceResolveVaccinationList = 3004,
+
+        HsProtocolsInterventionDelete = 4001,
+        HsProtocolsInterventionDiscontinue = 4002,
+        HsProtocolsInterventionModifyMedication = 4003,
+
+        MedicationAppend = 5001,
+        MedicationFormularySet = 5002,
+        MedicationInactivate = 5003,
+        MedicationPcmDataSet = 5004,
+        MedicationStatusSet = 5005,
+        MedicationStatusMarkedClinicalIncorrect = 5006,
+        MedicationStatusMarkedClinicalCorrect = 5007
+    }
+}
