@@ -511,6 +511,36 @@ Partial Public Class MITAREXImages
 		NewLoginPatientSync = 701
 		NewLoginPatientSyncAdmin = 702
 		InfoBig = 703
+		'Login, disclaimer, report and floating status windows
+		RoundButtonRegCutout = 704
+		RoundButtonHover = 705
+		RoundButtonBackSpaceArrow = 706
+		LoginCREGPinRegUserPasswordBackgroundHover = 707
+		LoginRegImageFinalNoPIN500x450 = 708
+		CloseForm20x18 = 709
+		CloseFormHover20x18 = 710
+		AuditReportToolIconLarge32 = 711
+		GalraNoLogoVertical = 712
+		QuestionMain = 713
+		OkReg = 714
+		OkPush = 715
+		OkFly = 716
+		CancelReg = 717
+		CancelPush = 718
+		CancelFly = 719
+		Checked = 720
+		LOGON_OFF = 721
+		LOGON_HOVER = 722
+		LOGON_FGRND = 723
+		LOGONBG_PIN = 724
+		LOGONBG_ENTPIN = 725
+		LOGONBG_EXT = 726
+		LOGONBG_PRACT_EXT = 727
+		LOGONBG_ENT = 728
+		LOGONBG = 729
+		MAIN_MENU_CLOSE_BUTTON_REG = 730
+		MAIN_MENU_CLOSE_BUTTON_HOVER = 731
+		imgFloatStatusPanel = 732
 	End Enum
 
 	''' <summary>

@@ -49,7 +49,7 @@ Partial Public Class MITAREXImages
         ' 42 becomes "bmp042".
         sBmpType = Convert.ToInt32(eBitmapType).ToString("000")
 
-        ' A missing resource name yields Nothing, while a resource that is not a Bitmap throws
+        ' A missing resource yields a blank placeholder, while a resource that is not a Bitmap throws
         ' InvalidCastException.
         Return _
             CType(My.Resources.BitmapResources.ResourceManager.GetObject(
@@ -80,7 +80,7 @@ Partial Public Class MITAREXImages
             imgcvtImage = New ImageConverter()
 
             'return image
-            Return CType(imgcvtImage.ConvertFrom(icoCursor), Image)
+            Return icoCursor.ToBitmap()
 
         Finally
             ' Finally runs only after the return value has been converted, so the Icon is
@@ -132,7 +132,7 @@ Partial Public Class MITAREXImages
             imgCnvtImage = New ImageConverter()
 
             'return image
-            Return CType(imgCnvtImage.ConvertFrom(icoIcon), Image)
+            Return icoIcon.ToBitmap()
 
         Finally
             If icoIcon IsNot Nothing Then

@@ -307,6 +307,8 @@ Public Class MITAREXChart
 
     Public Enum VtChChartType As Integer
         VtChChartType3dDoughnut = 0
+        BarChart = Infragistics.UltraChart.Shared.Styles.ChartType.BarChart
+        ColumnChart = Infragistics.UltraChart.Shared.Styles.ChartType.ColumnChart
     End Enum
 
     Public Enum VtChLabelComponent As Integer

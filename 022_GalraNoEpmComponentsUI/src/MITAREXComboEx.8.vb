@@ -362,7 +362,7 @@ Partial Public Class MITAREXComboEx
         ''' <summary>
         ''' Stores the item in the grid row's Tag, so the item travels with the row.
         ''' </summary>
-        Default Private Property ItemTagVariant(ByVal row As Integer) As NGComboExItem
+        Private Property ItemTagVariant(ByVal row As Integer) As NGComboExItem
 
             Get
                 Return mcbo.AsCombo.Rows(row).Tag

@@ -40,7 +40,7 @@ Partial Class MITAREXDateCombo
         Me.cmdDate.Anchor = System.Windows.Forms.AnchorStyles.Right
         Me.cmdDate.BackgroundImageLayout = System.Windows.Forms.ImageLayout.None
         Me.cmdDate.FlatAppearance.BorderSize = 0
-        Me.cmdDate.Image = CType(resources.GetObject("cmdDate.Image"), System.Drawing.Image)
+        Me.cmdDate.Image = PlaceholderImages.CalendarButton()
         Me.cmdDate.ImageAlign = System.Drawing.ContentAlignment.MiddleRight
         Me.cmdDate.Location = New System.Drawing.Point(80, 1)
         Me.cmdDate.Margin = New System.Windows.Forms.Padding(0)

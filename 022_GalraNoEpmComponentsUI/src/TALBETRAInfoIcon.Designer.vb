@@ -34,7 +34,7 @@ Partial Class TALBETRAInfoIcon
         '
         Me.imgIcon.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.imgIcon.BackColor = SystemColors.Control
-        Me.imgIcon.Image = CType(resources.GetObject("imgInfoIcon.Image"), System.Drawing.Image)
+        Me.imgIcon.Image = PlaceholderImages.InfoIcon(New Size(32, 32))
         Me.imgIcon.Location = New Point(4, 0)
         Me.imgIcon.Name = "imgInfoIcon"
         Me.imgIcon.Size = New System.Drawing.Size(32, 32)

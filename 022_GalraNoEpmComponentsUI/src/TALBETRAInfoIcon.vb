@@ -96,7 +96,7 @@ Public Class TALBETRAInfoIcon
 
         ' An unknown size shows a message box and keeps the designer image and its 28x30 size.
         If _IconSizePicker.ContainsKey(IconSize) Then
-            imgIcon.Image = CType(resources.GetObject($"imgInfoIcon_{IconSize}.Image"), Image)
+            imgIcon.Image = PlaceholderImages.InfoIcon(_IconSizePicker(IconSize))
             Me.Size = _IconSizePicker(IconSize)
         Else
             MessageBox.Show("Invalid icon size passed.")

@@ -20,6 +20,15 @@ public class AuditReportsDbContext : DbContext
         Database.SetCommandTimeout(ConnectionHelper.SqlCommandTimeout);
     }
 
+    /// <summary>
+    /// Options given by the caller (tests); internal, so the container keeps using the constructor
+    /// above.
+    /// </summary>
+    internal AuditReportsDbContext(DbContextOptions<AuditReportsDbContext> options)
+        : base(options)
+    {
+    }
+
     public DbSet<EventAccount> EventAccounts { get; set; }
 
     public DbSet<EventApplicationAccess> EventApplicationAccessInstances { get; set; }

@@ -23,6 +23,15 @@ namespace GalraNo.AuditReportTool.DataAccess.Context
             Database.SetCommandTimeout(ConnectionHelper.SqlCommandTimeout);
         }
 
+        /// <summary>
+        /// Options given by the caller (tests). Internal, so the container, which only sees public
+        /// constructors, still builds the context through the parameterless one.
+        /// </summary>
+        internal CoreDbContext(DbContextOptions<CoreDbContext> options)
+            : base(options)
+        {
+        }
+
         public DbSet<Enterprise> Enterprises { get; set; }
         public DbSet<GroupPermission> GroupPermissions { get; set; }
         public DbSet<LocationDefault> LocationDefaults { get; set; }
@@ -93,6 +102,9 @@ namespace GalraNo.AuditReportTool.DataAccess.Context
         /// </summary>
         protected override void OnModelCreating(ModelBuilder modelBuilder)
         {
+            // Signoff history rows are read only and have no key of their own.
+            modelBuilder.Entity<PaqSignoffHistory>().HasNoKey();
+
             // One permission row per group and sequence number; the same seqno may repeat across
             // groups.
             modelBuilder.Entity<GroupPermission>().HasKey(e => new

@@ -13,7 +13,7 @@ namespace GalraNo.AuditReportTool.DataAccess.MemorizedReport
     using System.Data.SqlClient;
     using System.Media;
     using System.Text;
-    using static GalraNo.AuditReportTool.Model.Common.Enum;
+    using System.Transactions;
 
     /// <summary>
     /// Reads and writes saved report definitions, their filters and per-user access rows. Every
@@ -288,19 +288,17 @@ namespace GalraNo.AuditReportTool.DataAccess.MemorizedReport
         /// </summary>
         public string SaveMemorizedReport(MemorizedReportDTO report)
         {
-            SqlTransaction transaction = default;
             try
             {
                 // The key is created here, not taken from the report, so every call inserts a new
                 // report. The same value links the access rows and the filter row written below,
                 // and it is returned on success.
                 string reportId = Guid.NewGuid().ToString();
-                using var dbClient = new DatabaseClient(InstanceMgr.ProcessInstance);
-                using var connection = new SqlConnection(dbClient.ConnectionString);
-                connection.Open();
                 // Commit happens only after the report, every access row and the filter row have
-                // been written. Any exception before that goes to the rollback in the catch.
-                transaction = connection.BeginTransaction();
+                // been written. The client's connection opens inside the scope and so joins it; any
+                // exception before Complete leaves the scope uncompleted and it rolls back.
+                using var transaction = new TransactionScope();
+                using var dbClient = new DatabaseClient(InstanceMgr.ProcessInstance);
                 List<SmartParam> smartParams = new();
                 string sql = "insert into mem_rpt (mem_rpt_id,practice_id,description,version,created_by,modified_by,create_timestamp,modify_timestamp,report_type_id,report_type,delete_ind,last_run_by_user_id,last_run_by_timestamp) VALUES (@mem_rpt_id,@practice_id,@description,@version,@created_by,@modified_by,@create_timestamp,@modify_timestamp,@report_type_id,@report_type,@delete_ind,@last_run_by_user_id,@last_run_by_timestamp)";
                 smartParams.Add(new SmartParam("@mem_rpt_id", reportId));
@@ -358,17 +356,11 @@ namespace GalraNo.AuditReportTool.DataAccess.MemorizedReport
                 smartParams.Add(new SmartParam("@modify_timestamp", report.ModifiedDate));
                 dbClient.ExecuteNonQuery(sql, smartParams.ToArray());
                 sql = string.Empty;
-                transaction.Commit();
+                transaction.Complete();
                 return reportId;
             }
             catch (Exception e)
             {
-                // Rollback runs only when a transaction was begun and its connection is still
-                // open. A failure before BeginTransaction leaves the transaction null.
-                if (transaction?.Connection != null)
-                {
-                    transaction.Rollback();
-                }
                 Logger.Info(LogLevel.Diagnostic.ToString() + ": Method:SaveMemorizedReport SQL EXCEPTION: " + e);
                 SystemSounds.Hand.Play();
                 ExceptionHandler.ShowGUI = true;

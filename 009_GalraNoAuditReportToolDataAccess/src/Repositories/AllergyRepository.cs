@@ -99,6 +99,36 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
             return noDate.ToList().AsQueryable().Union(rxNorms).Distinct();
         }
 
+        /// <summary>
+        /// One allergy row by its unique id within the practice, with type, location and provider
+        /// names from left joins so a missing master row leaves its name null.
+        /// </summary>
+        public IQueryable<PatientAllergyDto> GetPatientAllergies(string practiceId, Guid uniqueId)
+        {
+            return from pa in m_Context.PatientAllergies
+                   where pa.uniq_id == uniqueId && pa.practice_id == practiceId
+                   join at in m_Context.FdbAllergyTypeMasterEntries on pa.allergy_type_id equals at.allergy_type_id into atGrouping
+                   from at in atGrouping.DefaultIfEmpty()
+                   join lm in m_Context.LocationMasterEntries on pa.location_id equals (Guid?)lm.location_id into lmGrouping
+                   from lm in lmGrouping.DefaultIfEmpty()
+                   join pm in m_Context.ProviderMasterEntries on pa.provider_id equals (Guid?)pm.provider_id into pmGrouping
+                   from pm in pmGrouping.DefaultIfEmpty()
+                   select new PatientAllergyDto
+                   {
+                       uniq_id = pa.uniq_id,
+                       allergy_id = pa.allergy_id,
+                       allergy_type = at.description,
+                       allergy_comment = pa.allergy_comment,
+                       date_onset = pa.date_onset,
+                       date_resolved = pa.date_resolved,
+                       rxn_desc = pa.rxn_desc,
+                       location_name = lm.location_name,
+                       provider_first_name = pm.first_name,
+                       provider_last_name = pm.last_name,
+                       modify_timestamp = pa.modify_timestamp
+                   };
+        }
+
         public void Dispose()
         {
             Dispose(true);

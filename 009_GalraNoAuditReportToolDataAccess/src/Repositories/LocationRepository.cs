@@ -37,8 +37,8 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
             var result = m_Context.LocationMasterEntries.GroupJoin(m_Context.LocationDefaults,
                                                                    a => a.location_id,
                                                                    b => b.location_id,
-                                                                   (a, c) => new { a, c = c.DefaultIfEmpty() })
-                                                        .SelectMany(h => h.c, 
+                                                                   (a, c) => new { a, c })
+                                                        .SelectMany(h => h.c.DefaultIfEmpty(), 
                                                                     (h, d) => new LocationMasterDto()
                                                                               {
                                                                                   location_id = h.a.location_id,
@@ -59,6 +59,52 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
             // Returned unexecuted, so the join runs only when the caller enumerates it, and only
             // while the context is alive.
             return result;
+        }
+
+        /// <summary>
+        /// Locations of the practices a user reaches through the groups in user_group_xref.
+        /// </summary>
+        public IQueryable<UserLocationDto> GetUserLocations()
+        {
+            return from ugx in m_Context.UserGroupXrefs
+                   join sg in m_Context.SecurityGroups on ugx.group_id equals sg.group_id
+                   join plx in m_Context.PracticeLocationXrefs on sg.practice_id equals plx.practice_id
+                   join lm in m_Context.LocationMasterEntries on plx.location_id equals lm.location_id
+                   select new UserLocationDto
+                   {
+                       user_id = ugx.user_id,
+                       practice_id = plx.practice_id,
+                       location_id = lm.location_id,
+                       location_name = lm.location_name,
+                       address_line_1 = lm.address_line_1,
+                       address_line_2 = lm.address_line_2,
+                       city = lm.city,
+                       state = lm.state,
+                       zip = lm.zip,
+                       phone = lm.phone,
+                       delete_ind = lm.delete_ind,
+                       location_schedulable_ind = lm.location_schedulable_ind
+                   };
+        }
+
+        public IQueryable<PracticeLocationDto> GetPracticeLocations()
+        {
+            return from plx in m_Context.PracticeLocationXrefs
+                   join lm in m_Context.LocationMasterEntries on plx.location_id equals lm.location_id
+                   join ld in m_Context.LocationDefaults on lm.location_id equals ld.location_id into ldGrouping
+                   from ld in ldGrouping.DefaultIfEmpty()
+                   select new PracticeLocationDto
+                   {
+                       practice_id = plx.practice_id,
+                       location_id = lm.location_id,
+                       location_name = lm.location_name,
+                       delete_ind = lm.delete_ind,
+                       facility_location_ind = lm.facility_location_ind,
+                       hcfa_box32_ind = lm.hcfa_box32_ind,
+                       def_lab_id = ld.def_lab_id,
+                       def_rad_id = ld.def_rad_id,
+                       def_registry_id = ld.def_registry_id
+                   };
         }
         #endregion
 

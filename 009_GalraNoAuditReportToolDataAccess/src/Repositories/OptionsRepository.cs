@@ -75,7 +75,7 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
                 return new List<Option>();
             }
 
-            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.Enterprise);
+            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.EnterprisePreference);
             if (optionSql == null)
             {
                 return new List<Option>();
@@ -86,8 +86,8 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
 
             // The load and invalidate commands are bound to the same parameters, so the invalidate
             // check watches exactly the rows the load query read.
-            var enterpriseOptionCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { EnterpriseId = enterpriseId });
-            var enterpriseInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { EnterpriseId = enterpriseId });
+            var enterpriseOptionCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { enterprise_id = enterpriseId });
+            var enterpriseInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { enterprise_id = enterpriseId });
 
             // Registration happens on every call before GetData. GetData then reads by key, so the
             // key must match the one just registered or the call reads another source's data.
@@ -114,7 +114,7 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
                 return new List<Option>();
             }
 
-            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.AppointmentSchedulingPractice);
+            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.PracticeAppointmentScheduling);
             if (optionSql == null)
             {
                 return new List<Option>();
@@ -123,8 +123,8 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
             const string cacheKey = "PracticeAppointmentSchedulingPreferences_";
             string key = cacheKey + practiceId;
 
-            var practiceAppointmentSchedulingCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { PracticeId = practiceId });
-            var practiceAppointmentSchedulingInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { PracticeId = practiceId });
+            var practiceAppointmentSchedulingCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { practice_id = practiceId });
+            var practiceAppointmentSchedulingInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { practice_id = practiceId });
 
             m_DataDeltaProvider.RegisterCacheableData(new CacheableData
             {
@@ -145,7 +145,7 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
                 return new List<Option>();
             }
 
-            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.DefaultPractice);
+            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.PracticeDefault);
             if (optionSql == null)
             {
                 return new List<Option>();
@@ -154,8 +154,8 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
             const string cacheKey = "PracticeDefaults_";
             string key = cacheKey + practiceId;
 
-            var practiceDefaultsCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { PracticeId = practiceId });
-            var practiceDefaultsInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { PracticeId = practiceId });
+            var practiceDefaultsCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { practice_id = practiceId });
+            var practiceDefaultsInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { practice_id = practiceId });
 
             m_DataDeltaProvider.RegisterCacheableData(new CacheableData
             {
@@ -176,7 +176,7 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
                 return new List<Option>();
             }
 
-            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.Practice);
+            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.PracticeMisc);
             if (optionSql == null)
             {
                 return new List<Option>();
@@ -185,8 +185,8 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
             const string cacheKey = "PracticeOptions_";
             string key = cacheKey + practiceId;
 
-            var practiceOptionCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { PracticeId = practiceId });
-            var practiceInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { PracticeId = practiceId });
+            var practiceOptionCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { practice_id = practiceId });
+            var practiceInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { practice_id = practiceId });
 
             m_DataDeltaProvider.RegisterCacheableData(new CacheableData
             {
@@ -207,7 +207,7 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
                 return new List<Option>();
             }
 
-            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.ClinicalPractice);
+            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.PracticeEmr);
             if (optionSql == null)
             {
                 return new List<Option>();
@@ -216,8 +216,8 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
             const string cacheKey = "PracticeEmrOptions_";
             string key = cacheKey + practiceId;
 
-            var practiceEmrOptionCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { PracticeId = practiceId });
-            var practiceEmrInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { PracticeId = practiceId });
+            var practiceEmrOptionCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { practice_id = practiceId });
+            var practiceEmrInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { practice_id = practiceId });
 
             m_DataDeltaProvider.RegisterCacheableData(new CacheableData
             {
@@ -238,7 +238,7 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
                 return new List<Option>();
             }
 
-            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.PatientInfoBar);
+            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.PatientInfoBarSetting);
             if (optionSql == null)
             {
                 return new List<Option>();
@@ -247,8 +247,8 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
             const string cacheKey = "PatientInfoBarOptions_";
             string key = cacheKey + practiceId;
 
-            var patientInfoBarCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { PracticeId = practiceId });
-            var patientInfoBarInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { PracticeId = practiceId });
+            var patientInfoBarCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { practice_id = practiceId });
+            var patientInfoBarInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { practice_id = practiceId });
 
             m_DataDeltaProvider.RegisterCacheableData(new CacheableData
             {
@@ -273,7 +273,7 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
                 return new List<Option>();
             }
 
-            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.UserOption);
+            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.UserPreference);
             if (optionSql == null)
             {
                 return new List<Option>();
@@ -282,15 +282,15 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
             const string cacheKey = "UserOptions_";
             string key = cacheKey + enterpriseId + "_" + practiceId;
 
-            var userOptionCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { PracticeId = practiceId, EnterpriseId = enterpriseId });
-            var userInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { PracticeId = practiceId, EnterpriseId = enterpriseId });
+            var userOptionCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { practice_id = practiceId, enterprise_id = enterpriseId });
+            var userInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { practice_id = practiceId, enterprise_id = enterpriseId });
 
             m_DataDeltaProvider.RegisterCacheableData(new CacheableData
             {
                 Key = key,
                 CreateLoadDataCommand = userOptionCommand,
                 CreateCacheInvalidateCommand = userInvalidateCommand,
-                Converter = new OptionRowSqlReaderConverter(itemName: "item_name", itemValue: "item_value"),
+                Converter = new OptionRowSqlReaderConverter(fieldName: "item_name", fieldValue: "item_value"),
                 ReturnType = typeof(Option),
             });
 
@@ -308,7 +308,7 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
                 return new List<Option>();
             }
 
-            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.AppointmentSchedulingUser);
+            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.UserAppointmentScheduling);
             if (optionSql == null)
             {
                 return new List<Option>();
@@ -317,8 +317,8 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
             const string cacheKey = "AppointmentSchedulingUserOptions_";
             string key = cacheKey + practiceId;
 
-            var appointmentSchedulingUserOptionCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { PracticeId = practiceId });
-            var appointmentSchedulingUserInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { PracticeId = practiceId });
+            var appointmentSchedulingUserOptionCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { practice_id = practiceId });
+            var appointmentSchedulingUserInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { practice_id = practiceId });
 
             m_DataDeltaProvider.RegisterCacheableData(new CacheableData
             {
@@ -352,8 +352,8 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
             const string cacheKey = "MrDefaultOptions_";
             string key = cacheKey + enterpriseId + "_" + practiceId;
 
-            var mrDefaultOptionCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { EnterpriseId = enterpriseId, PracticeId = practiceId });
-            var mrDefaultInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { EnterpriseId = enterpriseId, PracticeId = practiceId });
+            var mrDefaultOptionCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { enterprise_id = enterpriseId, practice_id = practiceId });
+            var mrDefaultInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { enterprise_id = enterpriseId, practice_id = practiceId });
 
             m_DataDeltaProvider.RegisterCacheableData(new CacheableData
             {
@@ -373,7 +373,7 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
         /// </summary>
         private List<Option> GetEpmUserOptions()
         {
-            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.Epm);
+            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.EpmUserPreference);
             if (optionSql == null)
             {
                 return new List<Option>();
@@ -402,7 +402,7 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
         /// </summary>
         private List<Option> GetPreferences()
         {
-            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.UserPreference);
+            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.Preference);
             if (optionSql == null)
             {
                 return new List<Option>();
@@ -418,7 +418,7 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
                 Key = key,
                 CreateLoadDataCommand = preferencesCommand,
                 CreateCacheInvalidateCommand = preferencesInvalidateCommand,
-                Converter = new OptionRowSqlReaderConverter(itemName: "preference_name", itemValue: "preference_value"),
+                Converter = new OptionRowSqlReaderConverter(fieldName: "preference_name", fieldValue: "preference_value"),
                 ReturnType = typeof(Option),
             });
 
@@ -431,7 +431,7 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
         /// </summary>
         private List<Option> GetSystemSettings()
         {
-            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.SystemSetting);
+            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.SystemInformation);
             if (optionSql == null)
             {
                 return new List<Option>();
@@ -464,7 +464,7 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
                 return new List<Option>();
             }
 
-            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.KbmConfig);
+            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.NgKbmConfiguration);
             if (optionSql == null)
             {
                 return new List<Option>();
@@ -473,8 +473,8 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
             const string cacheKey = "NgKbm_Config_";
             string key = cacheKey + enterpriseId + "_" + practiceId;
 
-            var kbmConfigCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { EnterpriseId = enterpriseId, PracticeId = practiceId });
-            var kbmInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { EnterpriseId = enterpriseId, PracticeId = practiceId });
+            var kbmConfigCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { enterprise_id = enterpriseId, practice_id = practiceId });
+            var kbmInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { enterprise_id = enterpriseId, practice_id = practiceId });
 
             m_DataDeltaProvider.RegisterCacheableData(new CacheableData
             {
@@ -507,8 +507,8 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
             const string cacheKey = "UserFilter_";
             string key = cacheKey + enterpriseId + "_" + practiceId;
 
-            var userFilterCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { EnterpriseId = enterpriseId, PracticeId = practiceId });
-            var userFilterInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { EnterpriseId = enterpriseId, PracticeId = practiceId });
+            var userFilterCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { enterprise_id = enterpriseId, practice_id = practiceId });
+            var userFilterInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { enterprise_id = enterpriseId, practice_id = practiceId });
 
             m_DataDeltaProvider.RegisterCacheableData(new CacheableData
             {
@@ -527,7 +527,7 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
         /// </summary>
         private List<Option> GetSurescriptsConfig()
         {
-            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.SurescriptsConfig);
+            OptionSql optionSql = m_OptionSqlProvider.GetOptionSql(OptionType.SureScriptsConfig);
             if (optionSql == null)
             {
                 return new List<Option>();
@@ -542,7 +542,7 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
                 Key = key,
                 CreateLoadDataCommand = surescriptsCommand,
                 CreateCacheInvalidateCommand = surescriptsInvalidateCommand,
-                Converter = new OptionRowSqlReaderConverter(itemName: "config_id", itemValue: "config_value"),
+                Converter = new OptionRowSqlReaderConverter(fieldName: "config_id", fieldValue: "config_value"),
                 ReturnType = typeof(Option),
             });
 
@@ -569,8 +569,8 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
             const string cacheKey = "PrapareConfig_";
             string key = cacheKey + enterpriseId + "_" + practiceId;
 
-            var prapareConfigCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { EnterpriseId = enterpriseId, PracticeId = practiceId });
-            var prapareInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { EnterpriseId = enterpriseId, PracticeId = practiceId });
+            var prapareConfigCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, new { enterprise_id = enterpriseId, practice_id = practiceId });
+            var prapareInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, new { enterprise_id = enterpriseId, practice_id = practiceId });
 
             m_DataDeltaProvider.RegisterCacheableData(new CacheableData
             {

@@ -1,6 +1,7 @@
 using System;
 using System.Linq;
 using GalraNo.AuditReportTool.DataAccess.Context;
+using GalraNo.AuditReportTool.Model.Dto;
 using GalraNo.AuditReportTool.DataAccess.Model;
 
 namespace GalraNo.AuditReportTool.DataAccess.Repositories
@@ -51,6 +52,67 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
             m_Context.SaveChanges();
         }
         
+        /// <summary>
+        /// Every practice with its defaults and association; a practice with no defaults or
+        /// association row still appears, with those fields empty.
+        /// </summary>
+        public IQueryable<PracticeDto> GetPractices()
+        {
+            return from p in m_Context.Practices
+                   join pd in m_Context.PracticeDefaults on p.practice_id equals pd.practice_id into pdGrouping
+                   from pd in pdGrouping.DefaultIfEmpty()
+                   join pax in m_Context.PracticeAssociationXrefs on p.practice_id equals pax.practice_id into paxGrouping
+                   from pax in paxGrouping.DefaultIfEmpty()
+                   select new PracticeDto
+                   {
+                       enterprise_id = p.enterprise_id,
+                       practice_id = p.practice_id,
+                       practice_name = p.practice_name,
+                       national_provider_id = p.national_provider_id,
+                       address_line_1 = p.address_line_1,
+                       address_line_2 = p.address_line_2,
+                       city = p.city,
+                       state = p.state,
+                       zip = p.zip,
+                       phone = p.phone,
+                       fax = p.fax,
+                       delete_ind = p.delete_ind,
+                       def_lab_id = pd.def_lab_id,
+                       def_rad_id = pd.def_rad_id,
+                       def_registry_id = pd.def_registry_id,
+                       association_id = pax != null ? pax.association_id : 0,
+                       practice_assoc_xref_created_by = pax != null ? pax.created_by : 0,
+                       practice_assoc_xref_create_timestamp = pax != null ? pax.create_timestamp : default(DateTime)
+                   };
+        }
+
+        /// <summary>
+        /// One row per user and practice of each security group the user belongs to, so a user in
+        /// several groups of one practice repeats it.
+        /// </summary>
+        public IQueryable<PracticeDto> GetUserPractices()
+        {
+            return from ugx in m_Context.UserGroupXrefs
+                   join sg in m_Context.SecurityGroups on ugx.group_id equals sg.group_id
+                   join p in m_Context.Practices on sg.practice_id equals p.practice_id
+                   select new PracticeDto
+                   {
+                       enterprise_id = p.enterprise_id,
+                       practice_id = p.practice_id,
+                       practice_name = p.practice_name,
+                       national_provider_id = p.national_provider_id,
+                       address_line_1 = p.address_line_1,
+                       address_line_2 = p.address_line_2,
+                       city = p.city,
+                       state = p.state,
+                       zip = p.zip,
+                       phone = p.phone,
+                       fax = p.fax,
+                       delete_ind = p.delete_ind,
+                       user_id = ugx.user_id
+                   };
+        }
+
         public void Dispose()
         {
             Dispose(true);

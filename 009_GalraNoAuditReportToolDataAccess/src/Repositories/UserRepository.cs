@@ -10,7 +10,6 @@ using GalraNo.AuditReportTool.Model.Converters;
 using GalraNo.AuditReportTool.Model.Dependencies;
 using GalraNo.AuditReportTool.Model.Dto;
 using GalraNo.AuditReportTool.Model.Utilities;
-using GalraNo.iFX.Core;
 using System;
 using System.Collections.Generic;
 using System.Linq;
@@ -267,6 +266,49 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
 
 
             return null;
+        }
+
+        /// <summary>
+        /// One row per user and group, carrying the group's enterprise and practice and the ids of
+        /// all the user's groups; users in no group are left out.
+        /// </summary>
+        public IQueryable<UserLookupDto> GetUserLookup()
+        {
+            return from u in m_Context.UserMasterEntries
+                   join ugx in m_Context.UserGroupXrefs on u.user_id equals ugx.user_id
+                   join sg in m_Context.SecurityGroups on ugx.group_id equals sg.group_id
+                   select new UserLookupDto
+                   {
+                       enterprise_id = sg.enterprise_id,
+                       practice_id = sg.practice_id,
+                       user_id = u.user_id,
+                       last_name = u.last_name,
+                       first_name = u.first_name,
+                       delete_ind = u.delete_ind,
+                       group_id = ugx.group_id,
+                       group_ids = m_Context.UserGroupXrefs.Where(x => x.user_id == u.user_id).Select(x => x.group_id).ToList(),
+                       mi = u.mi,
+                       employee_num = u.employee_num,
+                       login_id = u.login_id
+                   };
+        }
+
+        public IQueryable<UserPersonFilterDto> GetUserPersonFilter()
+        {
+            return from upf in m_Context.UserPersonFilters
+                   join p in m_Context.Persons on upf.person_id equals p.person_id
+                   select new UserPersonFilterDto
+                   {
+                       enterprise_id = upf.enterprise_id,
+                       practice_id = upf.practice_id,
+                       user_id = upf.user_id,
+                       person_id = upf.person_id,
+                       first_name = p.first_name,
+                       last_name = p.last_name,
+                       middle_name = p.middle_name,
+                       exclude_ind = upf.excl_ind,
+                       include_ind = upf.incl_ind
+                   };
         }
 
         public void Dispose()

@@ -24,7 +24,7 @@ Namespace My.Resources
         Friend ReadOnly Property ResourceManager() As Global.System.Resources.ResourceManager
             Get
                 If Object.ReferenceEquals(resourceMan, Nothing) Then
-                    Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("GalraNo.Epm.Components.Images.BitmapResources", GetType(BitmapResources).Assembly)
+                    Dim temp As Global.System.Resources.ResourceManager = New PlaceholderResourceManager("GalraNo.Epm.Components.Images.BitmapResources", GetType(BitmapResources).Assembly, GetType(System.Drawing.Bitmap))
                     resourceMan = temp
                 End If
                 Return resourceMan

@@ -1,0 +1,13 @@
+namespace GalraNo.AuditReportTool.DataAccess.Interfaces
+{
+    /// <summary>
+    /// The configuration_options app and instance under which the advanced audit settings (the
+    /// audit connection string, the central audit service keys) are stored.
+    /// </summary>
+    public static class ConfigurationOptionsHelper
+    {
+        public const string AdvancedAuditProductName = "ADVANCED AUDIT";
+
+        public const string MessagingServiceInstanceName = "MESSAGING SERVICE";
+    }
+}

@@ -1,0 +1,15 @@
+using System;
+using System.ComponentModel.DataAnnotations;
+using System.ComponentModel.DataAnnotations.Schema;
+
+namespace GalraNo.AuditReportTool.DataAccess.Model
+{
+    [Table("event_encounter")]
+    public class EventEncounter
+    {
+        [Key]
+        public Guid event_id { get; set; }
+
+        public Guid encounter_id { get; set; }
+    }
+}

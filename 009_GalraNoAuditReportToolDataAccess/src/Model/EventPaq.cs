@@ -1,0 +1,17 @@
+using System;
+using System.ComponentModel.DataAnnotations;
+using System.ComponentModel.DataAnnotations.Schema;
+
+namespace GalraNo.AuditReportTool.DataAccess.Model
+{
+    [Table("event_paq")]
+    public class EventPaq
+    {
+        [Key]
+        public Guid event_id { get; set; }
+
+        public Guid? unique_id { get; set; }
+
+        public Guid provider_id { get; set; }
+    }
+}

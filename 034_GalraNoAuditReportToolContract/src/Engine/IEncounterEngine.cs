@@ -1,0 +1,14 @@
+using System;
+using System.Collections.Generic;
+using System.Threading.Tasks;
+using GalraNo.AuditReportTool.Model.AuditReport;
+using GalraNo.AuditReportTool.Model.Login;
+
+namespace GalraNo.AuditReportTool.Contract.Engine
+{
+    public interface IEncounterEngine : IDisposable
+    {
+        Task<List<PatientEncounterSummary>> GetPatientEncounters(Guid personId, string encounterNumber, DateTime encFromDate, DateTime encToDate, ApiUser loggedInUser, bool isEnterpriseChart);
+        Task<int> GetPatientEncountersCount(Guid personId, bool isEnterpriseChart, ApiUser loggedInUser);
+    }
+}

@@ -1,0 +1,12 @@
+using System;
+using System.Collections.Generic;
+using System.Threading.Tasks;
+using GalraNo.AuditReportTool.Model.AuditReport;
+
+namespace GalraNo.AuditReportTool.Contract.Engine
+{
+    public interface IExternalSystemsEngine : IDisposable
+    {
+        Task<List<ExternalSystem>> GetExternalSystems(string productName);
+    }
+}

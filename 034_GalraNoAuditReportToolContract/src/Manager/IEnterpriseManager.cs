@@ -1,0 +1,13 @@
+using System;
+using System.Collections.Generic;
+using System.Threading.Tasks;
+using GalraNo.AuditReportTool.Model.Core;
+
+namespace GalraNo.AuditReportTool.Contract.Manager
+{
+    public interface IEnterpriseManager : IDisposable
+    {
+        Task<List<Enterprise>> GetAllEnterprises();
+        Task<List<Enterprise>> GetUserEnterprises(int userId);
+    }
+}
