@@ -62,7 +62,7 @@ namespace GalraNo.Proxy.UserSecurity
 
         public bool TokenLogin(string token, string enterpriseId, string practiceId)
 		{
-			return Invoke <bool>("TokenLogin", enterpriseId, practiceId);
+			return Invoke <bool>("TokenLogin", token, enterpriseId, practiceId);
 		}
 
         private string[] RawPermissions()

@@ -16,12 +16,13 @@ using FarPoint.Win.Spread.Model;
 
 namespace FarPoint.Excel
 {
-    [Flags] public enum ExcelSaveFlags { NoFlagsSet = 0, SaveCustomRowHeaders = 1, SaveCustomColumnHeaders = 2, SaveBothCustomRowAndColumnHeaders = 3, DataOnly = 4, SaveAsViewed = 8, UseOOXMLFormat = 16 }
+    /// <summary>Save options; the 16 bit asks for an .xlsx package (callers pass 31 for .xlsx, 15 otherwise).</summary>
+    [Flags] public enum ExcelSaveFlags { UseOOXMLFormat = 16 }
 }
 
 namespace FarPoint.Win
 {
-    public enum ControlType { Normal, Popup, List, Dropdown }
+    public enum ControlType { }
 
     public abstract class Border { }
     public class EmptyBorder : Border { }
@@ -45,8 +46,8 @@ namespace FarPoint.Win
 
 namespace FarPoint.Win.Spread.Model
 {
-    public enum SelectionPolicy { Single, Range, MultiRange }
-    public enum IncludeHeaders { None, ColumnHeadersCustomOnly, RowHeadersCustomOnly, BothCustomOnly }
+    public enum SelectionPolicy { Single, Range }
+    public enum IncludeHeaders { None }
 
     public class CellRange
     {
@@ -60,7 +61,7 @@ namespace FarPoint.Win.Spread.Model
 
 namespace FarPoint.Win.Spread.CellType
 {
-    public enum DateTimeFormat { ShortDate, LongDate, TimeOnly, UserDefined }
+    public enum DateTimeFormat { ShortDate, UserDefined }
 
     public abstract class BaseCellType
     {
@@ -94,7 +95,7 @@ namespace FarPoint.Win.Spread.CellType
         public string DateSeparator { get; set; } = "/";
         public string UserDefinedFormat { get; set; }
         public DateTimeFormat DateTimeFormat { get; set; }
-        private string Pattern => DateTimeFormat == DateTimeFormat.UserDefined && !string.IsNullOrEmpty(UserDefinedFormat) ? UserDefinedFormat : DateTimeFormat == DateTimeFormat.LongDate ? "D" : DateTimeFormat == DateTimeFormat.TimeOnly ? "t" : "d";
+        private string Pattern => DateTimeFormat == DateTimeFormat.UserDefined && !string.IsNullOrEmpty(UserDefinedFormat) ? UserDefinedFormat : "d";
         public override string Format(object value) => value is DateTime d ? d.ToString(Pattern, CultureInfo.CurrentCulture) : base.Format(value);
         public override object Parse(string text)
         {
@@ -127,13 +128,13 @@ namespace FarPoint.Win.Spread.CellType
 
 namespace FarPoint.Win.Spread
 {
-    public enum OperationMode { Normal, ReadOnly, RowMode, SingleSelect, MultiSelect, ExtendedSelect }
-    [Flags] public enum SelectionBlockOptions { None = 0, Cells = 1, Rows = 2, Columns = 4, Sheet = 8 }
-    public enum CursorType { Normal, ColumnHeader, RowHeader, LockedCell, ColumnResize, RowResize }
-    public enum ScrollBarPolicy { AsNeeded, Always, Never }
-    public enum VerticalPosition { Nearest, Top, Center, Bottom }
-    public enum HorizontalPosition { Nearest, Left, Center, Right }
-    public enum TextTipPolicy { Off, Floating, Fixed, FixedFocusOnly, Disabled }
+    public enum OperationMode { Normal, ReadOnly }
+    public enum SelectionBlockOptions { None, Cells }
+    public enum CursorType { Normal, LockedCell }
+    public enum ScrollBarPolicy { AsNeeded, Never }
+    public enum VerticalPosition { Center }
+    public enum HorizontalPosition { Center }
+    public enum TextTipPolicy { Shown, Disabled }
 
     public interface ISelectionRenderer
     {
@@ -217,7 +218,6 @@ namespace FarPoint.Win.Spread
         public Color ForeColor { get => Data.ForeColor ?? sheet.DefaultStyle.ForeColor; set => Each(d => d.ForeColor = value); }
         public Border Border { get => Data.Border; set => Each(d => d.Border = value); }
         public BaseCellType CellType { get => Data.CellType; set => Each(d => d.CellType = value); }
-        public bool Locked { get => Data.Locked; set => Each(d => d.Locked = value); }
         public CellEditor Editor => sheet.Owner?.EditingControl != null ? new CellEditor(sheet.Owner) : null;
     }
 
@@ -247,7 +247,6 @@ namespace FarPoint.Win.Spread
             public Color? BackColor, ForeColor;
             public Border Border;
             public BaseCellType CellType;
-            public bool Locked;
         }
 
         private readonly Dictionary<long, CellData> cells = new Dictionary<long, CellData>();
@@ -266,10 +265,9 @@ namespace FarPoint.Win.Spread
         public HeaderView RowHeader { get; } = new HeaderView(0, 1);
         public StyleInfo DefaultStyle { get; } = new StyleInfo();
         public OperationMode OperationMode { get; set; }
-        public SelectionPolicy SelectionPolicy { get; set; } = SelectionPolicy.MultiRange;
+        public SelectionPolicy SelectionPolicy { get; set; } = SelectionPolicy.Range;
         public bool Protect { get; set; }
         public bool ColumnHeaderVisible { get; set; } = true;
-        public bool RowHeaderVisible { get; set; } = true;
         public int ActiveRowIndex { get; set; }
         public int ActiveColumnIndex { get; set; }
         public Row ActiveRow => Rows[ActiveRowIndex];
@@ -298,8 +296,7 @@ namespace FarPoint.Win.Spread
         }
 
         public object GetValue(int row, int column) => HasData(row, column) ? DataAt(row, column).Value : null;
-        public void SetValue(int row, int column, object value) => Cells[row, column].Value = value;
-        public string GetText(int row, int column) => Cells[row, column].Text;
+        internal string GetText(int row, int column) => Cells[row, column].Text;
 
         public void ClearRange(int row, int column, int rowCount, int columnCount, bool dataOnly)
         {
@@ -322,7 +319,6 @@ namespace FarPoint.Win.Spread
         }
 
         public void ClearSelection() => selections.Clear();
-        public CellRange[] GetSelections() => selections.ToArray();
 
         internal int LastUsedRow => cells.Where(p => p.Value.Value != null).Select(p => (int)(p.Key >> 32)).DefaultIfEmpty(-1).Max();
         internal int LastUsedColumn => cells.Where(p => p.Value.Value != null).Select(p => (int)(p.Key & 0xffffffff)).DefaultIfEmpty(-1).Max();
@@ -408,8 +404,7 @@ namespace FarPoint.Win.Spread
 
     public class TopChangeEventArgs : EventArgs
     {
-        public TopChangeEventArgs(int oldTop, int newTop) { OldTop = oldTop; NewTop = newTop; }
-        public int OldTop { get; }
+        public TopChangeEventArgs(int newTop) { NewTop = newTop; }
         public int NewTop { get; }
     }
     public delegate void TopChangeEventHandler(object sender, TopChangeEventArgs e);
@@ -469,7 +464,6 @@ namespace FarPoint.Win.Spread
             Dock = DockStyle.Fill, VirtualMode = true, AllowUserToAddRows = false, AllowUserToDeleteRows = false,
             BorderStyle = System.Windows.Forms.BorderStyle.None, BackgroundColor = SystemColors.Window,
         };
-        private readonly Dictionary<CursorType, Cursor> cursors = new Dictionary<CursorType, Cursor>();
         private int lastTop;
 
         public FpSpread()
@@ -493,7 +487,7 @@ namespace FarPoint.Win.Spread
             grid.CellLeave += (s, e) => LeaveCell?.Invoke(this, new LeaveCellEventArgs(View, grid.CurrentCellAddress.Y, grid.CurrentCellAddress.X, e.RowIndex, e.ColumnIndex));
             grid.CellEnter += (s, e) => { if (ActiveSheet != null) { ActiveSheet.ActiveRowIndex = e.RowIndex; ActiveSheet.ActiveColumnIndex = e.ColumnIndex; } EnterCell?.Invoke(this, new EnterCellEventArgs(View, e.RowIndex, e.ColumnIndex)); };
             grid.ColumnWidthChanged += (s, e) => { if (ActiveSheet != null) ActiveSheet.Columns[e.Column.Index].Width = e.Column.Width; ColumnWidthChanged?.Invoke(this, new ColumnWidthChangedEventArgs(View)); };
-            grid.Scroll += (s, e) => { if (grid.FirstDisplayedScrollingRowIndex != lastTop) { var old = lastTop; lastTop = grid.FirstDisplayedScrollingRowIndex; TopChange?.Invoke(this, new TopChangeEventArgs(old, lastTop)); } };
+            grid.Scroll += (s, e) => { if (grid.FirstDisplayedScrollingRowIndex != lastTop) { lastTop = grid.FirstDisplayedScrollingRowIndex; TopChange?.Invoke(this, new TopChangeEventArgs(lastTop)); } };
             grid.SelectionChanged += (s, e) =>
             {
                 if (ActiveSheet == null || grid.SelectedCells.Count == 0) return;
@@ -544,7 +538,7 @@ namespace FarPoint.Win.Spread
         public System.Windows.Forms.BorderStyle BorderStyle { get => grid.BorderStyle; set => grid.BorderStyle = value; }
         public bool EditModePermanent { get; set; }
         public bool EditModeReplace { get; set; }
-        public TextTipPolicy TextTipPolicy { get; set; } = TextTipPolicy.Floating;
+        public TextTipPolicy TextTipPolicy { get; set; }
         public ISelectionRenderer SelectionRenderer { get; set; }
 
         private void UpdateScrollBars()
@@ -586,17 +580,17 @@ namespace FarPoint.Win.Spread
         internal void StopCellEditing() => grid.EndEdit();
         internal Rectangle CellRectangle(int row, int column) => row >= 0 && column >= 0 && row < grid.RowCount && column < grid.ColumnCount ? grid.GetCellDisplayRectangle(column, row, false) : Rectangle.Empty;
 
-        public void SetCursor(CursorType type, Cursor cursor) { cursors[type] = cursor; if (type == CursorType.Normal) grid.Cursor = cursor; }
-        public Cursor GetCursor(CursorType type) => cursors.TryGetValue(type, out var c) ? c : Cursors.Default;
-        public int GetViewportTopRow(int viewport) => Math.Max(0, grid.FirstDisplayedScrollingRowIndex);
+        /// <summary>Sets the cursor shown over cells; only the normal cell cursor is shown by this grid.</summary>
+        public void SetCursor(CursorType type, Cursor cursor) { if (type == CursorType.Normal) grid.Cursor = cursor; }
+        private int GetViewportTopRow(int viewport) => Math.Max(0, grid.FirstDisplayedScrollingRowIndex);
         public int GetViewportBottomRow(int viewport) => GetViewportTopRow(viewport) + Math.Max(0, grid.DisplayedRowCount(false) - 1);
-        public int GetViewportLeftColumn(int viewport) => Math.Max(0, grid.FirstDisplayedScrollingColumnIndex);
+        private int GetViewportLeftColumn(int viewport) => Math.Max(0, grid.FirstDisplayedScrollingColumnIndex);
         public int GetViewportRightColumn(int viewport) => GetViewportLeftColumn(viewport) + Math.Max(0, grid.DisplayedColumnCount(false) - 1);
         public void SetViewportTopRow(int viewport, int row) { if (row >= 0 && row < grid.RowCount) grid.FirstDisplayedScrollingRowIndex = row; }
 
         public void ShowCell(int rowViewport, int columnViewport, int row, int column, VerticalPosition v, HorizontalPosition h)
         {
-            if (row >= 0 && row < grid.RowCount) grid.FirstDisplayedScrollingRowIndex = Math.Max(0, v == VerticalPosition.Center ? row - grid.DisplayedRowCount(false) / 2 : row);
+            if (row >= 0 && row < grid.RowCount) grid.FirstDisplayedScrollingRowIndex = Math.Max(0, row - grid.DisplayedRowCount(false) / 2);
             if (column >= 0 && column < grid.ColumnCount) grid.FirstDisplayedScrollingColumnIndex = column;
         }
 
@@ -608,30 +602,72 @@ namespace FarPoint.Win.Spread
 
         public SpreadView GetRootWorkbook() => View;
 
-        /// <summary>Writes the active sheet as a workbook of one worksheet (SpreadsheetML 2003).</summary>
+        /// <summary>
+        /// Writes the active sheet's used cells as a workbook of one worksheet: an .xlsx package when
+        /// UseOOXMLFormat is set, else SpreadsheetML 2003 XML. Numbers go as numbers, other cells as their texts.
+        /// </summary>
         public bool SaveExcel(Stream stream, FarPoint.Excel.ExcelSaveFlags flags)
         {
             var sheet = ActiveSheet;
-            var sb = new StringBuilder("<?xml version=\"1.0\"?><Workbook xmlns=\"urn:schemas-microsoft-com:office:spreadsheet\" xmlns:ss=\"urn:schemas-microsoft-com:office:spreadsheet\"><Worksheet ss:Name=\"Sheet1\"><Table>");
+            var cells = new List<Tuple<int, int, object>>();
             if (sheet != null)
             {
                 int lastCol = sheet.LastUsedColumn;
                 for (int r = 0; r <= sheet.LastUsedRow; r++)
-                {
-                    sb.Append("<Row>");
                     for (int c = 0; c <= lastCol; c++)
                     {
                         var v = sheet.GetValue(r, c);
                         bool number = v is double || v is int || v is decimal || v is float || v is long || v is short;
-                        var text = (flags & FarPoint.Excel.ExcelSaveFlags.DataOnly) != 0 ? Convert.ToString(v, CultureInfo.InvariantCulture) : sheet.GetText(r, c);
-                        sb.Append("<Cell><Data ss:Type=\"").Append(number ? "Number" : "String").Append("\">").Append(WebUtility.HtmlEncode(number ? Convert.ToString(v, CultureInfo.InvariantCulture) : text)).Append("</Data></Cell>");
+                        cells.Add(Tuple.Create(r, c, number ? v : (object)sheet.GetText(r, c)));
                     }
-                    sb.Append("</Row>");
-                }
+            }
+            if ((flags & FarPoint.Excel.ExcelSaveFlags.UseOOXMLFormat) != 0) WriteXlsx(stream, cells);
+            else WriteSpreadsheetMl(stream, cells);
+            return true;
+        }
+
+        private static string Num(object v) => Convert.ToString(v, CultureInfo.InvariantCulture);
+
+        private static void WriteSpreadsheetMl(Stream stream, List<Tuple<int, int, object>> cells)
+        {
+            var sb = new StringBuilder("<?xml version=\"1.0\"?><Workbook xmlns=\"urn:schemas-microsoft-com:office:spreadsheet\" xmlns:ss=\"urn:schemas-microsoft-com:office:spreadsheet\"><Worksheet ss:Name=\"Sheet1\"><Table>");
+            foreach (var row in cells.GroupBy(c => c.Item1))
+            {
+                sb.Append("<Row ss:Index=\"").Append(row.Key + 1).Append("\">");
+                foreach (var c in row)
+                    sb.Append("<Cell><Data ss:Type=\"").Append(c.Item3 is string ? "String" : "Number").Append("\">").Append(WebUtility.HtmlEncode(c.Item3 is string t ? t : Num(c.Item3))).Append("</Data></Cell>");
+                sb.Append("</Row>");
             }
             var bytes = Encoding.UTF8.GetBytes(sb.Append("</Table></Worksheet></Workbook>").ToString());
             stream.Write(bytes, 0, bytes.Length);
-            return true;
+        }
+
+        private static void WriteXlsx(Stream stream, List<Tuple<int, int, object>> cells)
+        {
+            const string head = "<?xml version=\"1.0\" encoding=\"UTF-8\" standalone=\"yes\"?>";
+            using (var zip = new System.IO.Compression.ZipArchive(stream, System.IO.Compression.ZipArchiveMode.Create, true))
+            {
+                void Part(string name, string xml) { using (var w = new StreamWriter(zip.CreateEntry(name).Open(), new UTF8Encoding(false))) w.Write(xml); }
+                Part("[Content_Types].xml", head + "<Types xmlns=\"http://schemas.openxmlformats.org/package/2006/content-types\"><Default Extension=\"rels\" ContentType=\"application/vnd.openxmlformats-package.relationships+xml\"/><Default Extension=\"xml\" ContentType=\"application/xml\"/><Override PartName=\"/xl/workbook.xml\" ContentType=\"application/vnd.openxmlformats-officedocument.spreadsheetml.sheet.main+xml\"/><Override PartName=\"/xl/worksheets/sheet1.xml\" ContentType=\"application/vnd.openxmlformats-officedocument.spreadsheetml.worksheet+xml\"/></Types>");
+                Part("_rels/.rels", head + "<Relationships xmlns=\"http://schemas.openxmlformats.org/package/2006/relationships\"><Relationship Id=\"rId1\" Type=\"http://schemas.openxmlformats.org/officeDocument/2006/relationships/officeDocument\" Target=\"xl/workbook.xml\"/></Relationships>");
+                Part("xl/workbook.xml", head + "<workbook xmlns=\"http://schemas.openxmlformats.org/spreadsheetml/2006/main\" xmlns:r=\"http://schemas.openxmlformats.org/officeDocument/2006/relationships\"><sheets><sheet name=\"Sheet1\" sheetId=\"1\" r:id=\"rId1\"/></sheets></workbook>");
+                Part("xl/_rels/workbook.xml.rels", head + "<Relationships xmlns=\"http://schemas.openxmlformats.org/package/2006/relationships\"><Relationship Id=\"rId1\" Type=\"http://schemas.openxmlformats.org/officeDocument/2006/relationships/worksheet\" Target=\"worksheets/sheet1.xml\"/></Relationships>");
+                var sb = new StringBuilder(head + "<worksheet xmlns=\"http://schemas.openxmlformats.org/spreadsheetml/2006/main\"><sheetData>");
+                foreach (var row in cells.GroupBy(c => c.Item1))
+                {
+                    sb.Append("<row r=\"").Append(row.Key + 1).Append("\">");
+                    foreach (var c in row)
+                    {
+                        string col = "";
+                        for (int n = c.Item2 + 1; n > 0; n = (n - 1) / 26) col = (char)('A' + (n - 1) % 26) + col;
+                        sb.Append("<c r=\"").Append(col).Append(row.Key + 1).Append('"');
+                        if (c.Item3 is string t) sb.Append(" t=\"inlineStr\"><is><t xml:space=\"preserve\">").Append(WebUtility.HtmlEncode(t)).Append("</t></is></c>");
+                        else sb.Append("><v>").Append(Num(c.Item3)).Append("</v></c>");
+                    }
+                    sb.Append("</row>");
+                }
+                Part("xl/worksheets/sheet1.xml", sb.Append("</sheetData></worksheet>").ToString());
+            }
         }
 
         public void BeginInit() { }

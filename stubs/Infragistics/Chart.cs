@@ -18,24 +18,24 @@ using Infragistics.UltraChart.Shared.Styles;
 
 namespace Infragistics.UltraChart.Shared.Styles
 {
-    public enum ChartType { AreaChart, BarChart, ColumnChart, LineChart, PieChart, DoughnutChart, StackAreaChart, StackBarChart, StackColumnChart, StackLineChart, ConeChart, FunnelChart, PyramidChart, PieChart3D, DoughnutChart3D, FunnelChart3D, PyramidChart3D, ConeChart3D, Composite }
-    public enum LineDrawStyle { Solid, Dash, Dot, DashDot, DashDotDot }
-    public enum AxisLabelLayoutBehaviors { None, Auto, UseCollection }
-    public enum TextOrientation { Horizontal, VerticalLeftFacing, VerticalRightFacing, Custom }
-    public enum AxisTickStyle { Percentage, DataInterval, Smart }
-    public enum AxisItemLabelFormat { None, Custom, ItemLabel, DataValue }
-    public enum PaintElementType { None, SolidFill, Gradient, Hatch, Texture, Image, CustomBrush }
-    public enum ColorModels { LinearRange, CustomLinear, CustomRandom, CustomSkin, PureRandom, Grayscale, Office2007Style }
-    public enum PieLabelFormat { None, Custom, ItemLabel, DataValue }
-    public enum LegendLocation { Left, Right, Top, Bottom }
-    public enum TooltipDisplay { Never, MouseMove, MouseClick }
-    public enum AxisNumber { X_Axis, Y_Axis, Z_Axis, X2_Axis, Y2_Axis, Z2_Axis }
-    public enum AxisDataType { String, Numeric, Time }
+    public enum ChartType { AreaChart, BarChart, ColumnChart, LineChart, PieChart, DoughnutChart, StackAreaChart, StackBarChart, StackColumnChart, StackLineChart, FunnelChart, PyramidChart, PieChart3D, DoughnutChart3D, FunnelChart3D, PyramidChart3D, ConeChart3D }
+    public enum LineDrawStyle { Dot }
+    public enum AxisLabelLayoutBehaviors { None, Auto }
+    public enum TextOrientation { Horizontal, VerticalLeftFacing }
+    public enum AxisTickStyle { Smart }
+    public enum AxisItemLabelFormat { }
+    public enum PaintElementType { None }
+    public enum ColorModels { LinearRange }
+    public enum PieLabelFormat { }
+    public enum LegendLocation { }
+    public enum TooltipDisplay { }
+    public enum AxisNumber { X_Axis, Y_Axis }
+    public enum AxisDataType { String, Numeric }
 }
 
 namespace Infragistics.UltraChart.Core.Layers
 {
-    public enum SetLabelAxisType { GroupBySeries, ContinuousData, DateData }
+    public enum SetLabelAxisType { ContinuousData }
 }
 
 namespace Infragistics.UltraChart.Data.Series
@@ -50,12 +50,10 @@ namespace Infragistics.UltraChart.Shared.Events
 {
     public class ChartDataEventArgs : EventArgs
     {
-        public ChartDataEventArgs(int row, int column, double value, string rowLabel, string columnLabel) { DataRow = row; DataColumn = column; DataValue = value; RowLabel = rowLabel; ColumnLabel = columnLabel; }
+        public ChartDataEventArgs(int row, int column, string rowLabel) { DataRow = row; DataColumn = column; RowLabel = rowLabel; }
         public int DataRow { get; }
         public int DataColumn { get; }
-        public double DataValue { get; }
         public string RowLabel { get; }
-        public string ColumnLabel { get; }
     }
     public delegate void ChartDataClickedEventHandler(object sender, ChartDataEventArgs e);
 
@@ -70,7 +68,7 @@ namespace Infragistics.UltraChart.Shared.Events
 namespace Infragistics.UltraChart.Resources.Appearance
 {
     public class Margins { public int Left { get; set; } public int Right { get; set; } public int Top { get; set; } public int Bottom { get; set; } }
-    public class PaintElement { public PaintElementType ElementType { get; set; } public Color Fill { get; set; } public Color FillStopColor { get; set; } }
+    public class PaintElement { public PaintElementType ElementType { get; set; } public Color Fill { get; set; } }
     public class GradientEffect { }
     public class EffectsCollection : List<object> { }
     public class EffectsAppearance { public EffectsCollection Effects { get; } = new EffectsCollection(); }
@@ -122,7 +120,7 @@ namespace Infragistics.UltraChart.Resources.Appearance
     {
         public Font Font { get; set; }
         public bool Visible { get; set; }
-        public LegendLocation Location { get; set; } = LegendLocation.Right;
+        public LegendLocation Location { get; set; }
         public int BorderThickness { get; set; }
         public Margins Margins { get; } = new Margins();
         public int SpanPercentage { get; set; } = 25;
@@ -179,7 +177,6 @@ namespace Infragistics.UltraChart.Data
         public string DataMember { get; set; }
         public bool UseRowLabelsColumn { get; set; }
         public int RowLabelsColumn { get; set; } = -1;
-        public bool SwapRowsAndColumns { get; set; }
         internal DataTable Table { get; private set; }
         public void DataBind()
         {
@@ -252,7 +249,6 @@ namespace Infragistics.Win.UltraWinChart
         public PieChartAppearance DoughnutChart { get; set; } = new PieChartAppearance();
         public PieChartAppearance FunnelChart { get; set; } = new PieChartAppearance();
         public PieChartAppearance PyramidChart { get; set; } = new PieChartAppearance();
-        public PieChartAppearance ConeChart { get; set; } = new PieChartAppearance();
         public PieChartAppearance ConeChart3D { get; set; } = new PieChartAppearance();
         public PieChartAppearance DoughnutChart3D { get; set; } = new PieChartAppearance();
         public PieChartAppearance FunnelChart3D { get; set; } = new PieChartAppearance();
@@ -283,7 +279,6 @@ namespace Infragistics.Win.UltraWinChart
                     case ChartType.FunnelChart3D: return FunnelChart3D;
                     case ChartType.PyramidChart: return PyramidChart;
                     case ChartType.PyramidChart3D: return PyramidChart3D;
-                    case ChartType.ConeChart: return ConeChart;
                     case ChartType.ConeChart3D: return ConeChart3D;
                     default: return PieChart;
                 }
@@ -336,7 +331,7 @@ namespace Infragistics.Win.UltraWinChart
                 return;
             }
             bool pie = chartType == ChartType.PieChart || chartType == ChartType.PieChart3D || chartType == ChartType.DoughnutChart || chartType == ChartType.DoughnutChart3D
-                || chartType == ChartType.FunnelChart || chartType == ChartType.FunnelChart3D || chartType == ChartType.PyramidChart || chartType == ChartType.PyramidChart3D || chartType == ChartType.ConeChart || chartType == ChartType.ConeChart3D;
+                || chartType == ChartType.FunnelChart || chartType == ChartType.FunnelChart3D || chartType == ChartType.PyramidChart || chartType == ChartType.PyramidChart3D || chartType == ChartType.ConeChart3D;
             var legend = new List<Tuple<string, Color>>();
             if (pie) DrawPie(g, ref area, table, cols.Contains(PieAppearance.ColumnIndex) ? PieAppearance.ColumnIndex : cols[0], legend, keepHits);
             else DrawSeries(g, area, table, cols, legend, keepHits);
@@ -378,6 +373,14 @@ namespace Infragistics.Win.UltraWinChart
                     if (keepHits) hits.Add(Tuple.Create(new Region(path), r, col, v));
                 }
                 legend.Add(Tuple.Create(Data.RowLabel(r), color));
+                if (!string.IsNullOrEmpty(look.Labels.FormatString) && sweep > 0)
+                {
+                    double mid = (start + sweep / 2) * Math.PI / 180;
+                    var text = FormatLabel(look.Labels.FormatString, Data.RowLabel(r), v, total == 0 ? 0 : 100 * v / total);
+                    var at = new Point(rect.X + size / 2 + (int)(size * 0.35 * Math.Cos(mid)), rect.Y + size / 2 + (int)(size * 0.35 * Math.Sin(mid)));
+                    var sz = TextRenderer.MeasureText(text, look.Labels.Font ?? Font);
+                    TextRenderer.DrawText(g, text, look.Labels.Font ?? Font, new Point(at.X - sz.Width / 2, at.Y - sz.Height / 2), ForeColor);
+                }
                 start += sweep;
             }
             if (chartType == ChartType.DoughnutChart || chartType == ChartType.DoughnutChart3D)
@@ -398,6 +401,15 @@ namespace Infragistics.Win.UltraWinChart
             if (max <= 0) max = 1;
             g.DrawLine(Pens.Gray, plot.Left, plot.Bottom, plot.Right, plot.Bottom);
             g.DrawLine(Pens.Gray, plot.Left, plot.Top, plot.Left, plot.Bottom);
+            var valueAxis = horizontal ? Axis.X : Axis.Y;
+            if (valueAxis.Visible && valueAxis.Labels.Visible && !string.IsNullOrEmpty(valueAxis.Labels.ItemFormatString))
+                for (int t = 0; t <= 4; t++)
+                {
+                    var text = FormatLabel(valueAxis.Labels.ItemFormatString, "", max * t / 4, 100.0 * t / 4);
+                    var f = valueAxis.Labels.Font ?? Font;
+                    if (horizontal) TextRenderer.DrawText(g, text, f, new Point(plot.Left + plot.Width * t / 4, plot.Bottom + 2), valueAxis.Labels.FontColor.IsEmpty ? ForeColor : valueAxis.Labels.FontColor);
+                    else TextRenderer.DrawText(g, text, f, new Rectangle(area.X, plot.Bottom - plot.Height * t / 4 - 7, 28, 14), valueAxis.Labels.FontColor.IsEmpty ? ForeColor : valueAxis.Labels.FontColor, TextFormatFlags.Right);
+                }
             int n = table.Rows.Count;
             float slot = (horizontal ? plot.Height : plot.Width) / (float)n;
             var previous = new PointF?[cols.Count];
@@ -432,8 +444,16 @@ namespace Infragistics.Win.UltraWinChart
             for (int k = 0; k < cols.Count; k++) legend.Add(Tuple.Create(Data.ColumnLabel(cols[k]), ColorOf(k)));
         }
 
+        /// <summary>Fills a label template: &lt;ITEM_LABEL&gt;, &lt;DATA_VALUE:format&gt; and &lt;PERCENT_VALUE:format&gt;.</summary>
+        private static string FormatLabel(string template, string item, double value, double percent)
+        {
+            return System.Text.RegularExpressions.Regex.Replace(template, "<(ITEM_LABEL|DATA_VALUE|PERCENT_VALUE)(?::([^>]*))?>", m =>
+                m.Groups[1].Value == "ITEM_LABEL" ? item
+                : (m.Groups[1].Value == "DATA_VALUE" ? value : percent).ToString(m.Groups[2].Success ? m.Groups[2].Value : "G", CultureInfo.CurrentCulture));
+        }
+
         private Tuple<Region, int, int, double> HitAt(Point pt) { using (var g = CreateGraphics()) return hits.LastOrDefault(h => h.Item1.IsVisible(pt, g)); }
-        private ChartDataEventArgs ArgsOf(Tuple<Region, int, int, double> h) => new ChartDataEventArgs(h.Item2, h.Item3, h.Item4, Data.RowLabel(h.Item2), Data.ColumnLabel(h.Item3));
+        private ChartDataEventArgs ArgsOf(Tuple<Region, int, int, double> h) => new ChartDataEventArgs(h.Item2, h.Item3, Data.RowLabel(h.Item2));
 
         protected override void OnMouseClick(MouseEventArgs e)
         {

@@ -15,7 +15,7 @@ using Infragistics.Win.UltraWinGrid;
 
 namespace Infragistics.Documents.Excel
 {
-    public enum WorkbookFormat { Excel97To2003, Excel2007 }
+    public enum WorkbookFormat { Excel2007 }
 
     public class WorksheetCell
     {
@@ -64,10 +64,9 @@ namespace Infragistics.Documents.Excel
     public class Workbook
     {
         public Workbook() : this(WorkbookFormat.Excel2007) { }
-        public Workbook(WorkbookFormat format) { CurrentFormat = format; Worksheets = new WorksheetCollection(this); }
-        public WorkbookFormat CurrentFormat { get; }
+        public Workbook(WorkbookFormat format) { Worksheets = new WorksheetCollection(this); }
         public WorksheetCollection Worksheets { get; }
-        public static int MaxExcelRowCount => 1048576;
+        internal const int MaxExcelRowCount = 1048576;
 
         /// <summary>Writes the workbook as an .xlsx package, cell values as numbers or inline text.</summary>
         public void Save(string fileName)
@@ -124,7 +123,7 @@ namespace Infragistics.Documents.Excel
 
 namespace Infragistics.Win.UltraWinGrid.ExcelExport
 {
-    public enum FileLimitBehaviour { ThrowException, TruncateData, ContinueInNewWorksheet }
+    public enum FileLimitBehaviour { ContinueInNewWorksheet }
 
     public class RowExportingEventArgs : CancelEventArgs
     {
@@ -161,8 +160,6 @@ namespace Infragistics.Win.UltraWinGrid.ExcelExport
                 if (row.HiddenResolved) continue;
                 if (rowIndex >= Workbook.MaxExcelRowCount)
                 {
-                    if (FileLimitBehaviour == FileLimitBehaviour.TruncateData) break;
-                    if (FileLimitBehaviour == FileLimitBehaviour.ThrowException) throw new InvalidOperationException("The grid has more rows than a worksheet holds.");
                     sheet = sheet.Workbook.Worksheets.Add(sheet.Name + " " + (sheet.Workbook.Worksheets.Count + 1));
                     rowIndex = WriteHeader(sheet, cols);
                 }
@@ -191,7 +188,7 @@ namespace Infragistics.Win.UltraWinGrid.ExcelExport
 
 namespace Infragistics.Win
 {
-    public enum PresetType { All, Appearance, Behavior }
+    public enum PresetType { All }
 
     /// <summary>Settings taken from one control to be put on another.</summary>
     public class PresetSerializer

@@ -2,6 +2,7 @@
 // a text box with a drop-down DataGridView, their events, and the grid UI element types.
 using System;
 using System.Collections;
+using System.Collections.Generic;
 using System.ComponentModel;
 using System.Data;
 using System.Drawing;
@@ -12,9 +13,8 @@ namespace Infragistics.Win.UltraWinGrid
 {
     public class InitializeRowEventArgs : EventArgs
     {
-        public InitializeRowEventArgs(UltraGridRow row, bool reInitialize) { Row = row; ReInitialize = reInitialize; }
+        public InitializeRowEventArgs(UltraGridRow row) { Row = row; }
         public UltraGridRow Row { get; }
-        public bool ReInitialize { get; }
     }
     public delegate void InitializeRowEventHandler(object sender, InitializeRowEventArgs e);
 
@@ -124,7 +124,7 @@ namespace Infragistics.Win.UltraWinGrid
             activeRow = null; activeCell = null;
             Selected.Rows.Clear();
             DisplayLayout.Bind(dataSource, dataMember);
-            if (Events(nameof(InitializeLayout))) InitializeLayout?.Invoke(this, new InitializeLayoutEventArgs(DisplayLayout));
+            if (EventsOn) InitializeLayout?.Invoke(this, new InitializeLayoutEventArgs(DisplayLayout));
             RefreshView();
         }
 
@@ -134,7 +134,7 @@ namespace Infragistics.Win.UltraWinGrid
         public void BeginInit() => initializing = true;
         public void EndInit() { initializing = false; if (dataSource != null) DataBind(); }
 
-        protected bool Events(string name) => EventManager.AllEventsEnabled;
+        protected bool EventsOn => EventManager.AllEventsEnabled;
 
         public UltraGridRow ActiveRow
         {
@@ -143,8 +143,8 @@ namespace Infragistics.Win.UltraWinGrid
             {
                 if (activeRow == value) return;
                 activeRow = value;
-                if (Events(nameof(AfterRowActivate))) AfterRowActivate?.Invoke(this, EventArgs.Empty);
-                RefreshView();
+                if (EventsOn) AfterRowActivate?.Invoke(this, EventArgs.Empty);
+                OnActiveRowChanged();
             }
         }
 
@@ -155,7 +155,7 @@ namespace Infragistics.Win.UltraWinGrid
             {
                 activeCell = value;
                 if (value != null) ActiveRow = value.Row;
-                if (Events(nameof(AfterCellActivate))) AfterCellActivate?.Invoke(this, EventArgs.Empty);
+                if (EventsOn) AfterCellActivate?.Invoke(this, EventArgs.Empty);
             }
         }
 
@@ -173,140 +173,185 @@ namespace Infragistics.Win.UltraWinGrid
         public event UIElementEventHandler MouseEnterElement;
         public event UIElementEventHandler MouseLeaveElement;
 
-        internal void OnInitializeRow(UltraGridRow row) { if (Events(nameof(InitializeRow))) InitializeRow?.Invoke(this, new InitializeRowEventArgs(row, false)); }
+        internal void OnInitializeRow(UltraGridRow row) { if (EventsOn) InitializeRow?.Invoke(this, new InitializeRowEventArgs(row)); }
         internal virtual void OnRowSelection(UltraGridRow row, bool selected) { }
-        internal void OnSelectChange() { if (Events(nameof(AfterSelectChange))) AfterSelectChange?.Invoke(this, new AfterSelectChangeEventArgs(typeof(UltraGridRow))); }
+        internal void OnSelectChange() { if (EventsOn) AfterSelectChange?.Invoke(this, new AfterSelectChangeEventArgs(typeof(UltraGridRow))); }
         internal void OnFilterChanged(ColumnFilter f)
         {
-            if (Events(nameof(AfterRowFilterChanged))) AfterRowFilterChanged?.Invoke(this, new AfterRowFilterChangedEventArgs(f.Column, f));
+            if (EventsOn) AfterRowFilterChanged?.Invoke(this, new AfterRowFilterChangedEventArgs(f.Column, f));
             RefreshView();
         }
-        protected void OnCellChange(UltraGridCell cell) { if (Events(nameof(CellChange))) CellChange?.Invoke(this, new CellEventArgs(cell)); }
-        protected void OnDoubleClickCell(UltraGridCell cell) { if (Events(nameof(DoubleClickCell))) DoubleClickCell?.Invoke(this, new DoubleClickCellEventArgs(cell)); }
+        internal void OnCellChange(UltraGridCell cell) { if (EventsOn) CellChange?.Invoke(this, new CellEventArgs(cell)); }
+        internal void OnDoubleClickCell(UltraGridCell cell) { if (EventsOn) DoubleClickCell?.Invoke(this, new DoubleClickCellEventArgs(cell)); }
         protected void OnElement(bool enter, UIElement element)
         {
-            if (!Events("Element")) return;
+            if (!EventsOn) return;
             (enter ? MouseEnterElement : MouseLeaveElement)?.Invoke(this, new UIElementEventArgs(element));
         }
 
+        protected virtual void OnActiveRowChanged() { }
+
         /// <summary>Shows the rows as they now stand.</summary>
-        public abstract void RefreshView();
+        internal abstract void RefreshView();
 
         public override void Refresh() { RefreshView(); base.Refresh(); }
 
         public void PerformAction(UltraGridAction action)
         {
-            if (action != UltraGridAction.Copy) return;
             var rows = Selected.Rows.Count > 0 ? Selected.Rows.Cast<UltraGridRow>() : activeRow != null ? new[] { activeRow } : new UltraGridRow[0];
             var text = string.Join(Environment.NewLine, rows.Select(r => string.Join("\t", r.Band.Columns.Where(c => !c.HiddenResolved).Select(c => r.Cells[c].Text))));
             if (text.Length > 0) Clipboard.SetText(text);
         }
 
-        /// <summary>Fills a DataGridView with the visible columns and rows, children after parents.</summary>
-        internal void FillView(DataGridView view, bool showHeaders)
+    }
+
+    /// <summary>
+    /// Shows a grid's visible columns and rows in a virtual-mode DataGridView, child rows under
+    /// their parents, and hands edits of the shown cells back to the rows.
+    /// </summary>
+    internal sealed class RowsView
+    {
+        private readonly UltraGridBase grid;
+        private readonly List<UltraGridRow> rows = new List<UltraGridRow>();
+        private readonly List<int> indents = new List<int>();
+        private List<UltraGridColumn> cols = new List<UltraGridColumn>();
+
+        internal RowsView(UltraGridBase grid, DataGridView view)
         {
-            view.SuspendLayout();
-            view.Rows.Clear();
+            this.grid = grid;
+            View = view;
+            view.VirtualMode = true;
+            view.CellValueNeeded += (s, e) =>
+            {
+                var r = RowOf(e.RowIndex);
+                if (r == null || e.ColumnIndex < 0 || !r.Band.Columns.Exists(cols[e.ColumnIndex].Key)) return;
+                var cell = r.Cells[cols[e.ColumnIndex].Key];
+                e.Value = cols[e.ColumnIndex].DataType == typeof(bool) ? cell.Value : new string(' ', indents[e.RowIndex]) + cell.Text;
+            };
+            view.CellValuePushed += (s, e) =>
+            {
+                var r = RowOf(e.RowIndex);
+                if (r == null || !r.Band.Columns.Exists(cols[e.ColumnIndex].Key)) return;
+                var cell = r.Cells[cols[e.ColumnIndex].Key];
+                cell.Value = e.Value;
+                grid.OnCellChange(cell);
+            };
+            view.CellFormatting += (s, e) =>
+            {
+                var r = RowOf(e.RowIndex);
+                if (r == null) return;
+                if (r.Appearance.BackColor != Color.Empty) e.CellStyle.BackColor = r.Appearance.BackColor;
+                if (r.Appearance.ForeColor != Color.Empty) e.CellStyle.ForeColor = r.Appearance.ForeColor;
+            };
+            view.CurrentCellDirtyStateChanged += (s, e) => { if (view.IsCurrentCellDirty) view.CommitEdit(DataGridViewDataErrorContexts.Commit); };
+        }
+
+        internal DataGridView View { get; }
+        internal int Count => rows.Count;
+
+        internal UltraGridRow RowOf(int index) => index >= 0 && index < rows.Count ? rows[index] : null;
+        internal UltraGridCell CellOf(int row, int column) => column >= 0 && RowOf(row) is UltraGridRow r && r.Band.Columns.Exists(cols[column].Key) ? r.Cells[cols[column].Key] : null;
+        internal int IndexOf(UltraGridRow row) => row == null ? -1 : rows.IndexOf(row);
+
+        internal void Fill(bool showHeaders)
+        {
+            var view = View;
+            var layout = grid.DisplayLayout;
+            view.RowCount = 0;
             view.Columns.Clear();
-            view.ColumnHeadersVisible = showHeaders && DisplayLayout.Bands.Count > 0 && DisplayLayout.Bands[0].ColHeadersVisible;
-            if (DisplayLayout.Bands.Count == 0) { view.ResumeLayout(); return; }
-            var band = DisplayLayout.Bands[0];
-            var cols = band.Columns.Where(c => !c.HiddenResolved).OrderBy(c => c.Header.VisiblePosition).ToList();
+            rows.Clear();
+            indents.Clear();
+            var band = layout.Bands[0];
+            view.ColumnHeadersVisible = showHeaders && band.ColHeadersVisible;
+            cols = band.Columns.Where(c => !c.HiddenResolved).OrderBy(c => c.Header.VisiblePosition).ToList();
             foreach (var c in cols)
             {
                 var dc = c.DataType == typeof(bool) ? (DataGridViewColumn)new DataGridViewCheckBoxColumn() : new DataGridViewTextBoxColumn();
-                dc.Name = c.Key; dc.HeaderText = c.Header.Caption; dc.Width = Math.Max(c.Width, 5); dc.Tag = c;
-                dc.ReadOnly = c.CellActivation != Activation.AllowEdit || DisplayLayout.Override.AllowUpdate == DefaultableBoolean.False;
+                dc.Name = c.Key; dc.HeaderText = c.Header.Caption; dc.Width = Math.Max(c.Width, 5);
+                dc.ReadOnly = c.CellActivation != Activation.AllowEdit || layout.Override.AllowUpdate == DefaultableBoolean.False;
                 view.Columns.Add(dc);
             }
-            if (cols.Count > 0 && DisplayLayout.AutoFitStyle != AutoFitStyle.None) view.Columns[cols.Count - 1].AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
-            AddRows(view, Rows, cols, 0);
-            view.ResumeLayout();
+            if (cols.Count > 0 && layout.AutoFitStyle != AutoFitStyle.None) view.Columns[cols.Count - 1].AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
+            Add(grid.Rows, 0);
+            view.RowCount = rows.Count;
+            foreach (UltraGridRow r in grid.Selected.Rows) { int i = rows.IndexOf(r); if (i >= 0) view.Rows[i].Selected = true; }
+            view.Invalidate();
         }
 
-        private void AddRows(DataGridView view, RowsCollection rows, System.Collections.Generic.List<UltraGridColumn> cols, int indent)
+        private void Add(RowsCollection source, int indent)
         {
-            foreach (UltraGridRow r in rows)
+            foreach (UltraGridRow r in source)
             {
                 if (r.HiddenResolved) continue;
-                var values = cols.Select(c => r.Band.Columns.Exists(c.Key) ? r.Cells[c.Key].Value : null).Select((v, i) => cols[i].DataType == typeof(bool) ? v : (object)(new string(' ', indent) + (r.Band.Columns.Exists(cols[i].Key) ? r.Cells[cols[i].Key].Text : ""))).ToArray();
-                int i2 = view.Rows.Add(values);
-                view.Rows[i2].Tag = r;
-                view.Rows[i2].Selected = r.Selected;
-                if (r.Appearance.BackColor != Color.Empty) view.Rows[i2].DefaultCellStyle.BackColor = r.Appearance.BackColor;
-                if (r.Appearance.ForeColor != Color.Empty) view.Rows[i2].DefaultCellStyle.ForeColor = r.Appearance.ForeColor;
-                if (r.ChildBands != null && r.Expanded) foreach (var cb in r.ChildBands) AddRows(view, cb.Rows, cols, indent + Math.Max(1, cb.Band.Indentation / 4));
+                rows.Add(r);
+                indents.Add(indent);
+                if (r.ChildBands != null && r.Expanded) foreach (var cb in r.ChildBands) Add(cb.Rows, indent + Math.Max(1, cb.Band.Indentation / 4));
             }
         }
-
-        internal UltraGridRow RowOf(DataGridView view, int index) => index >= 0 && index < view.Rows.Count ? view.Rows[index].Tag as UltraGridRow : null;
     }
 
     /// <summary>A grid shown in a DataGridView.</summary>
     public class UltraGrid : UltraGridBase
     {
-        private readonly DataGridView view = new DataGridView
-        {
-            Dock = DockStyle.Fill, AllowUserToAddRows = false, AllowUserToDeleteRows = false, RowHeadersVisible = false,
-            SelectionMode = DataGridViewSelectionMode.FullRowSelect, BackgroundColor = SystemColors.Window, BorderStyle = System.Windows.Forms.BorderStyle.None,
-        };
+        private readonly RowsView rowsView;
         private bool filling;
 
         public UltraGrid()
         {
-            Controls.Add(view);
-            view.CellClick += (s, e) => { var r = RowOf(view, e.RowIndex); if (r == null) return; if (e.ColumnIndex >= 0) ActiveCell = r.Cells[((UltraGridColumn)view.Columns[e.ColumnIndex].Tag).Key]; else ActiveRow = r; };
-            view.CellDoubleClick += (s, e) => { var r = RowOf(view, e.RowIndex); if (r != null && e.ColumnIndex >= 0) OnDoubleClickCell(r.Cells[((UltraGridColumn)view.Columns[e.ColumnIndex].Tag).Key]); };
-            view.CurrentCellDirtyStateChanged += (s, e) => { if (view.IsCurrentCellDirty) view.CommitEdit(DataGridViewDataErrorContexts.Commit); };
-            view.CellValueChanged += (s, e) =>
+            var view = new DataGridView
             {
-                if (filling) return;
-                var r = RowOf(view, e.RowIndex);
-                if (r == null || e.ColumnIndex < 0) return;
-                var cell = r.Cells[((UltraGridColumn)view.Columns[e.ColumnIndex].Tag).Key];
-                cell.Value = view.Rows[e.RowIndex].Cells[e.ColumnIndex].Value;
-                OnCellChange(cell);
+                Dock = DockStyle.Fill, AllowUserToAddRows = false, AllowUserToDeleteRows = false, RowHeadersVisible = false,
+                SelectionMode = DataGridViewSelectionMode.FullRowSelect, BackgroundColor = SystemColors.Window, BorderStyle = System.Windows.Forms.BorderStyle.None,
             };
+            rowsView = new RowsView(this, view);
+            Controls.Add(view);
+            view.CellClick += (s, e) => { var r = rowsView.RowOf(e.RowIndex); if (r == null) return; if (e.ColumnIndex >= 0) ActiveCell = rowsView.CellOf(e.RowIndex, e.ColumnIndex); else ActiveRow = r; };
+            view.CellDoubleClick += (s, e) => { var c = rowsView.CellOf(e.RowIndex, e.ColumnIndex); if (c != null) OnDoubleClickCell(c); };
             view.SelectionChanged += (s, e) =>
             {
                 if (filling) return;
-                foreach (DataGridViewRow vr in view.Rows) if (vr.Tag is UltraGridRow r) r.Selected = vr.Selected;
+                var chosen = new HashSet<int>(view.SelectedRows.Cast<DataGridViewRow>().Select(r => r.Index));
+                foreach (var r in Selected.Rows.ToList()) if (!chosen.Contains(rowsView.IndexOf(r))) r.Selected = false;
+                foreach (var i in chosen) rowsView.RowOf(i).Selected = true;
             };
-            foreach (var ev in new[] { "MouseDown", "MouseUp", "MouseMove", "KeyDown", "KeyUp", "DoubleClick", "Click" }) Forward(ev);
-            view.CellMouseEnter += (s, e) => { var r = RowOf(view, e.RowIndex); if (r != null) OnElement(true, new UIElement(null) { PrimaryContext = r }); };
+            view.CellMouseEnter += (s, e) => { var r = rowsView.RowOf(e.RowIndex); if (r != null) OnElement(true, new UIElement(null) { PrimaryContext = r }); };
+            view.MouseDown += (s, e) => OnMouseDown(e);
+            view.MouseUp += (s, e) => OnMouseUp(e);
+            view.MouseMove += (s, e) => OnMouseMove(e);
+            view.KeyDown += (s, e) => OnKeyDown(e);
+            view.KeyUp += (s, e) => OnKeyUp(e);
+            view.DoubleClick += (s, e) => OnDoubleClick(e);
+            view.Click += (s, e) => OnClick(e);
         }
 
-        private void Forward(string name)
-        {
-            switch (name)
-            {
-                case "MouseDown": view.MouseDown += (s, e) => OnMouseDown(e); break;
-                case "MouseUp": view.MouseUp += (s, e) => OnMouseUp(e); break;
-                case "MouseMove": view.MouseMove += (s, e) => OnMouseMove(e); break;
-                case "KeyDown": view.KeyDown += (s, e) => OnKeyDown(e); break;
-                case "KeyUp": view.KeyUp += (s, e) => OnKeyUp(e); break;
-                case "DoubleClick": view.DoubleClick += (s, e) => OnDoubleClick(e); break;
-                case "Click": view.Click += (s, e) => OnClick(e); break;
-            }
-        }
+        public override ContextMenuStrip ContextMenuStrip { get => base.ContextMenuStrip; set { base.ContextMenuStrip = value; rowsView.View.ContextMenuStrip = value; } }
 
-        public override ContextMenuStrip ContextMenuStrip { get => base.ContextMenuStrip; set { base.ContextMenuStrip = value; view.ContextMenuStrip = value; } }
-        public override string Text { get => base.Text; set => base.Text = value; }
-
-        public override void RefreshView()
+        internal override void RefreshView()
         {
             filling = true;
             try
             {
-                FillView(view, true);
-                if (ActiveRow != null)
-                    foreach (DataGridViewRow vr in view.Rows)
-                        if (vr.Tag == ActiveRow && vr.Cells.Count > 0) { view.CurrentCell = vr.Cells[0]; break; }
+                rowsView.Fill(true);
+                ShowActiveRow();
             }
             finally { filling = false; }
         }
 
-        public override bool Focused => base.Focused || view.Focused;
+        protected override void OnActiveRowChanged() => ShowActiveRow();
+
+        private void ShowActiveRow()
+        {
+            int i = rowsView.IndexOf(ActiveRow);
+            var view = rowsView.View;
+            if (i >= 0 && view.ColumnCount > 0 && (view.CurrentCell == null || view.CurrentCell.RowIndex != i))
+            {
+                bool was = filling;
+                filling = true;
+                try { view.CurrentCell = view.Rows[i].Cells[0]; } finally { filling = was; }
+            }
+        }
+
+        public override bool Focused => base.Focused || rowsView.View.Focused;
     }
 
     /// <summary>A text box with a drop-down list of the bound rows.</summary>
@@ -314,11 +359,7 @@ namespace Infragistics.Win.UltraWinGrid
     {
         private readonly TextBox textbox = new TextBox { BorderStyle = System.Windows.Forms.BorderStyle.None };
         private readonly Button button = new Button { Text = "▾", FlatStyle = FlatStyle.Flat, Dock = DockStyle.Right, Width = 17, TabStop = false };
-        private readonly DataGridView list = new DataGridView
-        {
-            AllowUserToAddRows = false, AllowUserToDeleteRows = false, RowHeadersVisible = false, ReadOnly = true, ColumnHeadersVisible = false,
-            SelectionMode = DataGridViewSelectionMode.FullRowSelect, BackgroundColor = SystemColors.Window, MultiSelect = false,
-        };
+        private readonly RowsView rowsView;
         private ToolStripDropDown dropDown;
         private UltraGridRow selectedRow;
 
@@ -335,7 +376,12 @@ namespace Infragistics.Win.UltraWinGrid
             textbox.KeyDown += (s, e) => OnKeyDown(e);
             textbox.KeyUp += (s, e) => OnKeyUp(e);
             textbox.KeyPress += (s, e) => OnKeyPress(e);
-            list.CellClick += (s, e) => { var r = RowOf(list, e.RowIndex); if (r != null) { SelectedRow = r; CloseUp(); } };
+            rowsView = new RowsView(this, new DataGridView
+            {
+                AllowUserToAddRows = false, AllowUserToDeleteRows = false, RowHeadersVisible = false, ReadOnly = true, ColumnHeadersVisible = false,
+                SelectionMode = DataGridViewSelectionMode.FullRowSelect, BackgroundColor = SystemColors.Window, MultiSelect = false,
+            });
+            rowsView.View.CellClick += (s, e) => { var r = rowsView.RowOf(e.RowIndex); if (r != null) { SelectedRow = r; CloseUp(); } };
         }
 
         public Appearance Appearance { get; set; } = new Appearance();
@@ -349,7 +395,6 @@ namespace Infragistics.Win.UltraWinGrid
         public bool ReadOnly { get => textbox.ReadOnly; set => textbox.ReadOnly = value; }
         public int MaxLength { get => textbox.MaxLength; set => textbox.MaxLength = value; }
         public string DisplayMember { get; set; } = "";
-        public string ValueMember { get; set; } = "";
         public TextBox Textbox => textbox;
         public bool IsDroppedDown => dropDown != null && dropDown.Visible;
 
@@ -365,7 +410,7 @@ namespace Infragistics.Win.UltraWinGrid
                 selectedRow = value;
                 if (value != null) Text = CellText(value, DisplayMember);
                 ActiveRow = value;
-                if (Events(nameof(RowSelected))) RowSelected?.Invoke(this, new RowSelectedEventArgs(value));
+                if (EventsOn) RowSelected?.Invoke(this, new RowSelectedEventArgs(value));
             }
         }
 
@@ -374,14 +419,13 @@ namespace Infragistics.Win.UltraWinGrid
         /// <summary>The list holds one chosen row: selecting a row chooses it.</summary>
         internal override void OnRowSelection(UltraGridRow row, bool selected) { if (selected) SelectedRow = row; }
 
-        /// <summary>The value member's cell of the selected row; setting picks the row holding it.</summary>
+        /// <summary>The display member's cell of the selected row; setting picks the row holding it.</summary>
         public object Value
         {
-            get => selectedRow == null ? null : CellValue(selectedRow, string.IsNullOrEmpty(ValueMember) ? DisplayMember : ValueMember);
+            get => selectedRow == null ? null : CellValue(selectedRow, DisplayMember);
             set
             {
-                var key = string.IsNullOrEmpty(ValueMember) ? DisplayMember : ValueMember;
-                SelectedRow = Rows.Cast<UltraGridRow>().FirstOrDefault(r => Equals(Convert.ToString(CellValue(r, key)), Convert.ToString(value)));
+                SelectedRow = Rows.Cast<UltraGridRow>().FirstOrDefault(r => Equals(Convert.ToString(CellValue(r, DisplayMember)), Convert.ToString(value)));
             }
         }
 
@@ -397,35 +441,36 @@ namespace Infragistics.Win.UltraWinGrid
         {
             if (IsDroppedDown) { CloseUp(); return; }
             var cancel = new CancelEventArgs();
-            if (Events(nameof(BeforeDropDown))) BeforeDropDown?.Invoke(this, cancel);
+            if (EventsOn) BeforeDropDown?.Invoke(this, cancel);
             if (cancel.Cancel) return;
             if (dropDown == null)
             {
                 dropDown = new ToolStripDropDown { Padding = Padding.Empty, AutoSize = false };
-                dropDown.Items.Add(new ToolStripControlHost(list) { Padding = Padding.Empty, Margin = Padding.Empty, AutoSize = false });
-                dropDown.Closed += (s, e) => { if (Events(nameof(AfterCloseUp))) AfterCloseUp?.Invoke(this, EventArgs.Empty); };
+                dropDown.Items.Add(new ToolStripControlHost(rowsView.View) { Padding = Padding.Empty, Margin = Padding.Empty, AutoSize = false });
+                dropDown.Closed += (s, e) => { if (EventsOn) AfterCloseUp?.Invoke(this, EventArgs.Empty); };
             }
             RefreshView();
-            int rowHeight = list.RowTemplate.Height;
-            var size = new Size(DropDownWidth > 0 ? DropDownWidth : Width, rowHeight * Math.Max(1, Math.Min(MaxDropDownItems, list.Rows.Count)) + 4);
-            list.Size = size;
+            int rowHeight = rowsView.View.RowTemplate.Height;
+            var size = new Size(DropDownWidth > 0 ? DropDownWidth : Width, rowHeight * Math.Max(1, Math.Min(MaxDropDownItems, rowsView.Count)) + 4);
+            rowsView.View.Size = size;
             dropDown.Items[0].Size = size;
             dropDown.Size = size;
             dropDown.Show(this, new Point(0, Height));
-            if (Events(nameof(AfterDropDown))) AfterDropDown?.Invoke(this, EventArgs.Empty);
+            if (EventsOn) AfterDropDown?.Invoke(this, EventArgs.Empty);
         }
 
         private void CloseUp() { if (dropDown != null && dropDown.Visible) dropDown.Close(); }
 
-        public override void RefreshView()
+        internal override void RefreshView()
         {
-            FillView(list, false);
-            foreach (DataGridViewRow vr in list.Rows) vr.Selected = vr.Tag == selectedRow;
+            rowsView.Fill(false);
+            int i = rowsView.IndexOf(selectedRow);
+            if (i >= 0) rowsView.View.Rows[i].Selected = true;
         }
 
         protected override void Dispose(bool disposing)
         {
-            if (disposing) { dropDown?.Dispose(); list.Dispose(); }
+            if (disposing) { dropDown?.Dispose(); rowsView.View.Dispose(); }
             base.Dispose(disposing);
         }
     }

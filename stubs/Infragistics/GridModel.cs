@@ -16,39 +16,39 @@ using System.Xml.Linq;
 namespace Infragistics.Win.UltraWinGrid
 {
     public enum AutoFitStyle { None, ResizeAllColumns, ExtendLastColumn }
-    public enum CellClickAction { Default, Edit, EditAndSelectText, RowSelect, CellSelect, ActivateOnly }
-    public enum HeaderClickAction { Default, Select, SortSingle, SortMulti, ExternalSortSingle, ExternalSortMulti }
-    public enum ScrollBounds { ScrollToLastItem, ScrollToFill }
-    public enum ScrollStyle { Deferred, Immediate }
-    public enum ViewStyleBand { Horizontal, Vertical, OutlookGroupBy }
-    public enum ViewStyle { SingleBand, MultiBand }
-    public enum RowConnectorStyle { Default, None, Dotted, Dashed, Solid, Inset, Raised }
-    public enum Scrollbars { Default, None, Horizontal, Vertical, Both, Automatic }
-    public enum SelectType { Default, None, Single, Extended, ExtendedAutoDrag, SingleAutoDrag }
-    public enum TabNavigation { NextCell, NextControl, NextControlOnLastCell }
-    public enum SpecialRowSeparator { Default, None, FixedRows, TemplateAddRow, FilterRow, SummaryRow, All }
-    public enum FixedRowSortOrder { Default, Sorted, NotSorted, FixOrder }
+    public enum CellClickAction { EditAndSelectText, RowSelect, CellSelect }
+    public enum HeaderClickAction { SortSingle }
+    public enum ScrollBounds { ScrollToFill }
+    public enum ScrollStyle { Immediate }
+    public enum ViewStyleBand { Vertical, OutlookGroupBy }
+    public enum ViewStyle { MultiBand }
+    public enum RowConnectorStyle { None }
+    public enum Scrollbars { None, Vertical }
+    public enum SelectType { None, Single, Extended }
+    public enum TabNavigation { NextCell }
+    public enum SpecialRowSeparator { FixedRows }
+    public enum FixedRowSortOrder { NotSorted }
     public enum Activation { AllowEdit, ActivateOnly, NoEdit, Disabled }
-    public enum GridRowType { DataRow, GroupByRow }
+    public enum GridRowType { DataRow }
     public enum ChildRow { First, Last }
-    public enum SortIndicator { Default, None, Ascending, Descending, Disabled }
-    public enum TipStyle { Default, Show, Hide }
-    public enum AllowColSizing { Default, None, Free, Synchronized }
-    public enum AllowMultiCellOperation { Default = 0, None = 1, Copy = 2, Cut = 4, Paste = 8, Delete = 16, Undo = 32, Redo = 64, All = 127 }
-    public enum FilterClearButtonLocation { Default, Row, Cell, RowAndCell, Hidden }
-    public enum FilterOperandStyle { Default, None, Edit, DropDownList, Combo, UseColumnEditor }
-    public enum FilterOperatorDefaultValue { Default, Equals, NotEquals, LessThan, LessThanOrEqualTo, GreaterThan, GreaterThanOrEqualTo, Like, Match, NotLike, DoesNotMatch, StartsWith, DoesNotStartWith, EndsWith, DoesNotEndWith, Contains, DoesNotContain }
-    [Flags] public enum FilterOperatorDropDownItems { Default = 0, Equals = 1, NotEquals = 2, LessThan = 4, Contains = 8, StartsWith = 16, All = 0x7fff }
-    public enum FilterComparisonType { Default, CaseSensitive, CaseInsensitive }
-    public enum SortComparisonType { Default, CaseSensitive, CaseInsensitive }
+    public enum SortIndicator { None, Ascending, Descending }
+    public enum TipStyle { Show }
+    public enum AllowColSizing { Synchronized }
+    public enum AllowMultiCellOperation { Copy }
+    public enum FilterClearButtonLocation { RowAndCell }
+    public enum FilterOperandStyle { DropDownList }
+    public enum FilterOperatorDefaultValue { Equals, Contains }
+    public enum FilterOperatorDropDownItems { Equals }
+    public enum FilterComparisonType { CaseInsensitive, CaseSensitive }
+    public enum SortComparisonType { CaseSensitive }
     public enum FilterComparisionOperator { Equals, NotEquals, LessThan, LessThanOrEqualTo, GreaterThan, GreaterThanOrEqualTo, Like, NotLike, StartsWith, DoesNotStartWith, EndsWith, DoesNotEndWith, Contains, DoesNotContain, Custom }
-    public enum ColumnAutoSizeMode { Default, None, VisibleRows, SiblingRowsOnly, AllRowsInBand }
-    public enum PerformAutoSizeType { None, VisibleRows, AllRowsInBand }
-    public enum UltraComboStyle { Default, DropDown, DropDownList }
-    public enum EditAreaDisplayStyle { Default, DisplayText, TextOnly, ImageAndText }
-    public enum UltraGridAction { Copy, Cut, Paste, Undo, Redo, DeleteCells }
-    public enum SiblingRow { First, Last, Next, Previous }
-    public enum ShowExpansionIndicator { Default, Always, Never, CheckOnExpand, CheckOnDisplay }
+    public enum ColumnAutoSizeMode { None }
+    public enum PerformAutoSizeType { None, VisibleRows }
+    public enum UltraComboStyle { DropDown }
+    public enum EditAreaDisplayStyle { TextOnly }
+    public enum UltraGridAction { Copy }
+    public enum SiblingRow { Next, Previous }
+    public enum ShowExpansionIndicator { Never }
 
     /// <summary>Columns the band's rows are ordered by.</summary>
     public class SortedColumnsCollection : List<UltraGridColumn>
@@ -70,13 +70,10 @@ namespace Infragistics.Win.UltraWinGrid
         public Appearance RowAppearance { get; set; } = new Appearance();
         public Appearance RowAlternateAppearance { get; set; } = new Appearance();
         public Appearance SelectedRowAppearance { get; set; } = new Appearance();
-        public Appearance SelectedCellAppearance { get; set; } = new Appearance();
         public Appearance TemplateAddRowAppearance { get; set; } = new Appearance();
         public DefaultableBoolean AllowGroupBy { get; set; }
         public DefaultableBoolean AllowRowFiltering { get; set; }
         public DefaultableBoolean AllowUpdate { get; set; }
-        public DefaultableBoolean AllowDelete { get; set; }
-        public DefaultableBoolean AllowAddNew { get; set; }
         public AllowColSizing AllowColSizing { get; set; }
         public AllowMultiCellOperation AllowMultiCellOperations { get; set; }
         public UIElementBorderStyle BorderStyleCell { get; set; }
@@ -89,7 +86,6 @@ namespace Infragistics.Win.UltraWinGrid
         public DefaultableBoolean RowSelectors { get; set; }
         public SelectType SelectTypeRow { get; set; }
         public SelectType SelectTypeCell { get; set; }
-        public SelectType SelectTypeCol { get; set; }
         public SpecialRowSeparator SpecialRowSeparator { get; set; }
         public FixedRowSortOrder FixedRowSortOrder { get; set; }
         public TipStyle TipStyleCell { get; set; }
@@ -118,7 +114,7 @@ namespace Infragistics.Win.UltraWinGrid
     public class UltraGridLayout
     {
         internal UltraGridLayout(UltraGridBase grid) { Grid = grid; Bands = new BandsCollection(this); Bind(null, null); }
-        public UltraGridLayout() : this(null) { }
+        internal UltraGridLayout() : this(null) { }
         internal UltraGridBase Grid { get; }
         public BandsCollection Bands { get; }
         /// <summary>Bands given before binding (designer); their columns' settings apply by key.</summary>
@@ -160,7 +156,7 @@ namespace Infragistics.Win.UltraWinGrid
             var list = ListBindingHelper.GetList(dataSource, dataMember) as IList;
             if (list == null) return;
             var typed = list as ITypedList;
-            var props = typed != null ? typed.GetItemProperties(null) : ListBindingHelper.GetListItemProperties(dataSource, dataMember, null);
+            var props = typed != null ? typed.GetItemProperties(null) : ItemProperties(list.GetType(), list);
             var band = AddBand(props, null, null, old, typed, new PropertyDescriptor[0]);
             band.RootRows = new RowsCollection(band, null, list);
         }
@@ -189,10 +185,19 @@ namespace Infragistics.Win.UltraWinGrid
             foreach (var rel in band.ChildBandColumns)
             {
                 var path = accessors.Concat(new[] { rel }).ToArray();
-                var childProps = typed != null ? typed.GetItemProperties(path) : ListBindingHelper.GetListItemProperties(rel.PropertyType);
+                var childProps = typed != null ? typed.GetItemProperties(path) : ItemProperties(rel.PropertyType, null);
                 band.ChildBandsList.Add(AddBand(childProps, band, rel, old, typed, path));
             }
             return band;
+        }
+
+        /// <summary>The properties of a list's items: from its element type, else from its first item.</summary>
+        private static PropertyDescriptorCollection ItemProperties(Type listType, IList list)
+        {
+            var itemType = listType.IsArray ? listType.GetElementType()
+                : listType.GetInterfaces().Concat(new[] { listType }).Where(t => t.IsGenericType && t.GetGenericTypeDefinition() == typeof(IList<>)).Select(t => t.GetGenericArguments()[0]).FirstOrDefault();
+            if (itemType != null && itemType != typeof(object)) return TypeDescriptor.GetProperties(itemType);
+            return list != null && list.Count > 0 ? TypeDescriptor.GetProperties(list[0]) : new PropertyDescriptorCollection(null);
         }
 
         public void PerformAutoResizeColumns(bool sizeHiddenColumns, PerformAutoSizeType type)
@@ -271,7 +276,7 @@ namespace Infragistics.Win.UltraWinGrid
         public string Key { get; internal set; }
         public int Index => Layout?.Bands.IndexOf(this) ?? 0;
         internal UltraGridLayout Layout { get; set; }
-        public UltraGridBand ParentBand { get; internal set; }
+        internal UltraGridBand ParentBand { get; set; }
         internal PropertyDescriptor ParentColumn { get; set; }
         internal List<PropertyDescriptor> ChildBandColumns { get; } = new List<PropertyDescriptor>();
         internal List<UltraGridBand> ChildBandsList { get; } = new List<UltraGridBand>();
@@ -332,14 +337,13 @@ namespace Infragistics.Win.UltraWinGrid
         public UltraGridBand Band { get; internal set; }
         public int Index => Band?.Columns.IndexOf(this) ?? -1;
         internal PropertyDescriptor Descriptor { get; set; }
-        public bool IsBound => Descriptor != null;
+        internal bool IsBound => Descriptor != null;
         public Type DataType => Descriptor?.PropertyType ?? typeof(object);
         public ColumnHeader Header { get; }
         public bool Hidden { get; set; }
         public bool HiddenResolved => Hidden || (Band?.Hidden ?? false);
         public int Width { get; set; } = 100;
         public int MaxWidth { get; set; }
-        public int MinWidth { get; set; }
         public string Format { get; set; }
         public Activation CellActivation { get; set; }
         public Appearance CellAppearance { get; set; } = new Appearance();
@@ -361,7 +365,7 @@ namespace Infragistics.Win.UltraWinGrid
 
         internal void CopySettings(UltraGridColumn o)
         {
-            Hidden = o.Hidden; Width = o.Width; MaxWidth = o.MaxWidth; MinWidth = o.MinWidth; Format = o.Format; CellActivation = o.CellActivation;
+            Hidden = o.Hidden; Width = o.Width; MaxWidth = o.MaxWidth; Format = o.Format; CellActivation = o.CellActivation;
             SortIndicator = o.SortIndicator; AutoSizeMode = o.AutoSizeMode; FilterComparisonType = o.FilterComparisonType; FilterOperandStyle = o.FilterOperandStyle;
             FilterOperatorDefaultValue = o.FilterOperatorDefaultValue; FilterOperatorDropDownItems = o.FilterOperatorDropDownItems; SortComparisonType = o.SortComparisonType;
             Header.Caption = o.Header.Caption; Header.VisiblePosition = o.Header.VisiblePosition; CellAppearance = o.CellAppearance;
@@ -420,22 +424,18 @@ namespace Infragistics.Win.UltraWinGrid
         public new void Clear() { base.Clear(); owner.Changed(); }
     }
 
-    public enum FilterLogicalOperator { And, Or }
-
     public class ColumnFilter
     {
         internal ColumnFilter(UltraGridColumn column) { Column = column; FilterConditions = new FilterConditionsCollection(this); }
         public UltraGridColumn Column { get; }
         public FilterConditionsCollection FilterConditions { get; }
-        public FilterLogicalOperator LogicalOperator { get; set; }
-        public void ClearFilterConditions() => FilterConditions.Clear();
 
         internal bool Meets(UltraGridRow row)
         {
             if (FilterConditions.Count == 0) return true;
             var v = row.Cells[Column].Value;
             bool cs = Column.FilterComparisonType == FilterComparisonType.CaseSensitive;
-            return LogicalOperator == FilterLogicalOperator.And ? FilterConditions.All(f => f.Meets(v, cs)) : FilterConditions.Any(f => f.Meets(v, cs));
+            return FilterConditions.All(f => f.Meets(v, cs));
         }
 
         internal void Changed() => Column.Band?.Layout?.Grid?.OnFilterChanged(this);
@@ -450,7 +450,6 @@ namespace Infragistics.Win.UltraWinGrid
         public ColumnFilter this[string key] => this[band.Columns[key]];
         public ColumnFilter this[int index] => this[band.Columns[index]];
         internal bool Has(UltraGridColumn column) => filters.ContainsKey(column.Key);
-        public void ClearAllFilters() { foreach (var f in filters.Values.ToList()) f.FilterConditions.Clear(); }
         public IEnumerator<ColumnFilter> GetEnumerator() => filters.Values.GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
     }
@@ -522,11 +521,7 @@ namespace Infragistics.Win.UltraWinGrid
         public RowEnumerator GetEnumerator() => new RowEnumerator(Current.ToList());
         IEnumerator<UltraGridRow> IEnumerable<UltraGridRow>.GetEnumerator() => Current.ToList().GetEnumerator();
         IEnumerator IEnumerable.GetEnumerator() => GetEnumerator();
-        public int VisibleRowCount => Current.Count(r => !r.HiddenResolved);
         public void ExpandAll(bool recursive = true) { foreach (var r in Current) r.Expanded = true; }
-        public void CollapseAll(bool recursive = true) { foreach (var r in Current) r.Expanded = false; }
-        public UltraGridRow GetRowWithListIndex(int index) => index >= 0 && index < list.Count ? Current[index] : null;
-        internal IList List => list;
     }
 
     public class RowEnumerator : IEnumerator
@@ -570,22 +565,20 @@ namespace Infragistics.Win.UltraWinGrid
 
         internal UltraGridRow(RowsCollection owner, object listObject) { ParentCollection = owner; ListObject = listObject; Cells = new CellsCollection(this); }
         internal RowsCollection ParentCollection { get; }
-        public object ListObject { get; internal set; }
+        internal object ListObject { get; set; }
         public UltraGridBand Band => ParentCollection.Band;
         public UltraGridRow ParentRow => ParentCollection.ParentRow;
         public int Index => ParentCollection.IndexOf(this);
-        public int ListIndex => ParentCollection.List.IndexOf(ListObject);
         public CellsCollection Cells { get; }
         public Appearance Appearance { get; set; } = new Appearance();
         public Activation Activation { get; set; }
-        public bool Expanded { get; set; } = true;
+        internal bool Expanded { get; set; } = true;
         public bool Hidden { get; set; }
-        public bool IsFilteredOut => Band != null && Band.Columns.Any(c => Band.ColumnFilters.Has(c) && !Band.ColumnFilters[c].Meets(this));
+        internal bool IsFilteredOut => Band != null && Band.Columns.Any(c => Band.ColumnFilters.Has(c) && !Band.ColumnFilters[c].Meets(this));
         public bool HiddenResolved => Hidden || IsFilteredOut || (ParentRow != null && (ParentRow.HiddenResolved || !ParentRow.Expanded));
-        public bool IsActiveRow => Band?.Layout?.Grid?.ActiveRow == this;
-        public bool IsDataRow => true;
-        public bool IsGroupByRow => false;
         public object Tag { get; set; }
+        /// <summary>Row height in pixels: the grid font's line height plus cell padding.</summary>
+        public int Height => (Band?.Layout?.Grid?.Font ?? Control.DefaultFont).Height + 6 + 2 * (Band?.Layout?.Override.CellPadding ?? 0);
         public ShowExpansionIndicator ExpansionIndicator { get; set; }
 
         /// <summary>The row next to this one among its parent's rows, or Nothing at the ends.</summary>
@@ -593,15 +586,9 @@ namespace Infragistics.Win.UltraWinGrid
         {
             var rows = ParentCollection;
             int i = rows.IndexOf(this);
-            switch (which)
-            {
-                case SiblingRow.First: return rows.Count > 0 ? rows[0] : null;
-                case SiblingRow.Last: return rows.Count > 0 ? rows[rows.Count - 1] : null;
-                case SiblingRow.Next: return i >= 0 && i + 1 < rows.Count ? rows[i + 1] : null;
-                default: return i > 0 ? rows[i - 1] : null;
-            }
+            if (which == SiblingRow.Next) return i >= 0 && i + 1 < rows.Count ? rows[i + 1] : null;
+            return i > 0 ? rows[i - 1] : null;
         }
-        public int Height { get; set; }
 
         /// <summary>The child bands of this row; Nothing when its band has none.</summary>
         public ChildBandsCollection ChildBands => Band == null || Band.ChildBandsList.Count == 0 ? null : (childBands ?? (childBands = new ChildBandsCollection(this)));
@@ -633,11 +620,7 @@ namespace Infragistics.Win.UltraWinGrid
 
         public bool Activate() { var grid = Band?.Layout?.Grid; if (grid != null) grid.ActiveRow = this; return grid != null; }
         public void Refresh() => Band?.Layout?.Grid?.RefreshView();
-        public void Refresh(RefreshRow action) => Refresh();
-        public override string ToString() => string.Join(" ", Cells.Select(c => c.Text));
     }
-
-    public enum RefreshRow { RefreshDisplay, FireInitializeRow, ReloadData }
 
     public class CellsCollection : IEnumerable<UltraGridCell>
     {
@@ -662,7 +645,6 @@ namespace Infragistics.Win.UltraWinGrid
         public Appearance Appearance { get; set; } = new Appearance();
         public Activation Activation { get; set; }
         public bool Selected { get; set; }
-        public string ToolTipText { get; set; }
 
         public object Value
         {
@@ -689,7 +671,6 @@ namespace Infragistics.Win.UltraWinGrid
             }
         }
 
-        public bool Activate() { var g = Row.Band?.Layout?.Grid; if (g == null) return false; g.ActiveCell = this; return true; }
     }
 
     public class SelectedRowsCollection : List<UltraGridRow>

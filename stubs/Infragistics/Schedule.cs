@@ -9,10 +9,10 @@ using System.Windows.Forms;
 
 namespace Infragistics.Win.UltraWinSchedule
 {
-    public enum ResizeMode { Default, UseMonthDimensions, MinimumDaySize, AdjustMonthDimensions }
-    public enum SelectType { None, Single, SingleAutoDrag, Extended, ExtendedAutoDrag }
-    public enum ViewStyle { Standard, Office2003, VisualStudio2005, Office2007 }
-    public enum DayOfWeekCaptionStyle { ShortDescription, LongDescription, FirstLetter }
+    public enum ResizeMode { }
+    public enum SelectType { }
+    public enum ViewStyle { }
+    public enum DayOfWeekCaptionStyle { }
 
     public class Year
     {
@@ -92,7 +92,6 @@ namespace Infragistics.Win.UltraWinSchedule
         public Appearance MonthAppearance { get; set; } = new Appearance();
         public Appearance MonthDayAppearance { get; set; } = new Appearance();
         public Appearance MonthHeaderAppearance { get; set; } = new Appearance();
-        public Appearance DayAppearance { get; set; } = new Appearance();
         public ViewStyle ViewStyle { get; set; }
     }
 
@@ -200,14 +199,12 @@ namespace Infragistics.Win.UltraWinSchedule
             var phases = DrawFilter?.GetPhasesToFilter(ref dp) ?? DrawPhase.None;
             bool Filter(DrawPhase p) => (phases & p) != 0 && DrawFilter.DrawElement(p, ref dp);
             bool active = el is MonthViewMulti.DayUIElement dd && info != null && dd.Date == info.ActiveDay.Date;
-            if (!Filter(DrawPhase.BeforeDrawBackColor) && active) g.FillRectangle(SystemBrushes.Highlight, el.Rect);
-            Filter(DrawPhase.AfterDrawBackColor);
-            if (!Filter(DrawPhase.BeforeDrawForeground))
+            if (!Filter(DrawPhase.DrawBackColor) && active) g.FillRectangle(SystemBrushes.Highlight, el.Rect);
+            if (!Filter(DrawPhase.DrawForeground))
             {
                 string text = (el as TextUIElement)?.Text ?? (el as MonthViewMulti.DayUIElement)?.Text ?? (el as MonthViewMulti.DayOfWeekHeaderUIElement)?.DayOfWeek.ShortDescriptionResolved;
                 if (text != null) TextRenderer.DrawText(g, text, Font, el.Rect, active ? SystemColors.HighlightText : ForeColor, TextFormatFlags.HorizontalCenter | TextFormatFlags.VerticalCenter);
             }
-            Filter(DrawPhase.AfterDrawForeground);
             foreach (UIElement child in el.ChildElements) Paint(g, child);
         }
     }

@@ -11,10 +11,11 @@ using System.Windows.Forms;
 
 namespace Infragistics.Win.UltraWinTabs
 {
-    public enum TabLayoutStyle { SingleRowAutoSize, SingleRowFixed, SingleRowJustified, SingleRowSizeToFit, SingleRowCompressed, MultiRowAutoSize, MultiRowFixed, MultiRowSizeToFit, MultiRowTabsPerRow, SingleRowTabsPerRow }
-    public enum MultiRowSelectionStyle { Default, MoveSelectedRowToBottom, HighlightTab }
-    public enum TabScrollButtons { Default, None, Always, Automatic }
-    public enum TabOrientation { Default, TopLeft, TopRight, BottomLeft, BottomRight, LeftTop, LeftBottom, RightTop, RightBottom }
+    /// <summary>Tab arrangement; callers give the codes as numbers, 9 being their multi-row view.</summary>
+    public enum TabLayoutStyle { MultiRow = 9 }
+    public enum MultiRowSelectionStyle { }
+    public enum TabScrollButtons { }
+    public enum TabOrientation { TopLeft, TopRight, BottomLeft, BottomRight, RightTop }
 
     public class TabManager
     {
@@ -48,9 +49,9 @@ namespace Infragistics.Win.UltraWinTabControl
 {
     using Infragistics.Win.UltraWinTabs;
 
-    public enum ViewStyle { Default, Standard, Office2003, VisualStudio2005, Office2007, Office2010 }
-    public enum UltraTabControlStyle { Default, Flat, PropertyPage, PropertyPageFlat, StateButtons, Wizard, Office2003, VisualStudio2005, Excel, Office2007Ribbon, NotePage, NotePageFlat }
-    public enum NavigationStyle { Default, NextPreviousTab, NextPreviousTabNoWrap, ScrollPage, AutoSelect }
+    public enum ViewStyle { }
+    public enum UltraTabControlStyle { }
+    public enum NavigationStyle { }
 
     public class TabHeaderAreaUIElement : UIElement
     {
@@ -66,8 +67,7 @@ namespace Infragistics.Win.UltraWinTabControl
 
     public class SelectedTabChangedEventArgs : EventArgs
     {
-        public SelectedTabChangedEventArgs(UltraTab previous, UltraTab tab) { PreviousSelectedTab = previous; Tab = tab; }
-        public UltraTab PreviousSelectedTab { get; }
+        public SelectedTabChangedEventArgs(UltraTab tab) { Tab = tab; }
         public UltraTab Tab { get; }
     }
     public delegate void SelectedTabChangedEventHandler(object sender, SelectedTabChangedEventArgs e);
@@ -178,12 +178,11 @@ namespace Infragistics.Win.UltraWinTabControl
                 var changing = new SelectedTabChangingEventArgs(value);
                 SelectedTabChanging?.Invoke(this, changing);
                 if (changing.Cancel) return;
-                var previous = selected;
                 selected = value;
                 foreach (var t in Tabs) t.TabPage.Visible = t == value;
                 value?.TabPage.BringToFront();
                 SyncStrip();
-                SelectedTabChanged?.Invoke(this, new SelectedTabChangedEventArgs(previous, value));
+                SelectedTabChanged?.Invoke(this, new SelectedTabChangedEventArgs(value));
             }
         }
 
@@ -204,7 +203,7 @@ namespace Infragistics.Win.UltraWinTabControl
                     foreach (var p in visible) strip.TabPages.Add(p);
                 }
                 if (selected != null && selected.Visible) strip.SelectedTab = selected.StripPage;
-                strip.Multiline = TabLayoutStyle >= TabLayoutStyle.MultiRowAutoSize && TabLayoutStyle <= TabLayoutStyle.MultiRowTabsPerRow;
+                strip.Multiline = TabLayoutStyle == TabLayoutStyle.MultiRow;
                 strip.Height = TabSize.Height > 0 ? TabSize.Height * Math.Max(1, TabRowCount) + 4 : strip.Height;
             }
             finally { syncing = false; }
@@ -253,7 +252,7 @@ namespace Infragistics.Win.UltraWinTabControl
         public TabOrientation TabOrientation
         {
             get => orientation;
-            set { orientation = value; strip.Dock = value >= TabOrientation.BottomLeft && value <= TabOrientation.BottomRight ? DockStyle.Bottom : DockStyle.Top; }
+            set { orientation = value; strip.Dock = value == TabOrientation.BottomLeft || value == TabOrientation.BottomRight ? DockStyle.Bottom : DockStyle.Top; }
         }
         private TabOrientation orientation;
 

@@ -10,18 +10,18 @@ using System.Windows.Forms;
 namespace Infragistics.Win
 {
     public enum DefaultableBoolean { Default, True, False }
-    public enum UIElementBorderStyle { Default, None, Solid, Inset, Raised, Dotted, Dashed, InsetSoft, RaisedSoft, Etched, Rounded1, Rounded1Etched, Rounded4, Rounded4Thick, TwoColor, WindowsVista }
-    public enum GradientStyle { Default, None, Vertical, Horizontal, BackwardDiagonal, ForwardDiagonal, Elliptical, Rectangular, Circular, VerticalBump, HorizontalBump, GlassTop20, GlassTop37, GlassTop50 }
-    public enum GradientAlignment { Default, Element, Client, Form, Container }
-    public enum TextTrimming { Default, None, Character, Word, EllipsisCharacter, EllipsisWord, EllipsisPath }
-    public enum HeaderStyle { Default, Standard, XPThemed, WindowsXPCommand, WindowsVista }
-    public enum EmbeddableElementDisplayStyle { Default, Standard, Office2000, OfficeXP, Office2003, VisualStudio2005, Office2007, WindowsVista }
-    public enum UIElementButtonStyle { Default, Button, Button3D, Flat, Borderless, PopupBorderless, PopupSoft, ButtonSoft, Office2003ToolbarButton, Office2007RibbonButton, WindowsVistaButton }
-    public enum HAlign { Default, Left, Center, Right }
-    public enum VAlign { Default, Top, Middle, Bottom }
-    public enum Alpha { Default, UseAlphaLevel, Opaque, Transparent }
-    public enum ScaleImage { Never, Always, OnlyWhenNeeded }
-    [Flags] public enum DrawPhase { None = 0, BeforeDrawElement = 1, AfterDrawElement = 2, BeforeDrawBackColor = 4, AfterDrawBackColor = 8, BeforeDrawImageBackground = 16, AfterDrawImageBackground = 32, BeforeDrawBorders = 64, AfterDrawBorders = 128, BeforeDrawTheme = 256, AfterDrawTheme = 512, BeforeDrawForeground = 1024, AfterDrawForeground = 2048, BeforeDrawImage = 4096, AfterDrawImage = 8192, BeforeDrawChildElements = 16384, AfterDrawChildElements = 32768, BeforeDrawFocus = 65536 }
+    public enum UIElementBorderStyle { None, Solid }
+    public enum GradientStyle { Vertical, Horizontal }
+    public enum GradientAlignment { Element }
+    public enum TextTrimming { EllipsisCharacter }
+    public enum HeaderStyle { Standard, WindowsXPCommand }
+    public enum EmbeddableElementDisplayStyle { Default, VisualStudio2005 }
+    public enum UIElementButtonStyle { Default }
+    public enum HAlign { Left, Right }
+    public enum Alpha { Transparent }
+    public enum ScaleImage { }
+    /// <summary>Drawing steps a draw filter takes over; callers give them as numbers (8, 2048, 128, 32768).</summary>
+    [Flags] public enum DrawPhase { None = 0, DrawBackColor = 8, DrawForeground = 2048 }
 
     public struct DefaultableInteger
     {
@@ -31,9 +31,6 @@ namespace Infragistics.Win
 
     public class Appearance
     {
-        public Appearance() { }
-        public Appearance(string key) { Key = key; }
-        public string Key { get; set; }
         public Color BackColor { get; set; }
         public Color BackColor2 { get; set; }
         public Color BackColorDisabled { get; set; }
@@ -48,36 +45,18 @@ namespace Infragistics.Win
         public GradientAlignment BackGradientAlignment { get; set; }
         public TextTrimming TextTrimming { get; set; }
         public HAlign TextHAlign { get; set; }
-        public VAlign TextVAlign { get; set; }
         public string TextHAlignAsString { get => TextHAlign.ToString(); set => TextHAlign = (HAlign)Enum.Parse(typeof(HAlign), value, true); }
-        public string TextVAlignAsString { get => TextVAlign.ToString(); set => TextVAlign = (VAlign)Enum.Parse(typeof(VAlign), value, true); }
         public object Image { get; set; }
         public HAlign ImageHAlign { get; set; }
-        public VAlign ImageVAlign { get; set; }
-        public Image ImageBackground { get; set; }
         public FontData FontData { get; } = new FontData();
-        public Cursor Cursor { get; set; }
     }
 
     public class FontData
     {
         public DefaultableBoolean Bold { get; set; }
-        public DefaultableBoolean Italic { get; set; }
-        public DefaultableBoolean Underline { get; set; }
         public string Name { get; set; }
         public float SizeInPoints { get; set; }
         public string BoldAsString { get => Bold.ToString(); set => Bold = (DefaultableBoolean)Enum.Parse(typeof(DefaultableBoolean), value, true); }
-
-        /// <summary>The base font changed by whatever this sets.</summary>
-        public Font Apply(Font font)
-        {
-            if (font == null) return null;
-            var style = font.Style;
-            if (Bold == DefaultableBoolean.True) style |= FontStyle.Bold; else if (Bold == DefaultableBoolean.False) style &= ~FontStyle.Bold;
-            if (Italic == DefaultableBoolean.True) style |= FontStyle.Italic; else if (Italic == DefaultableBoolean.False) style &= ~FontStyle.Italic;
-            if (Underline == DefaultableBoolean.True) style |= FontStyle.Underline; else if (Underline == DefaultableBoolean.False) style &= ~FontStyle.Underline;
-            return new Font(string.IsNullOrEmpty(Name) ? font.FontFamily.Name : Name, SizeInPoints > 0 ? SizeInPoints : font.SizeInPoints, style);
-        }
     }
 
     /// <summary>Switches a control's own events on and off.</summary>
@@ -103,8 +82,6 @@ namespace Infragistics.Win
         public UIElement Element { get; set; }
         public Graphics Graphics { get; set; }
         public Font Font { get; set; }
-        public Appearance AppearanceData { get; set; }
-        public Rectangle ElementDrawingRect => Element?.Rect ?? Rectangle.Empty;
     }
 
     /// <summary>One rectangle of a control's drawing, with its children.</summary>
@@ -114,12 +91,10 @@ namespace Infragistics.Win
         public UIElement Parent { get; }
         public UIElementsCollection ChildElements { get; } = new UIElementsCollection();
         public Rectangle Rect { get; set; }
-        public Rectangle RectInsideBorders => Rect;
         public Rectangle ClipRect => Rect;
         public object PrimaryContext { get; set; }
         public virtual Control Control => Parent?.Control;
-        public object GetContext(Type type) { for (var e = this; e != null; e = e.Parent) if (e.PrimaryContext != null && type.IsInstanceOfType(e.PrimaryContext)) return e.PrimaryContext; return null; }
-        public UIElement ElementFromPoint(Point pt)
+        internal UIElement ElementFromPoint(Point pt)
         {
             foreach (UIElement child in ChildElements) { var hit = child.ElementFromPoint(pt); if (hit != null) return hit; }
             return Rect.Contains(pt) ? this : null;
@@ -171,7 +146,6 @@ namespace Infragistics.Win
     {
         private static EventHandler themeChangedDelegate;
         public static event EventHandler ThemeChanged { add { themeChangedDelegate += value; } remove { themeChangedDelegate -= value; } }
-        public static void OnThemeChanged() => themeChangedDelegate?.Invoke(null, EventArgs.Empty);
     }
 
     public static class Office2007ColorTable

@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.ServiceModel;
+using GalraNo.Contract.Audit.Common;
 
 namespace GalraNo.Contract.Audit.Reporting
 {
@@ -96,6 +97,9 @@ namespace GalraNo.Contract.Audit.Reporting
 
         [OperationContract]
         OnlinePracticeSettingsDetail GetOnlinePracticeSettingsDetail(Guid eventId);
+
+        [OperationContract]
+        AuditReportResult GenerateReport(IEnumerable<string> enterpriseNames, IEnumerable<string> practiceNames, IEnumerable<int> userIds, IEnumerable<Guid> personIds, IEnumerable<Guid> locationIds, IEnumerable<AuditAction> actions, DateTime startDate, DateTime endDate, int restrictReportBy);
 
         [OperationContract]
         IEnumerable<string> GetExternalSystems();

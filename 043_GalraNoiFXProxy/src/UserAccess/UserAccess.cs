@@ -1,0 +1,7 @@
+namespace GalraNo.iFX.Proxy.UserAccess
+{
+    // 011 AuditReportToolForm.8.cs imports this namespace and uses no type of it.
+    internal static class UserAccessNamespace
+    {
+    }
+}
