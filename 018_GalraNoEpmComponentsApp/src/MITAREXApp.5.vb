@@ -791,6 +791,59 @@ End Class
         ''' empty (0, 0) array.
         ''' </summary>
         mmCacheModePreferredSchedulingLocations = 12
+
+        ''' <summary>
+        ''' Other names of the modes above, as 021 calls them: its code-list keys (MFTCM0-6, MFATT0-1,
+        ''' PMLOC0-3) and its own mode names. Each is the same value as the mode it stands for.
+        ''' </summary>
+        MFTCM0 = mmCacheModeTranCodeMstr0
+        TransCodes = mmCacheModeTranCodeMstr0
+        ngDiagnosisMode = mmCacheModeTranCodeMstr0
+        eGetTranCodeMstrInfo = mmCacheModeTranCodeMstr0
+        MFTCM1 = mmCacheModeTranCodeMstr1
+        TransCodesFilterSctTranCode = mmCacheModeTranCodeMstr1
+        ngProcedureMode = mmCacheModeTranCodeMstr1
+        eLoadTranCodeMstr = mmCacheModeTranCodeMstr1
+        MFTCM2 = mmCacheModeTranCodeMstr2
+        TransCodesFilterSctTranCode2 = mmCacheModeTranCodeMstr2
+        ngDrugMode = mmCacheModeTranCodeMstr2
+        eLoadTranCodeMstrAll = mmCacheModeTranCodeMstr2
+        MFTCM3 = mmCacheModeTranCodeMstr3
+        TransCodesFilterSctTranCode3 = mmCacheModeTranCodeMstr3
+        ngDevicesMode = mmCacheModeTranCodeMstr3
+        eLoadActiveTranCodeMstr = mmCacheModeTranCodeMstr3
+        MFTCM4 = mmCacheModeTranCodeMstr4
+        TransCodesFilterSct = mmCacheModeTranCodeMstr4
+        ngProblemMode = mmCacheModeTranCodeMstr4
+        eLoadNDCActiveTranCodeMstr = mmCacheModeTranCodeMstr4
+        MFTCM5 = mmCacheModeTranCodeMstr5
+        TransCodesFilterSctTranCode4 = mmCacheModeTranCodeMstr5
+        ngObservationMode = mmCacheModeTranCodeMstr5
+        MFTCM6 = mmCacheModeTranCodeMstr6
+        TransCodesFilterSctTranCode5 = mmCacheModeTranCodeMstr6
+        ngLabMode = mmCacheModeTranCodeMstr6
+        MFATT0 = mmCacheModeAttendingProviders0
+        Applications = mmCacheModeAttendingProviders0
+        ngRenderingProvidersMode = mmCacheModeAttendingProviders0
+        eLoadRenderingProviders = mmCacheModeAttendingProviders0
+        MFATT1 = mmCacheModeAttendingProviders1
+        Functions = mmCacheModeAttendingProviders1
+        ngBillingProvidersMode = mmCacheModeAttendingProviders1
+        eLoadTaggedRenderingProviders = mmCacheModeAttendingProviders1
+        PMLOC0 = mmCacheModeLocations0
+        HospitalLocation = mmCacheModeLocations0
+        ngLocationsMode = mmCacheModeLocations0
+        eLoadLocations = mmCacheModeLocations0
+        PMLOC1 = mmCacheModeSchedulingLocations
+        PracticeLocation = mmCacheModeSchedulingLocations
+        ngSchedulingLocationsMode = mmCacheModeSchedulingLocations
+        eLoadSchedulingLocations = mmCacheModeSchedulingLocations
+        PMLOC2 = mmCacheModePreferredLocations
+        ReferringProvider = mmCacheModePreferredLocations
+        ngPreferredLocationsMode = mmCacheModePreferredLocations
+        PMLOC3 = mmCacheModePreferredSchedulingLocations
+        MedicalProvider = mmCacheModePreferredSchedulingLocations
+        ngPreferredSchedulingLocationsMode = mmCacheModePreferredSchedulingLocations
     End Enum
 
     '   These constants must alse match those
@@ -840,6 +893,63 @@ End Class
         ''' with the matching constants.
         ''' </summary>
         ngCacheNameUserPrefs2
+
+        ''' <summary>
+        ''' Other names of the caches above, as 021 calls them (matched by the preference base each
+        ''' reads). Each is the same value as the cache it stands for, so no value shifts.
+        ''' </summary>
+        ngQPMCache = ngCacheNamePracBudgetPrefs
+        eDemographicCache = ngCacheNamePracBudgetPrefs
+        ngDocumentProc = ngCacheNamePracASPrefs
+        eDemographicAssocCache = ngCacheNamePracASPrefs
+        ngPatientCacheMgr = ngCacheNamePracticePrefs
+        eClientDSNCache = ngCacheNamePracticePrefs
+        ngPracticeFileCache = ngCacheNamePracFormsPrefs
+        eImageCache = ngCacheNamePracFormsPrefs
+        ngPracGroupCache = ngCacheNamePracUDPrefs
+        eClientProductCache = ngCacheNamePracUDPrefs
+        ngPracCliniCacheCliniClinics = ngCacheNamePracAlertsPrefs
+        eClientServiceCache = ngCacheNamePracAlertsPrefs
+        ngFacilityPref = ngCacheNamePracTasksPrefs
+        eClientSecurityCache = ngCacheNamePracTasksPrefs
+        ngFindEditCache = ngCacheNamePracDefaultsPrefs
+        eDemographicMsr = ngCacheNamePracDefaultsPrefs
+        ngEDICache = ngCacheNamePracMiscPrefs
+        eClientAntiCache = ngCacheNamePracMiscPrefs
+        NG_CACHE_PP = ngCacheNamePracMiscPrefs
+        ngUserInfoCache = ngCacheNameUserPrefs
+        eUserCache = ngCacheNameUserPrefs
+        ngPracticeSchedulingProfile = ngCacheNameASPrefs
+        eASPreferencesCache = ngCacheNameASPrefs
+        ngTranCodeMstr = ngCacheNameTranCodeMstr
+        eTransDetCodeCache = ngCacheNameTranCodeMstr
+        ngRenderingProvidersList = ngCacheNameRenderingProviders
+        eRenderingProvidersCache = ngCacheNameRenderingProviders
+        ngAppLocationsList = ngCacheNameLocations
+        eLocationsCache = ngCacheNameLocations
+        ngEnterprisePref = ngCacheNameEnterprise
+        eEPBGlobalCache = ngCacheNameEnterprise
+        NG_CACHE_EP = ngCacheNameEnterprise
+        ngPreferredLocationsList = ngCacheNamePreferredLocations
+        ngSchedulingLocationsList = ngCacheNameSchedulingLocations
+        eSchedulingLocationsCache = ngCacheNameSchedulingLocations
+        DynamicSchedule = ngCacheNameSchedulingLocations
+        ngBillingProvidersList = ngCacheNameRenderingProviders1
+        eTaggedRenderingProvidersCache = ngCacheNameRenderingProviders1
+        ngOptimumBillerActivity = ngCacheNamePracMiscPrefs2
+        eITSClientDSNCache = ngCacheNamePracMiscPrefs2
+        ngTooltipPref = ngCacheNameASTooltipPrefs
+        eASTooltipPreferencesCache = ngCacheNameASTooltipPrefs
+        ngUserPref = ngCacheNameWLMgrDisplayPrefs
+        eUserPreferencesCache = ngCacheNameWLMgrDisplayPrefs
+        ngConversion = ngCacheNamePracMiscPrefs3
+        eClientFeaturesCache = ngCacheNamePracMiscPrefs3
+        ngPracAccReqCache = ngCacheNamePracASPrefs2
+        eClientImagingCache = ngCacheNamePracASPrefs2
+        ngClinAccReqCache = ngCacheNamePracTaxPrefs
+        ngPreferredSchedulingLocationsList = ngCacheNamePreferredSchedulingLocations
+        ngBAPCSACache = ngCacheNamePracMiscPrefs4
+        ngClinicListCacheClinicUserPref = ngCacheNameUserPrefs2
     End Enum
 
     ''' <summary>

@@ -3,8 +3,8 @@
 ''' picks the setting, so any code or data that holds the numbers depends on them staying as they
 ''' are. Members are not declared in numeric order. [Enum].GetValues returns them sorted by value,
 ''' and blocks such as 3501 to 3526 and 14001 to 14002 sit among unrelated numbers. The compiler
-''' accepts two members with the same value, and 1101 and 1307 each carry two names here, so check a
-''' new number against every member before adding it.
+''' accepts two members with the same value, and 1101 and 1307 each carry two names here (1620 three), so
+''' check a new number against every member before adding it.
 ''' </summary>
 Public Enum PreferenceKeyID
 
@@ -518,6 +518,11 @@ Public Enum PreferenceKeyID
     mmDefReleaseOfInfo = 1618
     mmDefAreaCode = 1619
     mmDefReqMrNbr = 1620
+    ''' <summary>
+    ''' The medical record number setting (def_req_mr_nbr) under the names 021's counter code uses.
+    ''' </summary>
+    MR_MNE = 1620
+    MedicalNumberCounter = 1620
     mmDefVoidChargeTran = 1621
     mmStmtDefBodyMsg = 1622
     mmChargeTransFormVer = 1623

@@ -227,8 +227,8 @@ Partial Public Class MITAREXMisc
                 ' For 202403 the base is Monday 01/01/2024, plus two weeks gives 01/15/2024, and
                 ' stepping back one day gives 01/14/2024.
                 datecalculated = DateAdd(DateInterval.WeekOfYear, CDbl(VB.Right(dateIn, 2)) - 1, CDate(strDate))
-                numdayofweek = DatePart(DateInterval.Weekday, VB6Helper.Format(datecalculated, "mm/dd/yyyy", VB6Helper.FormatTypes.FullDate), FirstDayOfWeek.Sunday) - 1
-                Return (VB6Helper.Format(VB.DateAdd(DateInterval.Day, (-numdayofweek), VB6Helper.Format(datecalculated, "mm/dd/yyyy", VB6Helper.FormatTypes.FullDate)), "mm/dd/yyyy", VB6Helper.FormatTypes.FullDate))
+                numdayofweek = DatePart(DateInterval.Weekday, CDate(VB6Helper.Format(datecalculated, "mm/dd/yyyy", VB6Helper.FormatTypes.FullDate)), FirstDayOfWeek.Sunday) - 1
+                Return (VB6Helper.Format(VB.DateAdd(DateInterval.Day, (-numdayofweek), CDate(VB6Helper.Format(datecalculated, "mm/dd/yyyy", VB6Helper.FormatTypes.FullDate))), "mm/dd/yyyy", VB6Helper.FormatTypes.FullDate))
 
         End Select
         Return "-1"

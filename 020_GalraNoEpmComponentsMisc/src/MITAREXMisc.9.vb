@@ -108,7 +108,7 @@ Partial Public Class MITAREXMisc
 
         ' The writer is keyed by the current process hash code and always writes
         ' GalraNoDebugLog.txt in the chosen directory.
-        Using lxLogTmp As New Core.Logging.XLogWriter(Process.GetCurrentProcess().GetHashCode().ToString(), sLocalDir & "GalraNoDebugLog.txt")
+        Using lxLogTmp As New Core.Logging.XLogWriter(System.Diagnostics.Process.GetCurrentProcess().GetHashCode().ToString(), sLocalDir & "GalraNoDebugLog.txt")
             Dim sMessage As New Core.Logging.QueueMsg(sStringToWrite)
             lxLogTmp.WriteMessage(sMessage)
         End Using
@@ -144,7 +144,7 @@ Partial Public Class MITAREXMisc
             ' throws, and the Catch returns 0.
             Dim sDirectory As String = sFileName.Substring(0, sFileName.LastIndexOf("\", System.StringComparison.Ordinal))
             Dim sMessageToWrite As New Core.Logging.QueueMsg(sMessage)
-            lxLogTmp = New Core.Logging.XLogWriter(Process.GetCurrentProcess().GetHashCode().ToString(), sFileName, sDirectory, 100, True)
+            lxLogTmp = New Core.Logging.XLogWriter(System.Diagnostics.Process.GetCurrentProcess().GetHashCode().ToString(), sFileName, sDirectory, 100, True)
             lxLogTmp.WriteMessage(sMessageToWrite)
         Catch ex As Exception
             'Error while logging something. Need to somehow display this message to the user and send it to IR for recording.

@@ -17,11 +17,11 @@ namespace GalraNo.Core
 
         public bool IsDBNull => Value == null || Value is DBNull;
 
-        public bool IsNullOrEmpty => IsDBNull || Convert.ToString(Value, CultureInfo.InvariantCulture).Length == 0;
+        public bool IsNullOrEmpty => IsDBNull || Convert.ToString(Value, CultureInfo.CurrentCulture).Length == 0;
 
         public string GetString()
         {
-            return IsDBNull ? string.Empty : Convert.ToString(Value, CultureInfo.InvariantCulture);
+            return IsDBNull ? string.Empty : Convert.ToString(Value, CultureInfo.CurrentCulture);
         }
 
         public object GetValue()
@@ -36,15 +36,21 @@ namespace GalraNo.Core
 
         public int GetInt32()
         {
-            return Convert.ToInt32(Value, CultureInfo.InvariantCulture);
+            return Convert.ToInt32(Value, CultureInfo.CurrentCulture);
         }
 
-        /// <summary>Zero for null, DBNull or text that is not a number.</summary>
+        /// <summary>Zero for null, DBNull or a value that is not a number.</summary>
         public int GetInt32Safe()
         {
             if (IsDBNull) return 0;
-            if (Value is IConvertible && !(Value is string)) return Convert.ToInt32(Value, CultureInfo.InvariantCulture);
-            return int.TryParse(GetString().Trim(), NumberStyles.Integer, CultureInfo.InvariantCulture, out int result) ? result : 0;
+            try
+            {
+                return Convert.ToInt32(Value, CultureInfo.CurrentCulture);
+            }
+            catch (Exception ex) when (ex is FormatException || ex is InvalidCastException || ex is OverflowException)
+            {
+                return 0;
+            }
         }
 
         public override string ToString()

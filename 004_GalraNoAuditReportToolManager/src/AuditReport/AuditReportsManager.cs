@@ -1,7 +1,7 @@
 using GalraNo.AuditReportTool.Contract.Engine;
 using GalraNo.AuditReportTool.Contract.Manager;
 using GalraNo.AuditReportTool.Model.AuditReport;
-using GalraNo.AuditReportTool.Model.Common.Check;
+using static GalraNo.AuditReportTool.Model.Common.Check;
 using GalraNo.AuditReportTool.Model.Common.Cryptography;
 using GalraNo.AuditReportTool.Model.Core;
 using GalraNo.AuditReportTool.Model.Login;

@@ -1,3 +1,6 @@
 using System.Runtime.CompilerServices;
 
 [assembly: InternalsVisibleTo("GalraNoAuditReportToolDataAccess.Tests")]
+[assembly: InternalsVisibleTo("GalraNoAuditReportToolEngine.Tests")]
+[assembly: InternalsVisibleTo("GalraNoAuditReportToolManager.Tests")]
+[assembly: InternalsVisibleTo("GalraNoAuditReportToolBootStrapper.Tests")]

@@ -3,7 +3,6 @@ namespace GalraNo.AuditReportTool.Engine.AuditReport
     #region
 
     using Model.Common;
-    using Model.Enums;
     using Model.Requests;
     using Model.TimeZones;
     using Model.AuditReport;
@@ -26,8 +25,8 @@ namespace GalraNo.AuditReportTool.Engine.AuditReport
     using Core.Logging;
     using Audit.Cas.Authentication.Models;
     using System.Diagnostics.CodeAnalysis;
-    using AuditAction = Contract.Audit.Common.AuditAction;
-    using DataTrail = Contract.Audit.Common.DataTrail;
+    using AuditAction = global::GalraNo.Contract.Audit.Common.AuditAction;
+    using DataTrail = global::GalraNo.Contract.Audit.Common.DataTrail;
 
     #endregion
 
@@ -223,9 +222,9 @@ namespace GalraNo.AuditReportTool.Engine.AuditReport
                             AuditEvent objAuditEvent = new AuditEvent
                             {
                                 Id = eventAudit.EventId,
-                                CategoryId = (Contract.Audit.Common.AuditCategory)eventAudit.CategoryId,
-                                ActionId = (Contract.Audit.Common.AuditAction)eventAudit.ActionId,
-                                ActionType = (Contract.Audit.Common.ActionType?)eventAudit.AuditData?.ActionType,
+                                CategoryId = (global::GalraNo.Contract.Audit.Common.AuditCategory)eventAudit.CategoryId,
+                                ActionId = (global::GalraNo.Contract.Audit.Common.AuditAction)eventAudit.ActionId,
+                                ActionType = (global::GalraNo.Contract.Audit.Common.ActionType?)eventAudit.AuditData?.ActionType,
                                 SourceProductDescription = eventAudit.Product,
                                 StationId = eventAudit.SourceDeviceId,
                                 EventMessage = eventAudit.Message.Length > 4000 ? eventAudit.Message.Substring(0, 4000) : eventAudit.Message,

@@ -67,7 +67,7 @@ namespace GalraNo.AuditReportTool.Engine.AuditReport
                             result = result.WithMedicalRecordNumber(criteria.QuickSearchInput);
                             break;
 
-                        case QuickSearch.OtherId:
+                        case QuickSearch.OtherIdNumber:
                             result = result.WithOtherIdNumber(criteria.QuickSearchInput);
                             break;
 

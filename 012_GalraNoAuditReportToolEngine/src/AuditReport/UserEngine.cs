@@ -422,9 +422,9 @@ namespace GalraNo.AuditReportTool.Engine.AuditReport
         {
             return Task.Factory.StartNew(() =>
             {
-                // The practice category's database code, used to pick out one item for the sort
+                // The system category's database code, used to pick out one item for the sort
                 // below.
-                string practiceSystemOperations = PermissionCategory.Practice.DatabaseValue();
+                string practiceSystemOperations = PermissionCategory.System.DatabaseValue();
 
                 // The practice item at position 802 is placed first. All other items follow in
                 // description order. The returned list keeps this order.
@@ -460,10 +460,10 @@ namespace GalraNo.AuditReportTool.Engine.AuditReport
 
                 var sequence = new List<UserAccessPermission>();
 
-                // The item type codes S, D and T map to the practice, enterprise and system
+                // The item type codes S, D and T map to the system, document and template
                 // categories. The lookup is done after upper-casing, and any other or blank type
                 // leaves Category null.
-                Dictionary<string, string> categories = new Dictionary<string, string>() { { "S", PermissionCategory.Practice.ToString() }, { "D", PermissionCategory.Enterprise.ToString() }, { "T", PermissionCategory.System.ToString() } };
+                Dictionary<string, string> categories = new Dictionary<string, string>() { { "S", PermissionCategory.System.ToString() }, { "D", PermissionCategory.Document.ToString() }, { "T", PermissionCategory.Template.ToString() } };
 
                 foreach (var entry in securityItems)
                 {
@@ -488,10 +488,10 @@ namespace GalraNo.AuditReportTool.Engine.AuditReport
 
                         // Each right is set when all bits of its flag are present in the
                         // translated level.
-                        p.View = ((int)level & (int)AccessLevel.View) == (int)AccessLevel.View;
+                        p.View = ((int)level & (int)AccessLevel.Read) == (int)AccessLevel.Read;
                         p.Add = ((int)level & (int)AccessLevel.Add) == (int)AccessLevel.Add;
-                        p.Remove = ((int)level & (int)AccessLevel.Remove) == (int)AccessLevel.Remove;
-                        p.Update = ((int)level & (int)AccessLevel.Update) == (int)AccessLevel.Update;
+                        p.Remove = ((int)level & (int)AccessLevel.Delete) == (int)AccessLevel.Delete;
+                        p.Update = ((int)level & (int)AccessLevel.Write) == (int)AccessLevel.Write;
                         p.Print = ((int)level & (int)AccessLevel.Print) == (int)AccessLevel.Print;
                         // Execute requires an operation item and all five low bits (31 =
                         // 1+2+4+8+16) set in the level. A level missing any one of them yields

@@ -1,6 +1,5 @@
 using GalraNo.AuditReportTool.Contract.MemorizedReport;
 using GalraNo.AuditReportTool.Model.MemorizedReport;
-using GalraNo.AuditReportTool.Model.Reports;
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
@@ -8,7 +7,6 @@ using System.Data.SqlClient;
 using System.Linq;
 using System.Reflection;
 using System.Text;
-using GalraNo.AuditReportTool.Utility;
 using GalraNo.AuditReportTool.Model.Utilities;
 using GalraNo.Core.Logging;
 using System.Diagnostics.CodeAnalysis;

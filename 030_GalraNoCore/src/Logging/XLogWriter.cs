@@ -7,6 +7,7 @@ namespace GalraNo.Core.Logging
     /// <summary>
     /// Writes plain text lines: time, level and message. A file grown past maxSizeMB is started anew;
     /// with append off the file is emptied when the writer opens.
+    /// A file name without a folder is put in the given directory.
     /// </summary>
     public class XLogWriter : LogTarget
     {
@@ -21,7 +22,7 @@ namespace GalraNo.Core.Logging
         }
 
         public XLogWriter(string name, string fileName, string directory, int maxSizeMB, bool append)
-            : base(name, string.IsNullOrEmpty(directory) || Path.IsPathRooted(fileName.Replace('\\', Path.DirectorySeparatorChar)) ? fileName : Path.Combine(directory, fileName))
+            : base(name, string.IsNullOrEmpty(directory) || fileName.IndexOfAny(new[] { '\\', '/' }) >= 0 ? fileName : Path.Combine(directory, fileName))
         {
             m_MaxBytes = maxSizeMB * 1024L * 1024L;
             if (!append && File.Exists(FilePath)) File.WriteAllText(FilePath, string.Empty);

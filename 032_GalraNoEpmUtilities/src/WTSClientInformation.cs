@@ -1,0 +1,25 @@
+using System;
+
+namespace GalraNo.Epm.Utilities
+{
+    /// <summary>
+    /// The name of the computer a remote (terminal server) session is shown on; Windows gives it to
+    /// the session as CLIENTNAME. Empty in a local session.
+    /// </summary>
+    public class WTSClientInformation
+    {
+        public WTSClientInformation(object owner)
+        {
+            Owner = owner;
+        }
+
+        public object Owner { get; }
+
+        public string ClientName { get; private set; } = string.Empty;
+
+        public void LoadClientInfo()
+        {
+            ClientName = Environment.GetEnvironmentVariable("CLIENTNAME") ?? string.Empty;
+        }
+    }
+}
