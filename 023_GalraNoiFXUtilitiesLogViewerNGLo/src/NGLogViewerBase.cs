@@ -181,6 +181,7 @@ namespace GalraNo.iFX.Utilities.LogViewer.NGLogViewer
             try
             {
                 NGLogReaderTitle = Path.GetFileName(fileName);
+                _logFileName = fileName;
 
                 // In single-file mode the add and remove buttons are hidden, since the grid shows
                 // one log.
@@ -1973,7 +1974,7 @@ namespace GalraNo.iFX.Utilities.LogViewer.NGLogViewer
             Infragistics.Win.UltraWinGrid.UltraGridColumn ultraGridColumn5 = new Infragistics.Win.UltraWinGrid.UltraGridColumn("fileName");
             Infragistics.Win.UltraWinGrid.UltraGridColumn ultraGridColumn11 = new Infragistics.Win.UltraWinGrid.UltraGridColumn("correlationId");
             Infragistics.Win.Appearance appearance1 = new Infragistics.Win.Appearance();
-            System.ComponentModel.ComponentResourceManager resources = new System.ComponentModel.ComponentResourceManager(typeof(NGLogViewerBase));
+            ToolbarImages resources = new ToolbarImages();
             this.fileDataUltraGrid = new Infragistics.Win.UltraWinGrid.UltraGrid();
             this.fileDataBindingSource = new System.Windows.Forms.BindingSource(this.components);
             this.ultraGridExcelExporter1 = new Infragistics.Win.UltraWinGrid.ExcelExport.UltraGridExcelExporter(this.components);

@@ -1,5 +1,6 @@
-// Stands in for Infragistics UltraWinGrid's controls: UltraGrid on a DataGridView, UltraCombo on
-// a text box with a drop-down DataGridView, their events, and the grid UI element types.
+// Stands in for Infragistics UltraWinGrid's controls: UltraGrid on a DataGridView (with row
+// filtering allowed, a header click lists the column's values to filter by), UltraCombo on a text
+// box with a drop-down DataGridView, their events, and the grid UI element types.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -252,6 +253,7 @@ namespace Infragistics.Win.UltraWinGrid
         internal UltraGridRow RowOf(int index) => index >= 0 && index < rows.Count ? rows[index] : null;
         internal UltraGridCell CellOf(int row, int column) => column >= 0 && RowOf(row) is UltraGridRow r && r.Band.Columns.Exists(cols[column].Key) ? r.Cells[cols[column].Key] : null;
         internal int IndexOf(UltraGridRow row) => row == null ? -1 : rows.IndexOf(row);
+        internal UltraGridColumn ColumnOf(int index) => index >= 0 && index < cols.Count ? cols[index] : null;
 
         internal void Fill(bool showHeaders)
         {
@@ -269,9 +271,12 @@ namespace Infragistics.Win.UltraWinGrid
                 var dc = c.DataType == typeof(bool) ? (DataGridViewColumn)new DataGridViewCheckBoxColumn() : new DataGridViewTextBoxColumn();
                 dc.Name = c.Key; dc.HeaderText = c.Header.Caption; dc.Width = Math.Max(c.Width, 5);
                 dc.ReadOnly = c.CellActivation != Activation.AllowEdit || layout.Override.AllowUpdate == DefaultableBoolean.False;
+                if (c.Header.Appearance != null && c.Header.Appearance.BackColor.A == 255) { view.EnableHeadersVisualStyles = false; dc.HeaderCell.Style.BackColor = c.Header.Appearance.BackColor; }
                 view.Columns.Add(dc);
             }
-            if (cols.Count > 0 && layout.AutoFitStyle != AutoFitStyle.None) view.Columns[cols.Count - 1].AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
+            if (cols.Count > 0 && layout.AutoFitStyle == AutoFitStyle.ResizeAllColumns)
+                foreach (DataGridViewColumn dc in view.Columns) { dc.FillWeight = Math.Max(1, cols[dc.Index].Width); dc.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill; }
+            else if (cols.Count > 0 && layout.AutoFitStyle != AutoFitStyle.None) view.Columns[cols.Count - 1].AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
             Add(grid.Rows, 0);
             view.RowCount = rows.Count;
             foreach (UltraGridRow r in grid.Selected.Rows) { int i = rows.IndexOf(r); if (i >= 0) view.Rows[i].Selected = true; }
@@ -307,6 +312,7 @@ namespace Infragistics.Win.UltraWinGrid
             Controls.Add(view);
             view.CellClick += (s, e) => { var r = rowsView.RowOf(e.RowIndex); if (r == null) return; if (e.ColumnIndex >= 0) ActiveCell = rowsView.CellOf(e.RowIndex, e.ColumnIndex); else ActiveRow = r; };
             view.CellDoubleClick += (s, e) => { var c = rowsView.CellOf(e.RowIndex, e.ColumnIndex); if (c != null) OnDoubleClickCell(c); };
+            view.ColumnHeaderMouseClick += (s, e) => { if (e.Button == MouseButtons.Left) ShowFilterList(rowsView.ColumnOf(e.ColumnIndex)); };
             view.SelectionChanged += (s, e) =>
             {
                 if (filling) return;
@@ -325,6 +331,23 @@ namespace Infragistics.Win.UltraWinGrid
         }
 
         public override ContextMenuStrip ContextMenuStrip { get => base.ContextMenuStrip; set { base.ContextMenuStrip = value; rowsView.View.ContextMenuStrip = value; } }
+
+        /// <summary>
+        /// With row filtering allowed, a header click lists (All) and the column's values; picking
+        /// a value keeps only the rows holding it, (All) clears the column's filter.
+        /// </summary>
+        private void ShowFilterList(UltraGridColumn column)
+        {
+            if (column == null || DisplayLayout.Override.AllowRowFiltering != DefaultableBoolean.True) return;
+            var filter = column.Band.ColumnFilters[column];
+            filterMenu.Items.Clear();
+            filterMenu.Items.Add("(All)", null, (s, e) => filter.FilterConditions.Clear());
+            foreach (var value in column.Band.RootRows.Select(r => Convert.ToString(r.Cells[column].Value, System.Globalization.CultureInfo.CurrentCulture) ?? "").Distinct().OrderBy(v => v))
+                filterMenu.Items.Add(value.Length > 80 ? value.Substring(0, 80) + "..." : value, null, (s, e) => { filter.FilterConditions.Clear(); filter.FilterConditions.Add(FilterComparisionOperator.Equals, value); });
+            filterMenu.Show(rowsView.View, rowsView.View.PointToClient(Cursor.Position));
+        }
+
+        private readonly ContextMenuStrip filterMenu = new ContextMenuStrip();
 
         internal override void RefreshView()
         {

@@ -53,8 +53,8 @@ namespace Infragistics.Win.UltraWinGrid
     /// <summary>Columns the band's rows are ordered by.</summary>
     public class SortedColumnsCollection : List<UltraGridColumn>
     {
-        public void Add(UltraGridColumn column, bool descending) { column.SortIndicator = descending ? SortIndicator.Descending : SortIndicator.Ascending; Add(column); }
-        public new void Clear() { foreach (var c in this) c.SortIndicator = SortIndicator.None; base.Clear(); }
+        public void Add(UltraGridColumn column, bool descending) { column.SortIndicator = descending ? SortIndicator.Descending : SortIndicator.Ascending; if (!Contains(column)) Add(column); }
+        public new void Clear() { foreach (var c in this.ToList()) c.SortIndicator = SortIndicator.None; base.Clear(); }
     }
 
     public class UltraGridOverride
@@ -182,6 +182,7 @@ namespace Infragistics.Win.UltraWinGrid
                 foreach (var c in band.Columns)
                     if (previous.Columns.Exists(c.Key)) c.CopySettings(previous.Columns[c.Key]);
             if (previous != null) { band.ColHeadersVisible = previous.ColHeadersVisible; band.Indentation = previous.Indentation; }
+            if (previous != null) band.SortedColumns.Sort((a, b) => previous.SortedColumns.FindIndex(p => p.Key == a.Key).CompareTo(previous.SortedColumns.FindIndex(p => p.Key == b.Key)));
             foreach (var rel in band.ChildBandColumns)
             {
                 var path = accessors.Concat(new[] { rel }).ToArray();
@@ -347,7 +348,23 @@ namespace Infragistics.Win.UltraWinGrid
         public string Format { get; set; }
         public Activation CellActivation { get; set; }
         public Appearance CellAppearance { get; set; } = new Appearance();
-        public SortIndicator SortIndicator { get; set; }
+        /// <summary>Ascending or Descending sorts the rows by the column (after the columns sorted before); None stops it.</summary>
+        public SortIndicator SortIndicator
+        {
+            get => sortIndicator;
+            set
+            {
+                sortIndicator = value;
+                var sorted = Band?.SortedColumns;
+                if (sorted == null) return;
+                if (value == SortIndicator.None) sorted.Remove(this);
+                else if (!sorted.Contains(this)) sorted.Add(this);
+                if (Band.RootRows == null) return;
+                Band.RootRows.Invalidate();
+                Band.Layout?.Grid?.RefreshView();
+            }
+        }
+        private SortIndicator sortIndicator;
         public ColumnAutoSizeMode AutoSizeMode { get; set; }
         public FilterComparisonType FilterComparisonType { get; set; }
         public FilterOperandStyle FilterOperandStyle { get; set; }
@@ -515,6 +532,7 @@ namespace Infragistics.Win.UltraWinGrid
             return 0;
         }
 
+        internal void Invalidate() => dirty = true;
         public int Count => Current.Count;
         public UltraGridRow this[int index] => Current[index];
         public int IndexOf(UltraGridRow row) => Current.IndexOf(row);

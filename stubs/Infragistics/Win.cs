@@ -185,6 +185,8 @@ namespace Infragistics.Win.Misc
     public class UltraPanel : Panel
     {
         public UltraPanel() { ClientArea = new Panel { Dock = DockStyle.Fill }; Controls.Add(ClientArea); }
+        /// <summary>The client area follows the panel's size at once, layout suspended or not, so controls anchored in it keep their distances.</summary>
+        protected override void OnSizeChanged(EventArgs e) { ClientArea.Size = ClientSize; base.OnSizeChanged(e); }
         public Panel ClientArea { get; }
     }
 }
