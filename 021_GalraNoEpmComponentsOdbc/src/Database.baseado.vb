@@ -18,7 +18,7 @@ Partial Public Class OdbcDatabase
 
 #End Region
 
-  Public Function DBExecDirectAsync(ByVal bInProgress As Boolean, ByVal lHstmt As Integer, ByVal sSQL As String, ByRef sError As String) As Short
+  Public Function DBExecDirectAsync(ByVal bInProgress As Boolean, ByVal lHstmt As Integer, ByVal sSQL As String, ByRef sError As String) As Short Implements IDatabase.DBExecDirectAsync
     SyncLock mobjLock
       OpenConnection()
       mDbCommand.CommandText = sSQL
@@ -26,7 +26,7 @@ Partial Public Class OdbcDatabase
 
   End Function
 
-  Public Function DBExecOne(ByVal sSQL As String, ByRef lRows As Integer, Optional ByVal bAllocateStatement As Boolean = True) As Short
+  Public Function DBExecOne(ByVal sSQL As String, ByRef lRows As Integer, Optional ByVal bAllocateStatement As Boolean = True) As Short Implements IDatabase.DBExecOne
     Const c_DBDEADLOCKMAX As Short = 3
 
     Dim iReturn As Short = -1
@@ -75,7 +75,7 @@ Partial Public Class OdbcDatabase
 
             OpenConnection()
             mDbCommand.CommandText = sSQL
-            If mDbCommand.CommandType = Data.CommandType.Text Then
+            If mDbCommand.CommandType = System.Data.CommandType.Text Then
               'MM-196
               mDbCommand.Prepare()
             End If
@@ -152,7 +152,7 @@ Partial Public Class OdbcDatabase
   End Function
 
 
-  Public Function DBFormat(ByVal sItem As String, ByVal iType As TransTypeFormat, ByVal bSwitch As Boolean) As String
+  Public Function DBFormat(ByVal sItem As String, ByVal iType As TransTypeFormat, ByVal bSwitch As Boolean) As String Implements IDatabase.DBFormat
     Return FormatBase(sItem, iType, bSwitch)
 
   End Function
@@ -163,7 +163,7 @@ Partial Public Class OdbcDatabase
   ''' char 4. For example, "CT_abc" gives type CT and table "abc". If there is no match, the code
   ''' value itself is returned.
   ''' </summary>
-  Public Function DBGetCodeFileDesc(ByVal sCodeListFile As String, ByVal sCodeValue As String, ByVal iFormat As Short, Optional ByVal vDelim As Object = Nothing) As String
+  Public Function DBGetCodeFileDesc(ByVal sCodeListFile As String, ByVal sCodeValue As String, ByVal iFormat As Short, Optional ByVal vDelim As Object = Nothing) As String Implements IDatabase.DBGetCodeFileDesc
     Dim lTempCol, lTempBWII As Long
     Dim iColumn As Short
     Dim iNumCols As Short
@@ -272,7 +272,7 @@ Partial Public Class OdbcDatabase
     moTrans = Nothing
   End Function
 
-  Public Function DBGetCodeTableAttribute1(ByVal sCodeType As String, ByVal sCodeValue As String) As String
+  Public Function DBGetCodeTableAttribute1(ByVal sCodeType As String, ByVal sCodeValue As String) As String Implements IDatabase.DBGetCodeTableAttribute1
     Dim lTempCol As Integer
     Dim lTempBWII As Integer
 
@@ -294,7 +294,7 @@ Partial Public Class OdbcDatabase
     End If
   End Function
 
-  Public Function DBGetDateTime(ByVal sFormat As String) As String
+  Public Function DBGetDateTime(ByVal sFormat As String) As String Implements IDatabase.DBGetDateTime
     Dim sSQL As String = String.Empty
     Dim iHstmt As Integer
     Dim lRetCode As Short = -1
@@ -364,7 +364,7 @@ Partial Public Class OdbcDatabase
           lRetCode = DBExecDirect(iHstmt, sSQL, "DBGetDateTime SQlExecDirect sSQL = " & sSQL)
 
           ' Get the results from this query.  Should only be 1 row.
-          If mDbCommand.CommandType = Data.CommandType.Text Then
+          If mDbCommand.CommandType = System.Data.CommandType.Text Then
             'MM-189 & MM-488
             mDbCommand.Prepare()
           End If

@@ -6,8 +6,7 @@ Imports System.Runtime.Remoting.Activation
 Imports System.Data.SqlClient
 Imports GalraNo.Epm.Components.Misc
 
-<Microsoft.VisualBasic.ComClass(Database.ClassId, Database.InterfaceId, Database.EventsId), _
-System.Runtime.InteropServices.ClassInterface(System.Runtime.InteropServices.ClassInterfaceType.None)> _
+<Microsoft.VisualBasic.ComClass(Database.ClassId, Database.InterfaceId, Database.EventsId)> _
 Public Class Database
     Inherits MarshalByRefObject
 
@@ -156,6 +155,12 @@ Public Class Database
     End Property
 
     Public ReadOnly Property DBMS() As DBMSList
+        Get
+            Return moDB.DBMS
+        End Get
+    End Property
+
+    Public ReadOnly Property DatabaseKind() As DBMSList
         Get
             Return moDB.DBMS
         End Get

@@ -9,47 +9,6 @@ Imports System.Collections.Concurrent
 Partial Public Class OdbcDatabase
    Implements IDatabase
 
-   Private mcMisc As GalraNo.Epm.Components.Misc.MITAREXMisc
-   Private macConstants() As NGEPMCDBConstants
-   Private msSaveLastSQL As String
-   Private msDBName As String
-   Private _dbms As DBMSList
-   Private msDBServer As String
-   Private Shared mlCTTimer As Integer
-   Private Shared mlMLTimer As Integer
-   Private mbReportServer As Boolean
-   Private msAppBuild As String
-   Private mobjLock As Object
-   Private mcolDBColumns As GalraNo.Epm.Collections.ValueKeyCollection
-   Private mDbCommand As System.Data.SqlClient.SqlCommand
-   Private mDbReader As Object
-   Private mDbTransaction As Object
-
-   ''' <summary>
-   ''' Caches shared by all instances. Each index entry holds a name and a 1-based start..end range
-   ''' of records in the matching array.
-   ''' </summary>
-   Private Shared masCodeTables(,) As String
-   Private Shared matCTIndex() As MasterIndexType
-   Private Shared masMasterLists(,) As String
-   Private Shared matMLIndex() As MasterIndexType
-
-   Private meConnectionID As ConnectionType
-   Private Const TIMESTAMP_INIT As String = "INIT"
-   Private moParent As Database
-   ''' <summary>
-   ''' Timestamp seen at the last reload, shared across instances.
-   ''' </summary>
-   Private Shared msSaveTSCT, msSaveTSML As String
-   Private Shared gobjSyncML As Object
-   Private Shared gobjSyncCT As Object
-
-   ''' <summary>
-   ''' Server and database the shared caches were last initialized for.
-   ''' </summary>
-   Private Shared gsServer As String
-   Private Shared gsDBName As String
-
    ''' <summary>
    ''' Reloads cached code tables or master lists when their timestamp row changes. Returns -1 when
    ''' throttled or unchanged; otherwise it returns the DBGetTimeStamp result.

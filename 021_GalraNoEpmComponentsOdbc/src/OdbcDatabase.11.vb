@@ -5,7 +5,7 @@ Imports GalraNo.Epm.Components.VB6
 Partial Public Class OdbcDatabase
 	Implements IDatabase
 	
-    Public Function DBTransSingle(ByVal oTrans() As Object, ByRef cTrans As MITAREXTransType, Optional ByRef abBinOut As Object = Nothing) As Short
+    Public Function DBTransSingle(ByVal oTrans() As Object, ByRef cTrans As MITAREXTransType, Optional ByRef abBinOut As Object = Nothing) As Short Implements IDatabase.DBTransSingle
         Dim RowCnt As Integer
         Dim wrkstr As String
         Dim dbtr As Short
@@ -282,7 +282,7 @@ Partial Public Class OdbcDatabase
 
     End Function
 
-	Public Function DBTransText(ByVal oTrans As Object, ByRef cTrans As MITAREXTransType) As Short
+	Public Function DBTransText(ByVal oTrans As Object, ByRef cTrans As MITAREXTransType) As Short Implements IDatabase.DBTransText
 		
 		If moParent.IsDistributed AndAlso Not moParent.IsServerSide Then
 			Try
@@ -503,7 +503,7 @@ NonRemoteProcess:
 	'
 	' Parameters: in - bMode (true = starting a database process, false = ending)
 	'********************************************************************************
-	Public Sub DBMousePointer(ByVal bMode As Boolean, ByVal iSavePointer As Integer)
+	Public Sub DBMousePointer(ByVal bMode As Boolean, ByVal iSavePointer As Integer) Implements IDatabase.DBMousePointer
 		On Error Resume Next
 		
 		If gbShowDBMousePointer Then

@@ -23,7 +23,7 @@ Partial Public Class OdbcDatabase
 	''' <returns>String Counter value</returns>
 	''' <remarks></remarks>
 	Public Function DBCounter(ByVal eType As CounterType, ByVal sMode As CounterMode, _
-	Optional ByVal sUpdateValue As String = "", Optional ByRef bExecFlag As Boolean = False) As String
+	Optional ByVal sUpdateValue As String = "", Optional ByRef bExecFlag As Boolean = False) As String Implements IDatabase.DBCounter
 		'******************************************************************
 		'	Description: Creates Encounter #, Med Rec #, Account #, Group
 		'   control #, etc.
@@ -404,7 +404,7 @@ ErrorHandler:
 	End Function
 
 
-	Function GetTempFilePath() As String
+	Function GetTempFilePath() As String Implements IDatabase.GetTempFilePath
 		Dim sString As New VB6Helper.FixedLengthString(255)
 		Dim r As Integer
 
@@ -419,7 +419,7 @@ ErrorHandler:
 	''' Windows uses only the first three characters of the prefix. With 0 as the unique value it
 	''' creates the empty file on disk, so every call leaves a new file behind.
 	''' </summary>
-	Function GetTempFile() As String
+	Function GetTempFile() As String Implements IDatabase.GetTempFile
 		Dim sPath As New VB6Helper.FixedLengthString(255)
 		Dim sFile As New VB6Helper.FixedLengthString(255)
 		Dim r As Integer
@@ -433,7 +433,7 @@ ErrorHandler:
 		GetTempFile = Trim$(Left$(sFile.Value, InStr(sFile.Value, vbNullChar) - 1))
 	End Function
 
-	Function GetTempDir() As String
+	Function GetTempDir() As String Implements IDatabase.GetTempDir
 		Dim sString As New VB6Helper.FixedLengthString(255)
 		Dim r As Integer
 
@@ -442,7 +442,7 @@ ErrorHandler:
 		GetTempDir = Trim$(Left$(sString.Value, InStr(sString.Value, vbNullChar) - 1))
 	End Function
 
-	Function GetWinDir() As String
+	Function GetWinDir() As String Implements IDatabase.GetWinDir
 		Dim sString As New VB6Helper.FixedLengthString(255)
 		Dim r As Integer
 

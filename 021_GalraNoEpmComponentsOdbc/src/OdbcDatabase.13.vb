@@ -1,7 +1,7 @@
 Imports GalraNo.Data
 
 Partial Public Class OdbcDatabase
-	Inherits IDatabase
+	Implements IDatabase
 
 
 #Region " Helper Functions "
@@ -14,7 +14,7 @@ Partial Public Class OdbcDatabase
 	''' for a failed UNC copy, a failed unzip or a trapped error, and otherwise the code from the
 	''' select.
 	''' </summary>
-	Public Function DBReadBinary(sImageID As String, ByRef sFile As String, Optional bCacheInd As Boolean = False, Optional bSkipCache As Boolean = False, Optional sImageType As String = "") As Short
+	Public Function DBReadBinary(sImageID As String, ByRef sFile As String, Optional bCacheInd As Boolean = False, Optional bSkipCache As Boolean = False, Optional sImageType As String = "") As Short Implements IDatabase.DBReadBinary
 		Dim oTrans As MITAREXTransType = New MITAREXTransType
 		Dim sModifyTimestamp As String = String.Empty
 		Dim sCacheFile As String = String.Empty
@@ -244,7 +244,7 @@ ErrHandler:
 	''' This overload returns the image in memory and deletes its working file. It always reads from
 	''' the database and never checks the cache.
 	''' </summary>
-	Public Function DBReadBinary(sImageID As String, ByRef outputStream As System.IO.MemoryStream) As Short
+	Public Function DBReadBinary(sImageID As String, ByRef outputStream As System.IO.MemoryStream) As Short Implements IDatabase.DBReadBinary
 		Dim oTrans As MITAREXTransType = New MITAREXTransType
 		Dim sModifyTimestamp As String = String.Empty
 		Dim sLookupID As String = String.Empty
@@ -522,7 +522,7 @@ ErrHandler:
 	End Function
 
 #End Region
-	Public Function DBDeleteBinary(sImageID As String) As Short
+	Public Function DBDeleteBinary(sImageID As String) As Short Implements IDatabase.DBDeleteBinary
 		Dim oTrans As New MITAREXTransType
 		Dim sModifyTimestamp As String = String.Empty
 		Dim sFileExt As String = String.Empty

@@ -23,7 +23,7 @@ Partial Public Class OdbcDatabase
 #End Region
 
 
-    Public Function DBExecStoredProcedure(ByVal lHstmt As Integer, ByVal cProcedure As MITAREXProcedure, ByVal Optional bResultSet As Boolean = False) As Short
+    Public Function DBExecStoredProcedure(ByVal lHstmt As Integer, ByVal cProcedure As MITAREXProcedure, ByVal Optional bResultSet As Boolean = False) As Short Implements IDatabase.DBExecStoredProcedure
         If moParent.IsDistributed Then
             If Not moParent.IsServerSide Then
                 Return moParent.RemoteDB.DBExecStoredProcedure(lHstmt, cProcedure, bResultSet)
@@ -349,7 +349,7 @@ Partial Public Class OdbcDatabase
     End Function
 
 
-    Public Sub ProcessProcedureParms(ByVal cProcedure As MITAREXProcedure)
+    Public Sub ProcessProcedureParms(ByVal cProcedure As MITAREXProcedure) Implements IDatabase.ProcessProcedureParms
 
         If moParent.IsDistributed Then
             If Not moParent.IsServerSide Then

@@ -111,7 +111,7 @@ Partial Public Class OdbcDatabase
         Dim objOwner As MITAREXProcedureParm
         Dim objDBIndex As MITAREXIndex
         Dim lStartIndex As Short
-        Dim row As Data.Common.DbParameter
+        Dim row As System.Data.Common.DbParameter
         Dim sParmName As String
 
         Const MAX_PROC_DESIG_LEN As Short = 50
@@ -255,7 +255,7 @@ ErrorHandler:
 
 #Region "Special Functions for the Combo Plus and Fund Control from ngODBC.bas"
 
-    Public Function DBBuildMultiSelectSQL(ByVal sColumn As String, ByVal oCtrl As Object, ByVal iKeyColumn As Short) As String
+    Public Function DBBuildMultiSelectSQL(ByVal sColumn As String, ByVal oCtrl As Object, ByVal iKeyColumn As Short) As String Implements IDatabase.DBBuildMultiSelectSQL
 
         Dim iCount As Integer
         Dim bAllSelected As Boolean
@@ -520,7 +520,7 @@ ErrorHandler:
         GetShortName = Left(fs.Value, InStr(1, fs.Value, vbNullChar) - 1)
     End Function
 
-    Public Function CheckValidCache() As Boolean
+    Public Function CheckValidCache() As Boolean Implements IDatabase.CheckValidCache
 
         Dim uTrans As New MITAREXTransTSType
         Dim iStatus As Short

@@ -445,7 +445,7 @@ ErrorHandler:
     ''' <summary>
     ''' Oracle concatenates strings with ||, and SQL Server with +.
     ''' </summary>
-    Public Function GetDBConcat() As String
+    Public Function GetDBConcat() As String Implements IDatabase.GetDBConcat
         If DatabaseKind = DBMSList.ngOracle Then
             GetDBConcat = " || "
         Else
@@ -457,7 +457,7 @@ ErrorHandler:
     ''' Builds the remainder expression. For example, a and 7 give " MOD(a,7) " on Oracle and " a %
     ''' 7 " otherwise.
     ''' </summary>
-    Public Function GetDBMod(ByVal sDividend As String, ByVal sDivisor As String) As String
+    Public Function GetDBMod(ByVal sDividend As String, ByVal sDivisor As String) As String Implements IDatabase.GetDBMod
 
         If DatabaseKind = DBMSList.ngOracle Then
             GetDBMod = " MOD(" & sDividend & "," & sDivisor & ") "
@@ -469,7 +469,7 @@ ErrorHandler:
     End Function
 
     Public Function GetDBConvert(ByVal sColName As String, _
-           ByVal sToDataType As String, Optional ByVal sDateFormat As String = "") As String
+           ByVal sToDataType As String, Optional ByVal sDateFormat As String = "") As String Implements IDatabase.GetDBConvert
 
 
         GetDBConvert = String.Empty
@@ -536,7 +536,7 @@ ErrorHandler:
     End Function
 
     Public Function GetDBDateDiff(ByVal sDatePart As String, _
-        ByVal sStartDate As String, ByVal sEndDate As String, Optional ByVal sFormat As String = "") As Object
+        ByVal sStartDate As String, ByVal sEndDate As String, Optional ByVal sFormat As String = "") As Object Implements IDatabase.GetDBDateDiff
 
         On Error GoTo Error_Handler
 

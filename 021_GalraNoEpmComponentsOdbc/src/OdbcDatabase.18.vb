@@ -69,7 +69,7 @@ LocalError:
 	''' SQL Server needs user scalar functions qualified by schema, so "fn" becomes "dbo.fn"; Oracle
 	''' takes the bare name.
 	''' </summary>
-	Public Function GetDBFunctionCall(ByVal sFunctionName As String) As String
+	Public Function GetDBFunctionCall(ByVal sFunctionName As String) As String Implements IDatabase.GetDBFunctionCall
 		If DatabaseKind = DBMSList.ngOracle Then
 			GetDBFunctionCall = sFunctionName
 		Else
@@ -77,7 +77,7 @@ LocalError:
 		End If
 	End Function
 
-	Public Function GetDBTopLimit(ePref As PreferenceKeyID) As String
+	Public Function GetDBTopLimit(ePref As PreferenceKeyID) As String Implements IDatabase.GetDBTopLimit
 		'Returns DB-specific syntax used to return only the first n rows in a select statement.  For example, SQL Server utilizes 'SELECT TOP 10 <columns> from <table', whereas Oracle uses 'SELECT <columns> FROM <table> WHERE rownum < 11'.
 		'This function returns only the top-limit syntax for the supported DB
 		Dim sTopLimitText As String
@@ -177,7 +177,7 @@ LocalError:
 		mcMisc.MMErrorMsg((Err()), TypeName(Me), "GetDBDateAddCol")
 	End Function
 
-	Public Function GetLoggedOnEPMUsersCount() As Integer
+	Public Function GetLoggedOnEPMUsersCount() As Integer Implements IDatabase.GetLoggedOnEPMUsersCount
 		'This function returns the current number of connected users using the EPM application.  For Oracle, it returns the number of users using GalraNo software only.  In SQL Server you cannot do this and so a filtering on program_name is done to return any user registering themselves as 'GalraNo EPM %' in the conection string and then looking in master.dbo.sysprocesses to get the count, grouped on hostname.  This is a workaround for NT Authentication (and currently Named Pipes), but does leave out any legacy connections (Visual Basic - write to SQL), but ensures that those currently connected using an apploication connection string are only returned.
 		Dim oTrans As MITAREXTransType
 		Dim ayList(,) As String
@@ -237,7 +237,7 @@ LocalError:
 
 	End Function
 
-    Public Function GetDBIsBlankOrNull(sColumnName As String) As String
+    Public Function GetDBIsBlankOrNull(sColumnName As String) As String Implements IDatabase.GetDBIsBlankOrNull
         'Returns a dbms-specific 'where' condition to return a set where a particular column is blank or null
         Dim sWhereCondition As String = String.Empty
         If DatabaseKind = DBMSList.ngOracle Then
@@ -260,7 +260,7 @@ LocalError:
         GetDBIsNotBlankOrNull = sWhereCondition
     End Function
 
-    Public Function GetSysInfoValue(sColumn As String) As String
+    Public Function GetSysInfoValue(sColumn As String) As String Implements IDatabase.GetSysInfoValue
         '
         'Returns value for requested column from sys_info table
         '
@@ -347,7 +347,7 @@ LocalError:
 		End If
 	End Function
 
-	Public Function GetCacheKey(sImageTable As String, sKeyColName As String, sImageId As String) As String
+	Public Function GetCacheKey(sImageTable As String, sKeyColName As String, sImageId As String) As String Implements IDatabase.GetCacheKey
 		Dim sTimeStamp As String = String.Empty
 		Dim sUpdateDate As String = String.Empty
 		Dim sUpdateTime As String = String.Empty
@@ -382,7 +382,7 @@ LocalError:
         RaiseError(Err())
     End Function
 
-	Public Function GetDBFieldIsStringOrNull(sField As String, sValue As String) As String
+	Public Function GetDBFieldIsStringOrNull(sField As String, sValue As String) As String Implements IDatabase.GetDBFieldIsStringOrNull
 		'Returns a formatted string for Oracle and a non-formatted string for SQL Server to deal with Oracle's inabilty to properly query if a column is blank.
 		If DatabaseKind = DBMSList.ngOracle Then
 			' In Visual Basic an empty string equals Nothing, so both become IS NULL, which
@@ -398,7 +398,7 @@ LocalError:
 		End If
 	End Function
 
-    Public Function Attempt(iResultCode As Short, sError As String, iCritical As Short) As Short
+    Public Function Attempt(iResultCode As Short, sError As String, iCritical As Short) As Short Implements IDatabase.Attempt
         ' Always returns 0, whatever the arguments.
         Return 0
     End Function

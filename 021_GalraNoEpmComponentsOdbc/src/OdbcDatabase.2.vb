@@ -12,7 +12,7 @@ Imports GalraNo.Epm.Components.Misc
 Imports GalraNo.Shared.CopyFile
 
 Partial Public Class OdbcDatabase
-    Inherits IDatabase
+    Implements IDatabase
 
     '// before Connecting.  If DBSysError = TRUE then DBLastSQL will equal
     '// this 'most recently executed DBMS statement'.
@@ -36,7 +36,7 @@ Partial Public Class OdbcDatabase
     ''' builds a new writer and process instance. Setting False only clears the flag and does
     ''' not stop the logger.
     ''' </summary>
-    Public Property LogSQLtoFile As Boolean
+    Public Property LogSQLtoFile As Boolean Implements IDatabase.LogSQLtoFile
         Get
             Return gbLogSQLtoFile
         End Get
@@ -56,13 +56,13 @@ Partial Public Class OdbcDatabase
         End Set
     End Property
 
-    Public ReadOnly Property LastExecManyErrorIndex As Short
+    Public ReadOnly Property LastExecManyErrorIndex As Short Implements IDatabase.LastExecManyErrorIndex
         Get
             Return miLastExecManyErrorIndex
         End Get
     End Property
 
-    Public ReadOnly Property DBName As String
+    Public ReadOnly Property DBName As String Implements IDatabase.DBName
         Get
             ' When the parent is distributed and this is the client side, the value is read
             ' from the remote database. Any failure switches the parent to local mode and
@@ -80,7 +80,7 @@ Partial Public Class OdbcDatabase
         End Get
     End Property
 
-    Public ReadOnly Property DBMSVersion As String
+    Public ReadOnly Property DBMSVersion As String Implements IDatabase.DBMSVersion
         Get
             ' Remote-first with local fallback as in DBName; the error first goes through
             ' CheckRemotingException.
@@ -97,7 +97,7 @@ Partial Public Class OdbcDatabase
             Return msDBMSVersion
         End Get
     End Property
-    Public ReadOnly Property DBMSName As String
+    Public ReadOnly Property DBMSName As String Implements IDatabase.DBMSName
         Get
             ' Remote-first with local fallback, as in DBMSVersion.
             If moParent.IsDistributed AndAlso (Not moParent.IsServerSide) Then
@@ -114,7 +114,7 @@ Partial Public Class OdbcDatabase
         End Get
     End Property
 
-    Public ReadOnly Property DatabaseKind As DBMSList
+    Public ReadOnly Property DatabaseKind As DBMSList Implements IDatabase.DBMS
         Get
             ' Remote-first with local fallback, as in DBMSVersion. Locally this is whatever
             ' DBConnect cached in _dbms.
@@ -132,7 +132,7 @@ Partial Public Class OdbcDatabase
         End Get
     End Property
 
-    Public Property ApptNbrLastModified As String
+    Public Property ApptNbrLastModified As String Implements IDatabase.ApptNbrLastModified
         Get
             Return msApptNbrLastModified
         End Get
@@ -141,7 +141,7 @@ Partial Public Class OdbcDatabase
         End Set
     End Property
 
-    Public Property BatchNbrLastModified As String
+    Public Property BatchNbrLastModified As String Implements IDatabase.BatchNbrLastModified
         Get
             Return msBatchNbrLastModified
         End Get
@@ -150,7 +150,7 @@ Partial Public Class OdbcDatabase
         End Set
     End Property
 
-    Public Property DocumentNbrLastModified As String
+    Public Property DocumentNbrLastModified As String Implements IDatabase.DocumentNbrLastModified
         Get
             Return msDocumentNbrLastModified
         End Get
@@ -159,7 +159,7 @@ Partial Public Class OdbcDatabase
         End Set
     End Property
 
-    Public ReadOnly Property DBServer() As String
+    Public ReadOnly Property DBServer() As String Implements IDatabase.DBServer
         Get
             ' Remote-first with local fallback, as in DBMSVersion. Locally this is the
             ' listener or server name resolved by DBConnect.
@@ -177,19 +177,19 @@ Partial Public Class OdbcDatabase
         End Get
     End Property
 
-    Public ReadOnly Property DBProcessing As Boolean
+    Public ReadOnly Property DBProcessing As Boolean Implements IDatabase.DBProcessing
         Get
             Return gbDBProcessing
         End Get
     End Property
-    Public ReadOnly Property DBSubsetMode As Boolean
+    Public ReadOnly Property DBSubsetMode As Boolean Implements IDatabase.DBSubsetMode
         Get
             DBSubsetMode = gbDBSubsetMode
         End Get
     End Property
 
 
-    Public ReadOnly Property TimeStampUser As Boolean
+    Public ReadOnly Property TimeStampUser As Boolean Implements IDatabase.TimeStampUser
         Get
             Return gsTSUser
         End Get
@@ -199,7 +199,7 @@ Partial Public Class OdbcDatabase
     ''' <summary>
     ''' Backed by a Short: True is stored as -1, and any non-zero value reads back as True.
     ''' </summary>
-    Public Property LogoutBypassFlag As Boolean
+    Public Property LogoutBypassFlag As Boolean Implements IDatabase.LogoutBypassFlag
         Get
             Return gbLogoutBypassFlag <> 0
         End Get
@@ -208,7 +208,7 @@ Partial Public Class OdbcDatabase
         End Set
     End Property
 
-    Public Property EnableAutoCommit As Boolean
+    Public Property EnableAutoCommit As Boolean Implements IDatabase.EnableAutoCommit
         Get
             Return mbEnableAutoCommit
         End Get
@@ -217,7 +217,7 @@ Partial Public Class OdbcDatabase
         End Set
     End Property
 
-    Public Property ShowDBMousePointer As Boolean
+    Public Property ShowDBMousePointer As Boolean Implements IDatabase.ShowDBMousePointer
         Get
             Return gbShowDBMousePointer
         End Get
@@ -226,26 +226,26 @@ Partial Public Class OdbcDatabase
         End Set
     End Property
 
-    Public WriteOnly Property PreActionSelectedCount() As Short
+    Public WriteOnly Property PreActionSelectedCount() As Short Implements IDatabase.PreActionSelectedCount
         Set(piCount As Short)
             miPreActionSelectedCount = piCount
         End Set
     End Property
 
 
-    Public ReadOnly Property LastSQL() As String
+    Public ReadOnly Property LastSQL() As String Implements IDatabase.LastSQL
         Get
             Return DBGetNativeSQL(msSaveLastSQL)
         End Get
     End Property
 
-    Public ReadOnly Property LastSQLError() As String
+    Public ReadOnly Property LastSQLError() As String Implements IDatabase.LastSQLError
         Get
             Return msError
         End Get
     End Property
 
-    Public Property MMMisc() As MITAREXMisc
+    Public Property MMMisc() As MITAREXMisc Implements IDatabase.MMMisc
         Get
             MMMisc = mcMisc
         End Get
@@ -255,13 +255,13 @@ Partial Public Class OdbcDatabase
     End Property
 
 
-    Public WriteOnly Property MMApp() As Object
+    Public WriteOnly Property MMApp() As Object Implements IDatabase.MMApp
         Set(obj As Object)
             mcApp = obj
         End Set
     End Property
 
-    Public Property mmTSEnableFlag() As Boolean
+    Public Property mmTSEnableFlag() As Boolean Implements IDatabase.mmTSEnableFlag
         Get
             mmTSEnableFlag = gbTSEnableFlag
         End Get
@@ -270,19 +270,19 @@ Partial Public Class OdbcDatabase
         End Set
     End Property
 
-    Public ReadOnly Property mmComboDeselectText() As String
+    Public ReadOnly Property mmComboDeselectText() As String Implements IDatabase.mmComboDeselectText
         Get
             Return ngComboDeselectItem
         End Get
     End Property
 
-    Public ReadOnly Property mmTempFilePrefix() As String
+    Public ReadOnly Property mmTempFilePrefix() As String Implements IDatabase.mmTempFilePrefix
         Get
             Return ngNonCacheTempFilePrefix
         End Get
     End Property
 
-    Public ReadOnly Property mmDBMaxControls() As Short
+    Public ReadOnly Property mmDBMaxControls() As Short Implements IDatabase.mmDBMaxControls
         Get
             Return 450
         End Get
@@ -297,57 +297,57 @@ Partial Public Class OdbcDatabase
         End Get
     End Property
 
-    Public ReadOnly Property mmTimestampInit() As String
+    Public ReadOnly Property mmTimestampInit() As String Implements IDatabase.mmTimestampInit
         Get
             Return TIMESTAMP_INIT
         End Get
     End Property
 
-    Public ReadOnly Property mmTimestampNone() As String
+    Public ReadOnly Property mmTimestampNone() As String Implements IDatabase.mmTimestampNone
         Get
             Return TIMESTAMP_NONE
         End Get
     End Property
 
-    Public ReadOnly Property mmUseSQL() As Short
+    Public ReadOnly Property mmUseSQL() As Short Implements IDatabase.mmUseSQL
         Get
             Return 2
         End Get
     End Property
 
-    Public ReadOnly Property ngErrorSP() As Short
+    Public ReadOnly Property ngErrorSP() As Short Implements IDatabase.ngErrorSP
         Get
             Return 30000
         End Get
     End Property
 
-    Public ReadOnly Property ngSQLStillExecuting() As Short
+    Public ReadOnly Property ngSQLStillExecuting() As Short Implements IDatabase.ngSQLStillExecuting
         Get
             Return 2
         End Get
     End Property
 
-    Public ReadOnly Property mmErrorDupeKey() As Short
+    Public ReadOnly Property mmErrorDupeKey() As Short Implements IDatabase.mmErrorDupeKey
         Get
             Return 9
         End Get     '// business logic error code, not database specific
     End Property
 
-    Public ReadOnly Property mmErrorTimestamp() As Short
+    Public ReadOnly Property mmErrorTimestamp() As Short Implements IDatabase.mmErrorTimestamp
         Get
             Return -1500
         End Get
     End Property
 
 
-    Public ReadOnly Property mmErrorDeadlock() As Short
+    Public ReadOnly Property mmErrorDeadlock() As Short Implements IDatabase.mmErrorDeadlock
         Get
             ' 1205 is the SQL Server error number for a transaction chosen as deadlock victim.
             Return 1205
         End Get     '// database specific
     End Property
 
-    Public ReadOnly Property mmDBSysSkipMaxLen() As Short
+    Public ReadOnly Property mmDBSysSkipMaxLen() As Short Implements IDatabase.mmDBSysSkipMaxLen
         Get
             Return 10
         End Get
@@ -355,14 +355,14 @@ Partial Public Class OdbcDatabase
 
 
     '+++ VB/Rig Skip +++
-    Public ReadOnly Property mmSQLFunctionNow() As String
+    Public ReadOnly Property mmSQLFunctionNow() As String Implements IDatabase.mmSQLFunctionNow
         Get
             ' For Oracle, DBCheckSQL rewrites this function call to sysdate.
             Return "getdate()"
         End Get
     End Property
 
-    Public Property ReportServer As Boolean
+    Public Property ReportServer As Boolean Implements IDatabase.ReportServer
         Get
             Return mbReportServer
         End Get
@@ -371,7 +371,7 @@ Partial Public Class OdbcDatabase
         End Set
     End Property
 
-    Public Property ReportServerSite As Boolean
+    Public Property ReportServerSite As Boolean Implements IDatabase.ReportServerSite
         Get
             Return mbReportServerSite
         End Get
@@ -381,7 +381,7 @@ Partial Public Class OdbcDatabase
     End Property
 
 
-    Public Property SourceApp() As SourceApplication
+    Public Property SourceApp() As SourceApplication Implements IDatabase.SourceApp
         Get
             Return geSourceApp
         End Get
@@ -390,7 +390,7 @@ Partial Public Class OdbcDatabase
         End Set
     End Property
 
-    Public Property Async() As Boolean
+    Public Property Async() As Boolean Implements IDatabase.Async
         Get
             Return mbAsync
         End Get
@@ -399,13 +399,13 @@ Partial Public Class OdbcDatabase
         End Set
     End Property
 
-    Public WriteOnly Property AppBuild As String
+    Public WriteOnly Property AppBuild As String Implements IDatabase.AppBuild
         Set(value As String)
             msAppBuild = value
         End Set
     End Property
 
-    Public WriteOnly Property AppName As String
+    Public WriteOnly Property AppName As String Implements IDatabase.AppName
         Set(value As String)
             msAppName = value
         End Set
@@ -415,7 +415,7 @@ Partial Public Class OdbcDatabase
     ''' Henv and ConnectionHandle read and write the macConstants slot chosen by meConnectionID,
     ''' so changing meConnectionID changes which connection they refer to.
     ''' </summary>
-    Public Property Henv As Integer
+    Public Property Henv As Integer Implements IDatabase.Henv
         Get
             Return macConstants(meConnectionID).Henv
         End Get
@@ -424,7 +424,7 @@ Partial Public Class OdbcDatabase
         End Set
     End Property
 
-    Public Property ConnectionHandle As Integer
+    Public Property ConnectionHandle As Integer Implements IDatabase.Hdbc
         Get
             Return macConstants(meConnectionID).Hdbc
         End Get
@@ -448,7 +448,7 @@ Partial Public Class OdbcDatabase
 
     End Function
 
-    Public Function DBCheckSQL(sSQL As String) As String
+    Public Function DBCheckSQL(sSQL As String) As String Implements IDatabase.DBCheckSQL
         ' Check and change Sybase SQL to Oracle equivalent
         Dim sl, iStart As Short
         Dim lblString As String = String.Empty
@@ -629,7 +629,7 @@ Partial Public Class OdbcDatabase
     ''' Fills the ByRef DSN, user and password from section Source1 of the INI file in the
     ''' Windows directory. Errors are passed to RaiseError rather than returned.
     ''' </summary>
-    Public Function GetConnectionData(ByRef sDSN As String, ByRef sUserID As String, ByRef sPassword As String) As Short
+    Public Function GetConnectionData(ByRef sDSN As String, ByRef sUserID As String, ByRef sPassword As String) As Short Implements IDatabase.GetConnectionData
         Dim sConnections As String = String.Empty
         Dim sBuf As New VB6Helper.FixedLengthString(255)
 

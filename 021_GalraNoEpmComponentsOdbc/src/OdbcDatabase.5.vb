@@ -20,7 +20,7 @@ Partial Public Class OdbcDatabase
     ''' Returns a unique ID value prefixed with the key ID
     ''' </summary>
     ''' <returns>ID value</returns>
-    Public Function DBGetKey2(ByVal sKeyID As String) As String
+    Public Function DBGetKey2(ByVal sKeyID As String) As String Implements IDatabase.DBGetKey2
 
         Dim sID As String = String.Empty
         Dim sBaseValue As String = String.Empty
@@ -123,7 +123,7 @@ Partial Public Class OdbcDatabase
     ''' Returns the index of the specified code key in the master list of the given type
     ''' </summary>
     ''' <returns>Index, or 0 if not found</returns>
-    Public Function DBGetMasterIndex(ByVal sCodeKey As String, ByVal sTableType As String) As Short
+    Public Function DBGetMasterIndex(ByVal sCodeKey As String, ByVal sTableType As String) As Short Implements IDatabase.DBGetMasterIndex
         Dim iCtr As Short
         Dim sKey As String
         Dim sType As String
@@ -168,7 +168,7 @@ Partial Public Class OdbcDatabase
     ''' Returns the statement that is to be executed
     ''' </summary>
     ''' <returns>statement</returns>
-    Public Function DBGetNativeSQL(ByVal sInput As String) As String
+    Public Function DBGetNativeSQL(ByVal sInput As String) As String Implements IDatabase.DBGetNativeSQL
         Dim sRetval As String
 
         ' Without a current command there is nothing to show, so an empty string is returned.
@@ -220,7 +220,7 @@ Partial Public Class OdbcDatabase
     End Function
 
 
-    Public Function DBGetUpdateSignature() As String
+    Public Function DBGetUpdateSignature() As String Implements IDatabase.DBGetUpdateSignature
         ' getdate() takes the modify time from the database server clock. The fragment is
         ' shaped for an UPDATE SET list.
         Return "modified_by=" & mcMisc.User & ",modify_timestamp=getdate()"
@@ -230,7 +230,7 @@ Partial Public Class OdbcDatabase
     ''' </summary>
     ''' <returns>Status of the retrieval</returns>
     Public Function DBGetTimeStamp(ByVal cTransTS As MITAREXTransTSType,
-                                   ByVal sMode As String) As Short
+                                   ByVal sMode As String) As Short Implements IDatabase.DBGetTimeStamp
         Dim iRowsReturned As Integer
         Dim iArraySize As Short
         Dim iCtr As Short
@@ -369,7 +369,7 @@ Partial Public Class OdbcDatabase
     ''' Runs the current command with abValue bound as its only parameter. Every "?" in the
     ''' command text, including any inside quoted literals, becomes that parameter.
     ''' </summary>
-    Public Sub ExecuteNonQueryOneParameter(abValue As Byte(), iCurrSize As Integer)
+    Public Sub ExecuteNonQueryOneParameter(abValue As Byte(), iCurrSize As Integer) Implements IDatabase.ExecuteNonQueryOneParameter
         Try
             Dim param As System.Data.Common.DbParameter = New System.Data.SqlClient.SqlParameter
             OpenConnection()
@@ -476,7 +476,7 @@ Partial Public Class OdbcDatabase
     ''' <returns>City or City, State, County, Country, Area Code</returns>
     Public Function DBGetZipData(ByVal oTrans() As Object,
                                  ByVal sZip As String,
-                                 ByVal iFields As Short) As Short
+                                 ByVal iFields As Short) As Short Implements IDatabase.DBGetZipData
 
         Dim cSQLTrans As MITAREXTransType
         cSQLTrans = New MITAREXTransType
@@ -516,10 +516,10 @@ Partial Public Class OdbcDatabase
     ''' </summary>
     Public Function DBInitEnvironment(Optional ByVal oFrm As Object = Nothing,
                                       Optional ByVal bSkipMasters As Boolean = False,
-                                      Optional ByVal sConnectionString As String = Nothing) As Short
+                                      Optional ByVal sConnectionString As String = Nothing) As Short Implements IDatabase.DBInitEnvironment
 
         Dim iStatus As Short
-        Dim sWorkString As New Core.VB6Helper.FixedLengthString(255)
+        Dim sWorkString As New VB6.VB6Helper.FixedLengthString(255)
 
         Dim bLogEnabled As Boolean
 
@@ -628,10 +628,10 @@ Partial Public Class OdbcDatabase
     ''' </summary>
     Public Function DBInitDSN(ByVal sDSN As String,
                                Optional ByVal sDBUser As String = "",
-                               Optional ByVal sDBPassword As String = "") As Short
+                               Optional ByVal sDBPassword As String = "") As Short Implements IDatabase.DBInitDSN
 
         Dim iStatus As Short
-        Dim sWorkString As New Core.VB6Helper.FixedLengthString(255)
+        Dim sWorkString As New VB6.VB6Helper.FixedLengthString(255)
 
         Dim cImages As New GalraNo.Epm.Components.Images.MITAREXImages
 
@@ -683,7 +683,7 @@ Partial Public Class OdbcDatabase
     End Function
 
 
-    Public Sub ReadSystemPreferences()
+    Public Sub ReadSystemPreferences() Implements IDatabase.ReadSystemPreferences
         Dim cSQLTrans As New MITAREXTransType
         Dim iStatus As Integer
         Dim iArraySize As Short

@@ -5,7 +5,7 @@ Imports Microsoft.Win32
 Imports GalraNo.Epm.Utilities
 Imports GalraNo.Epm.Components.App
 Partial Public Class OdbcDatabase
-	Inherits IDatabase
+	Implements IDatabase
     '
     ' *********************************************************************************
     '   Description:  DBLoadCodeListFileArray.cls
@@ -241,7 +241,7 @@ Partial Public Class OdbcDatabase
                                            ByVal sCodeListFile$, _
                                             ByVal iFormat As Short, _
                                             Optional ByVal bShowHiddenItems As Boolean = True, _
-                                            Optional ByVal bBypassRefresh As Boolean = False) As Short
+                                            Optional ByVal bBypassRefresh As Boolean = False) As Short Implements IDatabase.DBLoadCodeListFileArray
 
         '*************************************************************************************
         '   Description:  This module includes methods to build a Code List array of Code

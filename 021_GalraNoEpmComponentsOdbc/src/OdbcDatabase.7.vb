@@ -1,7 +1,7 @@
 Partial Public Class OdbcDatabase
 	Implements IDatabase
 	
-	Public Function DBLoadCodeListFileToTable(ByVal sCodeListFile As String, ByVal iFormat As Short, Optional ByVal bShowHiddenItems As Boolean = True, Optional ByVal bBypassRefresh As Boolean = False, Optional ByVal bAddNone As Boolean = False) As System.Data.DataTable
+	Public Function DBLoadCodeListFileToTable(ByVal sCodeListFile As String, ByVal iFormat As Short, Optional ByVal bShowHiddenItems As Boolean = True, Optional ByVal bBypassRefresh As Boolean = False, Optional ByVal bAddNone As Boolean = False) As System.Data.DataTable Implements IDatabase.DBLoadCodeListFileToTable
 		' This function loads a code list from the database into an array
 		Dim sCodeType As String
 		Dim lIndex, lRow As Long

@@ -8,7 +8,7 @@ Partial Public Class OdbcDatabase
 	Implements IDatabase
 
 
-       Public Function DBLoadMulti(ByVal oCtrl As Object, ByRef cTrans As MITAREXTransType, ByRef iNumCols As Short, ByRef lNumRows As Integer) As Short
+       Public Function DBLoadMulti(ByVal oCtrl As Object, ByRef cTrans As MITAREXTransType, ByRef iNumCols As Short, ByRef lNumRows As Integer) As Short Implements IDatabase.DBLoadMulti
            ' Load recordset into spread.
            '**********************************************************
            ' Desc: Load array into spread.

@@ -6,7 +6,7 @@ Imports GalraNo.Epm.Components.Misc
 Partial Public Class OdbcDatabase
 	Implements IDatabase
 
-    Public Function DBLoadSingle(ByVal oTrans() As Object, ByRef cTrans As MITAREXTransType, Optional ByRef abBinOut As Object = Nothing) As Short
+    Public Function DBLoadSingle(ByVal oTrans() As Object, ByRef cTrans As MITAREXTransType, Optional ByRef abBinOut As Object = Nothing) As Short Implements IDatabase.DBLoadSingle
 		''''   DBLoadSingle()
 		''' 	     returns the following indicators: -1 - no error, got data
 		'''                                         -2 - no error, but zero rows

@@ -230,7 +230,7 @@ Partial Public Class OdbcDatabase
         End Try
     End Sub
 
-    Public Function GetDatabaseClient() As DatabaseClient
+    Public Function GetDatabaseClient() As DatabaseClient Implements IDatabase.GetDatabaseClient
         Dim oClient As DatabaseClient = Nothing
         ' One client is cached per connection slot. meConnectionID indexes macConstants, which has
         ' only entries 0 and 1.
@@ -247,7 +247,7 @@ Partial Public Class OdbcDatabase
     ''' sTableName is ByRef and receives the final prefixed name. Only the CREATE head is returned;
     ''' the caller appends the column list and, for Oracle, CreateTempTableOnCommitPreserveRows.
     ''' </summary>
-    Public Function CreateTempTableConversion(ByRef sTableName As String, ByVal sTableNamePrefix As String) As String
+    Public Function CreateTempTableConversion(ByRef sTableName As String, ByVal sTableNamePrefix As String) As String Implements IDatabase.CreateTempTableConversion
         sTableName = GetTempTableName(sTableName, sTableNamePrefix)
         Dim sSQL As String
         If moParent.IsDistributed AndAlso Not moParent.IsServerSide Then
@@ -269,7 +269,7 @@ Partial Public Class OdbcDatabase
         Return sSQL
     End Function
 
-    Public Function GetTempTableName(ByVal sTableName As String, ByVal sTableNamePrefix As String) As String
+    Public Function GetTempTableName(ByVal sTableName As String, ByVal sTableNamePrefix As String) As String Implements IDatabase.GetTempTableName
         If String.IsNullOrEmpty(sTableName) Then
             sTableName = DBGetKey2(sTableNamePrefix)
         End If
@@ -283,7 +283,7 @@ Partial Public Class OdbcDatabase
         Return sTableName
     End Function
 
-    Public Function OracleUpdateStatementConversion(ByVal sUpdateStatement As String, ByVal sDelimit As String) As String
+    Public Function OracleUpdateStatementConversion(ByVal sUpdateStatement As String, ByVal sDelimit As String) As String Implements IDatabase.OracleUpdateStatementConversion
         Dim iSetPos, iFromPos As Short
         Dim sSetClause As String = String.Empty
         Dim sColumns As String = String.Empty
@@ -348,7 +348,7 @@ Partial Public Class OdbcDatabase
         Return sResult
     End Function
 
-    Public Function CreateTempTableOnCommitPreserveRows() As String
+    Public Function CreateTempTableOnCommitPreserveRows() As String Implements IDatabase.CreateTempTableOnCommitPreserveRows
         Dim sSQL As String
         If DatabaseKind = DBMSList.ngOracle Then
             ' Oracle global temporary tables otherwise empty on commit; this keeps rows for the
@@ -360,7 +360,7 @@ Partial Public Class OdbcDatabase
         Return sSQL
     End Function
 
-    Public Function CreateIndexConversion(ByVal bUnique As Boolean, ByVal bClustered As Boolean) As String
+    Public Function CreateIndexConversion(ByVal bUnique As Boolean, ByVal bClustered As Boolean) As String Implements IDatabase.CreateIndexConversion
         Dim sSQL As String = String.Empty
         sSQL = "CREATE "
         If DatabaseKind = DBMSList.ngOracle Then
@@ -382,7 +382,7 @@ Partial Public Class OdbcDatabase
         Return sSQL
     End Function
 
-    Public Function GetGUIDFunctionName() As String
+    Public Function GetGUIDFunctionName() As String Implements IDatabase.GetGUIDFunctionName
         Dim sFunction As String = String.Empty
         Select Case DatabaseKind
             Case DBMSList.ngSqlServer
@@ -397,17 +397,17 @@ Partial Public Class OdbcDatabase
         Return sFunction
     End Function
 
-    Public Function CreateGUID() As String
+    Public Function CreateGUID() As String Implements IDatabase.CreateGUID
         ' Upper-case 36-character form with hyphens, for example
         ' "3F2504E0-4F89-11D3-9A0C-0305E82C3301".
         Return Guid.NewGuid().ToString().Trim().ToUpper()
     End Function
 
-    Public Sub DBAddComboDeselect(ByVal cCtrl As Object)
+    Public Sub DBAddComboDeselect(ByVal cCtrl As Object) Implements IDatabase.DBAddComboDeselect
         cCtrl.ListItems.Add(, , ngComboDeselectItem, , , , , , )
     End Sub
 
-    Public Function DBCheckComboDeselect(ByVal cCtrl As Object) As Boolean
+    Public Function DBCheckComboDeselect(ByVal cCtrl As Object) As Boolean Implements IDatabase.DBCheckComboDeselect
         Dim bDeselected As Boolean
         ' Type names are compared in upper case. Controls of any other type are never treated as
         ' deselected.
@@ -437,7 +437,7 @@ Partial Public Class OdbcDatabase
     ''' miPreActionSelectedCount carries the count of selected real items from the previous call, so
     ''' that a change can be told apart from the earlier state.
     ''' </summary>
-    Public Sub DBCheckComboSelectAllOptions(ByVal cCtrl As Object)
+    Public Sub DBCheckComboSelectAllOptions(ByVal cCtrl As Object) Implements IDatabase.DBCheckComboSelectAllOptions
         Dim iSelected As Short
         On Error GoTo ErrorHandler
         Dim i As Short
@@ -483,11 +483,11 @@ ErrorHandler:
         GoTo ResetCount
     End Sub
 
-    Public Function DBCheckSingleQuotes(ByVal sString As String) As String
+    Public Function DBCheckSingleQuotes(ByVal sString As String) As String Implements IDatabase.DBCheckSingleQuotes
         Return modODBC.CheckSingleQuotes(sString)
     End Function
 
-    Public Property LogoutTimer() As Integer
+    Public Property LogoutTimer() As Integer Implements IDatabase.LogoutTimer
         Get
             Return glLogoutTimer
         End Get
@@ -496,7 +496,7 @@ ErrorHandler:
         End Set
     End Property
 
-    Public WriteOnly Property MessageBoxTitle() As String
+    Public WriteOnly Property MessageBoxTitle() As String Implements IDatabase.MessageBoxTitle
         Set(ByVal value As String)
             mcMisc.MessageBoxTitle = value
         End Set

@@ -110,7 +110,7 @@ Partial Public Class OdbcDatabaseApi
 
 	' Gets the temporary dir
 
-	Public Function GetTempFilePath() As String
+	Public Function GetTempFilePath() As String Implements IDatabase.GetTempFilePath
 
 		' Declares required to get the NEW windows windows temp file
 		' (instead of using old dos\temp env).
@@ -128,7 +128,7 @@ Partial Public Class OdbcDatabaseApi
 
 	' Gets the path and filename of a temp file
 
-	Public Function GetTempFile() As String
+	Public Function GetTempFile() As String Implements IDatabase.GetTempFile
 
 		' Declares required to get the NEW windows windows temp file
 		' (instead of using old dos\temp env).
@@ -148,7 +148,7 @@ Partial Public Class OdbcDatabaseApi
 
 	' Gets the temp dir.
 
-	Public Function GetTempDir() As String
+	Public Function GetTempDir() As String Implements IDatabase.GetTempDir
 		' Declares required to get the NEW windows windows temp file
 		' (instead of using old dos\temp env).
 		Dim lReturn As Integer
@@ -161,7 +161,7 @@ Partial Public Class OdbcDatabaseApi
 
 	End Function
 
-	Public Function GetWinDir() As String
+	Public Function GetWinDir() As String Implements IDatabase.GetWinDir
 		'Declares required to get the Windows directory
 
 		Dim lReturn As Integer
@@ -201,7 +201,7 @@ Partial Public Class OdbcDatabaseApi
 	End Function
 
 	Public Function DBReadBinary(ByVal sImageID As String, ByRef sFile As String, Optional ByVal bCacheInd As Boolean = False,
-				 Optional ByVal bSkipCache As Boolean = False, Optional ByVal sImageType As String = "") As Short
+				 Optional ByVal bSkipCache As Boolean = False, Optional ByVal sImageType As String = "") As Short Implements IDatabase.DBReadBinary
 		Dim iRet As Short
 		Dim oTrans As New MITAREXTransType
 		Dim sImgFileDesc As String = String.Empty
@@ -446,7 +446,7 @@ DBReadBinary_Error:
 
 	End Function
 
-	Public Function DBReadBinary(ByVal sImageID As String, ByRef outputStream As MemoryStream) As Short
+	Public Function DBReadBinary(ByVal sImageID As String, ByRef outputStream As MemoryStream) As Short Implements IDatabase.DBReadBinary
 
 		DBReadBinary = 0
 
@@ -464,7 +464,7 @@ DBReadBinary_Error:
 
 	End Function
 
-	Public Function DBDeleteBinary(ByVal sImageID As String) As Short
+	Public Function DBDeleteBinary(ByVal sImageID As String) As Short Implements IDatabase.DBDeleteBinary
 		Dim iRet As Short
 		Dim oTrans As New MITAREXTransType
 		Dim vData(0) As Object

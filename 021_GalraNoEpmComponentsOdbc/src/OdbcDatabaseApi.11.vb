@@ -149,7 +149,7 @@ Partial Public Class OdbcDatabaseApi
 
                 If siResult <> -1 Then GoTo DBWriteBinaryEndTrans
 
-                siResult = Attempt(mODBC.SQLBindParameter(macConstants(meConnectionID).Hstmt, 1, SQL_PARAM_INPUT, SQL_C_BINARY, -4, iLenImageFile, 0, iCtr, 0, -2), "DBWriteBinary SQLBindParameter", 1)
+                siResult = Attempt(mODBC.SQLBindParameter(macConstants(meConnectionID).Hstmt, 1S, SQL_PARAM_INPUT, SQL_C_BINARY, -4S, iLenImageFile, 0S, iCtr, 0, -2), "DBWriteBinary SQLBindParameter", 1)
 
                 If siResult <> -1 Then GoTo DBWriteBinaryEndTrans
 

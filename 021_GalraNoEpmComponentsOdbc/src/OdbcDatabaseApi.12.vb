@@ -356,7 +356,7 @@ Partial Public Class OdbcDatabaseApi
 	''''              combo box.
 	''''
 	''''**************************************************************************************
-	Public Function DBBuildMultiSelectSQL(sColumn As String, oCtrl As Object, iKeyColumn As Short) As String
+	Public Function DBBuildMultiSelectSQL(sColumn As String, oCtrl As Object, iKeyColumn As Short) As String Implements IDatabase.DBBuildMultiSelectSQL
 		
 		Dim iIndex As Short
 		Dim sListBoxVals As String = String.Empty

@@ -15,7 +15,7 @@ Partial Public Class OdbcDatabaseApi
 
 #Region "Declarations"
 
-    Public Function CheckValidCache() As Boolean
+    Public Function CheckValidCache() As Boolean Implements IDatabase.CheckValidCache
         Dim iDBSys As Short
         Dim lEPData As Integer
 
@@ -103,7 +103,7 @@ CheckValidCache_Error:
 
     End Function
 
-    Public Function GetPracticePref(ByVal ePref As App.PreferenceKeyID, Optional ByVal bFormatRaw As Boolean = False) As Object
+    Public Function GetPracticePref(ByVal ePref As App.PreferenceKeyID, Optional ByVal bFormatRaw As Boolean = False) As Object Implements IDatabase.GetPracticePref
         Dim lRelativePref As Integer
         Dim sReturn As String = String.Empty
         Dim sImagePath As String = String.Empty
@@ -211,7 +211,7 @@ GetPref_Error:
     ''' <summary>Returns the user preference if the passed parameter in this function.</summary>
     ''' <param name="ePref">See PreferenceKeyID Enum. </param>
     ''' <returns>If ePref is being passed then it returns the associated user preference.</returns>
-    Public Function GetUserPref(ByVal ePref As App.PreferenceKeyID, Optional ByVal bFormatRaw As Boolean = False) As Object
+    Public Function GetUserPref(ByVal ePref As App.PreferenceKeyID, Optional ByVal bFormatRaw As Boolean = False) As Object Implements IDatabase.GetUserPref
         GetUserPref = Nothing
 
         If Not mcApp.AppClassInit() Then Exit Function
@@ -235,7 +235,7 @@ GetPref_Error:
     ''' <summary>Returns the enterprise preference if the passed parameter in this function.</summary>
     ''' <param name="ePref">See PreferenceKeyID Enum. </param>
     ''' <returns>If ePref is being passed then it returns the associated enterprise preference.</returns>
-    Public Function GetEnterprisePref(ByVal ePref As App.EnterprisePreferenceKeyID, Optional ByVal bFormatRaw As Boolean = False) As Object
+    Public Function GetEnterprisePref(ByVal ePref As App.EnterprisePreferenceKeyID, Optional ByVal bFormatRaw As Boolean = False) As Object Implements IDatabase.GetEnterprisePref
         GetEnterprisePref = Nothing
 
         If Not mcApp.AppClassInit() Then Exit Function
@@ -249,7 +249,7 @@ GetPref_Error:
     End Function
 
 
-    Public Function GetASPref(ByVal ePref As App.PreferenceKeyID, Optional ByVal bFormatRaw As Boolean = False) As Object
+    Public Function GetASPref(ByVal ePref As App.PreferenceKeyID, Optional ByVal bFormatRaw As Boolean = False) As Object Implements IDatabase.GetASPref
         GetASPref = Nothing
 
         If Not mcApp.AppClassInit() Then Exit Function
@@ -268,7 +268,7 @@ GetPref_Error:
 
     End Function
 
-    Public Function GetASTooltipPref(ByVal ePref As App.PreferenceKeyID, Optional ByVal bFormatRaw As Boolean = False) As Object
+    Public Function GetASTooltipPref(ByVal ePref As App.PreferenceKeyID, Optional ByVal bFormatRaw As Boolean = False) As Object Implements IDatabase.GetASTooltipPref
         GetASTooltipPref = Nothing
 
         If Not mcApp.AppClassInit() Then Exit Function
@@ -289,7 +289,7 @@ GetPref_Error:
                                   ByVal eCacheMode As App.CacheMode, _
                                   Optional ByVal vParm1 As Object = Nothing, _
                                   Optional ByVal vParm2 As Object = Nothing, _
-                                  Optional ByVal vParm3 As Object = Nothing) As Short
+                                  Optional ByVal vParm3 As Object = Nothing) As Short Implements IDatabase.LoadFromCache
 
         Dim sParm1 As String
         Dim sParm2 As String
@@ -405,11 +405,11 @@ GetPref_Error:
 
     End Function
 
-    Public Function FormatQuotes(ByVal sInput As String, ByVal iFormat As TransTypeFormat) As String
+    Public Function FormatQuotes(ByVal sInput As String, ByVal iFormat As TransTypeFormat) As String Implements IDatabase.FormatQuotes
         FormatQuotes = FormatQuotesBase(sInput, iFormat)
     End Function
 
-    Public Sub ResetCache(ByVal eCacheID As App.PrefCacheID)
+    Public Sub ResetCache(ByVal eCacheID As App.PrefCacheID) Implements IDatabase.ResetCache
         mcApp.ResetCache(eCacheID)
     End Sub
 
@@ -423,7 +423,7 @@ GetPref_Error:
     <SuppressMessage("Microsoft.Performance", "CA1811")>
     Public Function DBWriteBinarySQL(ByVal sSQL As String, _
                                      ByVal sFile As String, _
-                                     Optional ByVal bSuppressStatus As Boolean = True) As Integer
+                                     Optional ByVal bSuppressStatus As Boolean = True) As Integer Implements IDatabase.DBWriteBinarySQL
         Dim iErrorCode As Short
         Dim iFileNum As Short
         Dim iFileSize As Integer
@@ -592,11 +592,11 @@ DBWriteBinary_Error:
 
     End Function
 
-    Public Function StripLeadingZeros(ByVal sInput As String) As String
+    Public Function StripLeadingZeros(ByVal sInput As String) As String Implements IDatabase.StripLeadingZeros
         StripLeadingZeros = modODBC.StripLeadingZeros(sInput)
     End Function
 
-    Public Function GetDBConcat() As String
+    Public Function GetDBConcat() As String Implements IDatabase.GetDBConcat
         ' Oracle concatenates with || and SQL Server with +, and both are padded with spaces so
         ' they can be placed between expressions.
         If DatabaseType = DBMSList.ngOracle Then
@@ -606,7 +606,7 @@ DBWriteBinary_Error:
         End If
     End Function
 
-    Public Function GetDBMod(ByVal sDividend As String, ByVal sDivisor As String) As String
+    Public Function GetDBMod(ByVal sDividend As String, ByVal sDivisor As String) As String Implements IDatabase.GetDBMod
         ' Both arguments are inserted into the SQL text as given, without quoting.
         If DatabaseType = DBMSList.ngOracle Then
             GetDBMod = " MOD(" & sDividend & "," & sDivisor & ") "
@@ -615,7 +615,7 @@ DBWriteBinary_Error:
         End If
     End Function
 
-    Public Function GetDBConvert(ByVal sColName As String, ByVal sToDataType As String, Optional ByVal sDateFormat As String = "") As String
+    Public Function GetDBConvert(ByVal sColName As String, ByVal sToDataType As String, Optional ByVal sDateFormat As String = "") As String Implements IDatabase.GetDBConvert
         GetDBConvert = String.Empty
 
         ' The type is lowercased and any "date..." type becomes "datetime", so "DATE" and

@@ -39,7 +39,7 @@ Partial Public Class OdbcDatabaseApi
 		End Set
 	End Property
 
-	Public Property mmTSEnableFlag() As Boolean
+	Public Property mmTSEnableFlag() As Boolean Implements IDatabase.mmTSEnableFlag
 		Get
 			mmTSEnableFlag = gbTSEnableFlag
 		End Get
@@ -565,7 +565,7 @@ Partial Public Class OdbcDatabaseApi
 	''' returns an application error code. lNative comes back holding the code chosen from the
 	''' records, and msError gets the message text.
 	''' </summary>
-	Public Function DBDescribeError( Hdbc As Integer,  Hstmt As Integer,  sError As String, ByRef lNative As Integer) As Short
+	Public Function DBDescribeError( Hdbc As Integer,  Hstmt As Integer,  sError As String, ByRef lNative As Integer) As Short Implements IDatabase.DBDescribeError
 		Dim lpbError As New VB6Helper.FixedLengthString(16)
 		Dim lpbErrorMsg As New VB6Helper.FixedLengthString(256)
 		Dim lReturnCode As Short
@@ -767,7 +767,7 @@ Partial Public Class OdbcDatabaseApi
 	''' Commits on Hdbc using this connection's environment handle, then closes and drops Hstmt. The
 	''' statement is freed only if the commit returned -1 or 0.
 	''' </summary>
-	Public Function DBEndTrans(ByVal Hdbc As Integer, ByVal Hstmt As Integer, ByVal sProc As String) As Short
+	Public Function DBEndTrans(ByVal Hdbc As Integer, ByVal Hstmt As Integer, ByVal sProc As String) As Short Implements IDatabase.DBEndTrans
 		Dim lResult As Short
 
 		'Commit the transaction

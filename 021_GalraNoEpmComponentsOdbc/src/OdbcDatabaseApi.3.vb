@@ -447,7 +447,7 @@ oops:
 
 	End Function
 
-	Public Function DBExecDirectAsync(ByVal bInProgress As Boolean, ByVal lHstmt As Integer, ByVal sSQL As String, ByRef sError As String) As Short
+	Public Function DBExecDirectAsync(ByVal bInProgress As Boolean, ByVal lHstmt As Integer, ByVal sSQL As String, ByRef sError As String) As Short Implements IDatabase.DBExecDirectAsync
 
 		' Monitor is re-entrant, so this nests inside the lock already held by DBExecAsync.
 		SyncLock mobjLock

@@ -459,13 +459,13 @@ Partial Public Class OdbcDatabaseApi
         Exit Function
     End Function
 
-    Public Function DBGetUpdateSignature() As String
+    Public Function DBGetUpdateSignature() As String Implements IDatabase.DBGetUpdateSignature
         'DBGetUpdateSignature - gets the user and date stamp for applying to newly created or updated data records.
         'Parameters: none
         DBGetUpdateSignature = "modified_by=" & mcMisc.User & ",modify_timestamp=getdate()"
         Exit Function
     End Function
-    Public Function DBGetTimeStamp(cTransTS As MITAREXTransTSType, sMode As String) As Short
+    Public Function DBGetTimeStamp(cTransTS As MITAREXTransTSType, sMode As String) As Short Implements IDatabase.DBGetTimeStamp
         'DBGetTimeStamp - It gets the timestamp from the specified table and returns the time and user of the latest record from a table.
         'Parameters: cTransTS (R-O - CLASS) - Required attributes:  sTable, sWhere
         '                                     Other attributes:     sTimeStamp, iRows, sUser

@@ -11,7 +11,6 @@ Imports GalraNo.Epm.Utilities
 Partial Public Class OdbcDatabaseApi
     Implements IDatabase
 
-    Private Const ngPassKey As String = "<password-key>"
 
     Private Function DBGetCount(ByRef cTrans As MITAREXTransType) As Integer
         '**************************************************************************************
@@ -102,14 +101,14 @@ Partial Public Class OdbcDatabaseApi
         DBGetZipData = iReturnValue
     End Function
 
-    Public Sub ExecuteNonQueryOneParameter(ByVal abValue() As Byte, ByVal iCurrSize As Integer)
+    Public Sub ExecuteNonQueryOneParameter(ByVal abValue() As Byte, ByVal iCurrSize As Integer) Implements IDatabase.ExecuteNonQueryOneParameter
 
     End Sub
 
-    Public Function DBInitEnvironment(Optional ByVal oFrm As Object = Nothing, Optional ByVal bSkipMasters As Boolean = False, Optional ByVal sConnectionString As String = Nothing) As Short
+    Public Function DBInitEnvironment(Optional ByVal oFrm As Object = Nothing, Optional ByVal bSkipMasters As Boolean = False, Optional ByVal sConnectionString As String = Nothing) As Short Implements IDatabase.DBInitEnvironment
         Dim iReturnValue As Short
         Dim iRetval As Integer
-        Dim sTemp As New VB6Helper.FixedLengthString(255)
+        Dim sTemp As New VB6.VB6Helper.FixedLengthString(255)
 
         meConnectionID = ConnectionType.ngConnectionPrimary
         GalraNo.Epm.Components.Images.MITAREXImages.SetupImage(pMousePointer, "DBCURSOR")
@@ -223,7 +222,7 @@ Partial Public Class OdbcDatabaseApi
 
         Dim iReturnValue As Short
         Dim oImage As GalraNo.Epm.Components.Images.MITAREXImages
-        Dim sTemp As New VB6Helper.FixedLengthString(255)
+        Dim sTemp As New VB6.VB6Helper.FixedLengthString(255)
         oImage = New GalraNo.Epm.Components.Images.MITAREXImages
         meConnectionID = ConnectionType.ngConnectionPrimary
         oImage.SetupImage(pMousePointer, "DBCURSOR")
@@ -281,7 +280,7 @@ Partial Public Class OdbcDatabaseApi
         DBInitDSN = iReturnValue
     End Function
 
-    Public Sub ReadSystemPreferences()
+    Public Sub ReadSystemPreferences() Implements IDatabase.ReadSystemPreferences
         '**************************************************************************************
         '*
         '* Purpose:
@@ -405,7 +404,7 @@ Partial Public Class OdbcDatabaseApi
         '   purposes of this program.
         '   -------------------------------------------------------------------------
 
-        Dim sTemp As New VB6Helper.FixedLengthString(255)
+        Dim sTemp As New VB6.VB6Helper.FixedLengthString(255)
 
         sDSN = String.Empty
         sUserName = String.Empty

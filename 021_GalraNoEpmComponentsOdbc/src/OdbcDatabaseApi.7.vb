@@ -10,7 +10,7 @@ Partial Public Class OdbcDatabaseApi
     ''' row comes back, and otherwise whatever DBLoadArray returned. cTrans.VarColumns is ByRef and
     ''' may come back with the timestamp column added.
     ''' </summary>
-    Public Function DBLoadSingle(ByVal oTrans() As Object, ByRef cTrans As MITAREXTransType, Optional ByRef abBinOut As Object = Nothing) As Short
+    Public Function DBLoadSingle(ByVal oTrans() As Object, ByRef cTrans As MITAREXTransType, Optional ByRef abBinOut As Object = Nothing) As Short Implements IDatabase.DBLoadSingle
 
         Dim iArrayReturn As Short
         Dim iReturn As Short

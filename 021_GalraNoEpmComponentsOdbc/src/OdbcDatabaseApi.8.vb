@@ -325,7 +325,7 @@ Partial Public Class OdbcDatabaseApi
       Dim iCol As Short
       Dim sSQL As String = String.Empty
 
-      Dim cDummyColumn As New VB6Helper.FixedLengthString(255)
+      Dim cDummyColumn As New VB6.VB6Helper.FixedLengthString(255)
 
       Dim iSQLDataType As Short
       Dim lColumnSize As Integer
@@ -654,7 +654,7 @@ DBStartTrans_Cleanup:
    ''' <summary>
    ''' Builds only the DDL text for a results table with columns col1 to colN.
    ''' </summary>
-   Public Function GetTempTableCreate(ByVal sTable As String, ByVal iNumCols As Short, ByVal sColumns As String) As Object
+   Public Function GetTempTableCreate(ByVal sTable As String, ByVal iNumCols As Short, ByVal sColumns As String) As Object Implements IDatabase.GetTempTableCreate
       Dim sSQL As String = String.Empty
       Dim iCol As Short
 

@@ -260,7 +260,7 @@ Partial Public Class OdbcDatabaseApi
 
     'Added following function (6/19/04) to support Mousepointer changes
 
-    Public Sub DBMousePointer(ByVal bMode As Boolean, ByVal iSavePointer As Integer)
+    Public Sub DBMousePointer(ByVal bMode As Boolean, ByVal iSavePointer As Integer) Implements IDatabase.DBMousePointer
 
         'MODULE SCOPE VARIABLES IN DB Functions:
         'giCursorsDeep
@@ -291,7 +291,7 @@ Partial Public Class OdbcDatabaseApi
     End Sub
 
     Public Function DBCounter(ByVal eType As CounterType, ByVal sMode As CounterMode, Optional ByVal sUpdateValue As String = "",
-                              Optional ByRef bExecFlag As Boolean = False) As String
+                              Optional ByRef bExecFlag As Boolean = False) As String Implements IDatabase.DBCounter
         Dim counter As Short
         Dim sSql As String = "-1"
         Dim cTrans As New MITAREXTransType

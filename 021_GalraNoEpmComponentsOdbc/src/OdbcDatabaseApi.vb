@@ -234,7 +234,7 @@ Partial Public Class OdbcDatabaseApi
     ''' sTableName is ByRef, so the caller gets back the prefixed or generated name to use in later
     ''' statements.
     ''' </summary>
-    Public Function CreateTempTableConversion(ByRef sTableName As String, sTableNamePrefix As String) As String
+    Public Function CreateTempTableConversion(ByRef sTableName As String, sTableNamePrefix As String) As String Implements IDatabase.CreateTempTableConversion
 
         sTableName = GetTempTableName(sTableName, sTableNamePrefix)
 
@@ -251,7 +251,7 @@ Partial Public Class OdbcDatabaseApi
     ''' temporary table; Oracle names get "TT". Other databases keep the name unchanged. A name that
     ''' already has the prefix is not prefixed twice.
     ''' </summary>
-    Public Function GetTempTableName(sTableName As String, sTableNamePrefix As String) As String
+    Public Function GetTempTableName(sTableName As String, sTableNamePrefix As String) As String Implements IDatabase.GetTempTableName
         If String.IsNullOrEmpty(sTableName) Then
             sTableName = DBGetKey2(sTableNamePrefix)
         End If
@@ -276,7 +276,7 @@ Partial Public Class OdbcDatabaseApi
     ''' assignments are split on sDelimit, not on commas, so a value such as ISNULL(s.x, 0) stays
     ''' whole. On other databases only the delimiter is turned back into commas.
     ''' </summary>
-    Public Function OracleUpdateStatementConversion(ByVal sUpdateStatement As String, ByVal sDelimit As String) As String
+    Public Function OracleUpdateStatementConversion(ByVal sUpdateStatement As String, ByVal sDelimit As String) As String Implements IDatabase.OracleUpdateStatementConversion
         Dim sString As String
         Dim lSetLoc As Short
         Dim lFromLoc As Short
@@ -369,7 +369,7 @@ NothingLeave:
     ''' Oracle global temporary tables clear their rows at commit by default. This clause keeps them
     ''' for the session. SQL Server needs nothing here.
     ''' </summary>
-    Public Function CreateTempTableOnCommitPreserveRows() As String
+    Public Function CreateTempTableOnCommitPreserveRows() As String Implements IDatabase.CreateTempTableOnCommitPreserveRows
 
         If DatabaseType = DBMSList.ngOracle Then
             CreateTempTableOnCommitPreserveRows = " ON COMMIT PRESERVE ROWS "
@@ -383,7 +383,7 @@ NothingLeave:
     ''' Oracle has no CLUSTERED keyword, so bClustered is ignored there. The text ends with "INDEX "
     ''' so the caller appends the index name and columns.
     ''' </summary>
-    Public Function CreateIndexConversion(bUnique As Boolean, bClustered As Boolean) As String
+    Public Function CreateIndexConversion(bUnique As Boolean, bClustered As Boolean) As String Implements IDatabase.CreateIndexConversion
         Dim sString As String
         sString = String.Empty
         'Write out the beginning
@@ -417,7 +417,7 @@ NothingLeave:
     ''' other code is described through the handles of the current connection, and the last SQL and
     ''' error are stored on mcMisc. iCritical is not read.
     ''' </summary>
-    Public Function Attempt(iResultCode As Short, sError As String, iCritical As Short) As Short
+    Public Function Attempt(iResultCode As Short, sError As String, iCritical As Short) As Short Implements IDatabase.Attempt
 
         Dim errced As Integer
         Dim sMessage As String = String.Empty
@@ -466,7 +466,7 @@ NothingLeave:
     ''' On Oracle this relies on a fnGetGUID function in the database. Any other DBMS gets an empty
     ''' string.
     ''' </summary>
-    Public Function GetGUIDFunctionName() As String
+    Public Function GetGUIDFunctionName() As String Implements IDatabase.GetGUIDFunctionName
         Dim sGUIDFunctionName As String = String.Empty
         Select Case _dbms
             Case DBMSList.ngSqlServer
@@ -480,7 +480,7 @@ NothingLeave:
         Return sGUIDFunctionName
     End Function
 
-    Public Function CreateGUID() As String
+    Public Function CreateGUID() As String Implements IDatabase.CreateGUID
         ' Gives the 36 character hyphenated form in upper case.
         Return (System.Guid.NewGuid.ToString.Trim.ToUpper)
     End Function
@@ -492,10 +492,10 @@ NothingLeave:
     'add a "none" as an option.  There should already be a can not select item for all and None in the code table.
     'This cannot clash - selecting one removes the other, but the users can select all or not all still
 
-    Public Sub DBAddComboDeselect(cCtrl As Object)
+    Public Sub DBAddComboDeselect(cCtrl As Object) Implements IDatabase.DBAddComboDeselect
         cCtrl.Items.Add(ngComboDeselectItem)
     End Sub
-    Public Function DBCheckComboDeselect(cCtrl As Object) As Boolean
+    Public Function DBCheckComboDeselect(cCtrl As Object) As Boolean Implements IDatabase.DBCheckComboDeselect
         Dim bFound As Boolean
         Select Case TypeName(cCtrl).ToUpper
             Case "SSCOMBOBOXEX"
@@ -522,7 +522,7 @@ NothingLeave:
     ''' a single item. With All, A, B, C and a count of 2 (A, B), ticking C gives 3 and "all" is
     ''' ticked too. With a count of 3, unticking "all" clears A, B and C.
     ''' </summary>
-    Public Sub DBCheckComboSelectAllOptions(cCtrl As Object)
+    Public Sub DBCheckComboSelectAllOptions(cCtrl As Object) Implements IDatabase.DBCheckComboSelectAllOptions
         Dim lLoop As Short
         Dim lCurrentSelectedCount As Short
 
@@ -587,11 +587,11 @@ local_error:
 
 #Region "Properties"
 
-    Public Function DBCheckSingleQuotes(sString As String) As String
+    Public Function DBCheckSingleQuotes(sString As String) As String Implements IDatabase.DBCheckSingleQuotes
         Return modODBC.CheckSingleQuotes(sString)
     End Function
 
-    Public Property LogoutTimer() As Integer
+    Public Property LogoutTimer() As Integer Implements IDatabase.LogoutTimer
         Get
             Return glLogoutTimer
         End Get
@@ -600,13 +600,13 @@ local_error:
         End Set
     End Property
 
-    Public WriteOnly Property MessageBoxTitle() As String
+    Public WriteOnly Property MessageBoxTitle() As String Implements IDatabase.MessageBoxTitle
         Set(value As String)
             mcMisc.MessageBoxTitle = value
         End Set
     End Property
 
-    Public Property LogSQLtoFile() As Boolean
+    Public Property LogSQLtoFile() As Boolean Implements IDatabase.LogSQLtoFile
         Get
             Return gbLogSQLtoFile
         End Get
@@ -615,37 +615,37 @@ local_error:
         End Set
     End Property
 
-    Public ReadOnly Property LastExecManyErrorIndex() As Short
+    Public ReadOnly Property LastExecManyErrorIndex() As Short Implements IDatabase.LastExecManyErrorIndex
         Get
             Return miLastExecManyErrorIndex
         End Get
     End Property
 
-    Public ReadOnly Property DBName() As String
+    Public ReadOnly Property DBName() As String Implements IDatabase.DBName
         Get
             Return msDBName
         End Get
     End Property
 
-    Public ReadOnly Property DBMSVersion() As String
+    Public ReadOnly Property DBMSVersion() As String Implements IDatabase.DBMSVersion
         Get
             Return msDBMSVersion
         End Get
     End Property
 
-    Public ReadOnly Property DBMSName() As String
+    Public ReadOnly Property DBMSName() As String Implements IDatabase.DBMSName
         Get
             Return msDBMSName
         End Get
     End Property
 
-    Public ReadOnly Property DatabaseType() As DBMSList
+    Public ReadOnly Property DatabaseType() As DBMSList Implements IDatabase.DBMS
         Get
             Return _dbms
         End Get
     End Property
 
-    Public Property ApptNbrLastModified() As String
+    Public Property ApptNbrLastModified() As String Implements IDatabase.ApptNbrLastModified
         Get
             Return msApptNbrLastModified
         End Get
@@ -654,7 +654,7 @@ local_error:
         End Set
     End Property
 
-    Public Property BatchNbrLastModified() As String
+    Public Property BatchNbrLastModified() As String Implements IDatabase.BatchNbrLastModified
         Get
             Return msBatchNbrLastModified
         End Get
@@ -663,7 +663,7 @@ local_error:
         End Set
     End Property
 
-    Public Property DocumentNbrLastModified() As String
+    Public Property DocumentNbrLastModified() As String Implements IDatabase.DocumentNbrLastModified
         Get
             Return msDocumentNbrLastModified
         End Get
@@ -672,31 +672,31 @@ local_error:
         End Set
     End Property
 
-    Public ReadOnly Property DBServer() As String
+    Public ReadOnly Property DBServer() As String Implements IDatabase.DBServer
         Get
             Return msDBServer
         End Get
     End Property
 
-    Public ReadOnly Property DBProcessing() As Boolean
+    Public ReadOnly Property DBProcessing() As Boolean Implements IDatabase.DBProcessing
         Get
             Return gbDBProcessing
         End Get
     End Property
 
-    Public ReadOnly Property DBSubsetMode() As Boolean
+    Public ReadOnly Property DBSubsetMode() As Boolean Implements IDatabase.DBSubsetMode
         Get
             Return False
         End Get
     End Property
 
-    Public ReadOnly Property TimeStampUser() As Boolean
+    Public ReadOnly Property TimeStampUser() As Boolean Implements IDatabase.TimeStampUser
         Get
             Return CBool(gsTSUser)
         End Get
     End Property
 
-    Public Property LogoutBypassFlag() As Boolean
+    Public Property LogoutBypassFlag() As Boolean Implements IDatabase.LogoutBypassFlag
         Get
             Return CBool(gbLogoutBypassFlag)
         End Get
@@ -706,7 +706,7 @@ local_error:
         End Set
     End Property
 
-    Public Property EnableAutoCommit() As Boolean
+    Public Property EnableAutoCommit() As Boolean Implements IDatabase.EnableAutoCommit
         Get
             Return mbEnableAutoCommit
         End Get
@@ -724,7 +724,7 @@ local_error:
         End Set
     End Property
 
-    Public Property ShowDBMousePointer() As Boolean
+    Public Property ShowDBMousePointer() As Boolean Implements IDatabase.ShowDBMousePointer
         Get
             Return gbShowDBMousePointer
         End Get
@@ -733,7 +733,7 @@ local_error:
         End Set
     End Property
 
-    Public WriteOnly Property PreActionSelectedCount() As Short
+    Public WriteOnly Property PreActionSelectedCount() As Short Implements IDatabase.PreActionSelectedCount
         Set(value As Short)
             miPreActionSelectedCount = value
         End Set

@@ -95,6 +95,7 @@ Friend Module modODBC
     Public Const SQL_STILL_EXECUTING As Short = &H2S
     'Internal canonical values for SQL data types that map to the SQL_C_DEFAULT data type
     Public Const SQL_CHAR As Short = &H1S
+    Public Const SQL_BINARY As Short = -2S
     'Used with SQLError
     Public Const SQL_HANDLE_STMT As Short = &H3S
     'Ado Driver Constants
@@ -116,6 +117,7 @@ Friend Module modODBC
     Public Const SQL_ROW_ERROR As Short = &H5S
     'Statement attribute
     Public Const SQL_ATTR_ROW_ARRAY_SIZE As Short = 27 ' (ODBC 3.0)
+    Public Const SQL_ATTR_ASYNC_ENABLE As Short = 4
     'SQLGetInfo
     Public Const SQL_GETDATA_EXTENSIONS As Short = 81
     Public Const SQL_GD_BLOCK As Short = &H4S
@@ -435,14 +437,14 @@ Friend Module modODBC
                 oTrans.FmtHours = lValue
 
             Case "CHECKBOX", "NGEPMCCHECKBOX" 'get  Y or N on the base of Value property
-                If CType(oTrans, CheckBox).Checked Then
+                If CType(oTrans, System.Windows.Forms.CheckBox).Checked Then
                     sValue = "Y"
                 Else
                     sValue = "N"
                 End If
 
             Case "RADIOBUTTON" 'get  Y or N on the base of Value property
-                If CType(oTrans, RadioButton).Checked Then
+                If CType(oTrans, System.Windows.Forms.RadioButton).Checked Then
                     sValue = "Y"
                 Else
                     sValue = "N"
