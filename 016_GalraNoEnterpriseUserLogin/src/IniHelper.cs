@@ -2,21 +2,13 @@ using System;
 using System.Linq;
 using System.Text;
 using System.Runtime.InteropServices;
+using static Kernel32.ProfileApi;
 
 namespace GalraNo.Enterprise.UserLogin
 {
     public class IniHelper
     {
         private const int MaxEntry = 32768; //Maximim length of entry.
-
-        [DllImport("kernel32.dll", EntryPoint = "GetPrivateProfileInt", SetLastError = true)]
-        private static extern int GetPrivateProfileInt(string lpApplicationName, string lpKeyName, int nDefault, string lpFileName);
-
-        [DllImport("kernel32.dll", EntryPoint = "GetPrivateProfileString", SetLastError = true)]
-        private static extern int GetPrivateProfileString(string lpApplicationName, string lpKeyName, string lpDefault, StringBuilder lpReturnedString, int nSize, string lpFileName);
-
-        [DllImport("kernel32.dll", EntryPoint = "WritePrivateProfileString", SetLastError = true)]
-        private static extern int WritePrivateProfileString(string lpApplicationName, string lpKeyName, string lpString, string lpFileName);
 
         
         public static string GetNgConfigIniFileName()

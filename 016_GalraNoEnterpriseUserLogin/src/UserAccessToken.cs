@@ -31,7 +31,7 @@ namespace GalraNo.Enterprise.UserLogin
             var tokenPstr = loginId.ToLower() + "nghash" + password;
 
            
-            var hashKeyString = _ngSha1.GetHash(tokenPstr, HashType.SHA1);
+            var hashKeyString = _ngSha1.GetHash(tokenPstr, HashType.ngSha1);
 
             var userCredentialsModels = await _loginDataAccess.VerifyEncryptedUser(loginId, hashKeyString, practiceId);
 

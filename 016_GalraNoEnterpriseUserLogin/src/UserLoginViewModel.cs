@@ -244,12 +244,12 @@ namespace GalraNo.Enterprise.UserLogin
             // the constructor returns first. IsLoading stays true meanwhile, so
             // AuthenticationChange ignores the selections SetUp makes.
             var dispatcher = Dispatcher.CurrentDispatcher;
-            dispatcher.InvokeAsync(async () =>
+            dispatcher.BeginInvoke(DispatcherPriority.DataBind, new Func<Task>(async () =>
             {
                 IsLoading = true;
                 await LoadData();
                 IsLoading = false;
-            }, DispatcherPriority.DataBind);
+            }));
 
         }
 
