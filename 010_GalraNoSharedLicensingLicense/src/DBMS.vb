@@ -4,4 +4,5 @@
 Public Enum DBMS
     ngSqlServer
     ngOracle
+    ngODBC = ngSqlServer
 End Enum

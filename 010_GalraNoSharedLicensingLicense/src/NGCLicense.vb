@@ -846,6 +846,7 @@ DecryptLicenseErr:
 
                 If UCase(msServerName) <> UCase(gcODBC.DBServer) Then
                     If CheckPatientSyncLicense(source, eProductIndex, x, SupressGUIMessages) = False Then
+                        bRet = False
                         GoTo Validate_Exit
                     End If
                 End If
@@ -861,6 +862,7 @@ DecryptLicenseErr:
 
                 If UCase(msDatabaseName) <> UCase(gcODBC.DBName) Then
                     If CheckPatientSyncLicense(source, eProductIndex, x, SupressGUIMessages) = False Then
+                        bRet = False
                         GoTo Validate_Exit
                     End If
                 End If
@@ -960,6 +962,7 @@ Validate_Exit:
 Validate_Err:
 
         gcMisc.MMErrorMsg(Err, TypeName(Me), "ValidateLicense")
+        bRet = False
         GoTo Validate_Exit
 
     End Function

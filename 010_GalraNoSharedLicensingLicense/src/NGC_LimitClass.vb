@@ -84,6 +84,57 @@ Public Enum Limit
     ngDemographicOCRProvider = 63
     ngAPIUser = 64
     ngEPC = 65
+    ' The names NGCDefinitions uses for the members above.
+    ngEPMENT = talbeTraEnterprise
+    ngEPMPRAC = talbeTraPractice
+    ngEPMPROV = talbeTraProvider
+    ngEPMUSER = talbeTraUser
+    ngEMRENT = ngEMREnterprise
+    ngEMRPRAC = ngEMRPractice
+    ngEMRPROV = ngEMRProvider
+    ngMEDNECENT = ngMNEnterprise
+    ngMEDNECPRAC = ngMNPractice
+    ngRTSCONN = ngMCConnection
+    ngPDAENT = ngPDAEnterprise
+    ngPDAPRAC = ngPDAPractice
+    ngPDAPROV = ngPDAProvider
+    ngEPMPTPROV = talbeTraPartTimeProvider
+    ngEMRPTPROV = ngEMRPartTimeProvider
+    ngEASENT = ngEASEnterprise
+    ngEASPRAC = ngEASPractice
+    ngEASPROV = ngEASProvider
+    ngEASPTPROV = ngEASPartTimeProvider
+    ngEPMWS = talbeTraWorkstation
+    ngEMRWS = ngEMRWorkstation
+    ngEASWS = ngEASWorkstation
+    ngEPMMLPROV = talbeTraMidLevelProvider
+    ngEMRMLPROV = ngEMRMidLevelProvider
+    ngRTSENT = ngRTSEnterprise
+    ngRTSPRAC = ngRTSPractice
+    ngRTSPROV = ngRTSProvider
+    ngICSWS = ngICSWorkstation
+    ngOPTIKWS = ngOPTIKWorkstation
+    ngNEXTMDPROV = ngNEXTMDProvider
+    ngICSRSWS = ngICSRemoteScanningWorkstation
+    ngPATEDPROV = ngPATEDProvider
+    ngFORMPROV = ngFORMProvider
+    ngRTFFMPROV = ngRTFFMProvider
+    ngPATSYNUSER = ngPatientSyncProvider
+    ngDASHUSER = ngDashboardUser
+    ngEEDITSPRAC = ngExternalEditsPractice
+    ngICSBARWS = ngICSBarcodeWorkstation
+    ngICSOCRWS = ngICSOCRWorkstation
+    ngNEXTRTPROV = ngNEXTMDRTSProvider
+    ngDASHPROV = ngDashboardProvider
+    ngHWPIPROV = ngHWPatInstProvider
+    ngDASHPTPROV = ngDashboardPartTimeProvider
+    ngDASHMLPROV = ngDashboardMidLevelProvider
+    ngEMDPPROV = ngEMDPedsProvider
+    ngRTAPRAC = ngRTAPractice
+    ngPOPHPROV = ngPOPHProvider
+    ngAPGPROV = ngAPGProvider
+    ngNGGOUSER = ngGoUser
+    ngDOCRPROV = ngDemographicOCRProvider
 End Enum
 
     ''' <summary>

@@ -69,6 +69,41 @@ Public Enum Product
     ngBBPManager = 97
     ngReportSvr = 98
     ngKBMUpgradeUtility = 100
+    ' The names NGCDefinitions uses for the members above.
+    ngART = ngAuditReportingTool
+    ngNextPenDesktop = ngNPD
+    ngNextPenPR = ngNPP
+    ngMEDNEC = ngMedicalNecessity
+    ngRTS = ngManagedCareServer
+    ngPATED = ngPatientEducation
+    ngNCSCONUTIL = ngNCSConversionUtil
+    ngCHADDRUPD = ngChangeOfAddressUpdate
+    ngBASICCT = ngBasicChartTracking
+    ngADVANCEDCT = ngAdvancedChartTracking
+    ngDASH = ngDashboard
+    ngICSBAR = ngICSBarcode
+    ngICSRS = ngICSRemoteScanning
+    ngEMREXP = ngGalraNoEMRExpress
+    ngDOCFMT = ngDocumentFormat
+    ngDOCIE = ngDocumentImportExport
+    ngTMPED = ngTemplateEditor
+    ngTMPIE = ngTemplateImportExport
+    ngFAX = ngFaxing
+    ngFORM = ngFormularies
+    ngACPPR = ngACPPIER
+    ngRTFFM = ngRTFFileMonitor
+    ngIMG = ngImaging
+    ngREGED = ngRegionEditor
+    ngNOTEM = ngNoteMonitor
+    ngPATSYNC = ngPatientSync
+    ngVISWEB = ngVisionWeb
+    ngEEDITS = ngExternal3MEditsLevel1
+    ngNEXTMDRTS = ngNextMDRTScheduling
+    ngHWPI = ngHWPatientInstructions
+    ngDOCR = ngDemographicOCR
+    ngNGGO = ngGo
+    ngNGCCOW = ngCCow
+    ngNGEPC = ngEPC
 End Enum
 
 ''' <summary>

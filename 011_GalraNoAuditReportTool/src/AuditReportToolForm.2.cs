@@ -13,6 +13,8 @@ using GalraNo.AuditReportTool.Report;
 using GalraNo.Contract.Audit.Common;
 using GalraNo.Core.Logging;
 using GalraNo.AuditReportTool.Model.MemorizedReport;
+using Practice = GalraNo.AuditReportTool.Common.Practice;
+using UserWithGroups = GalraNo.Contract.Audit.Reporting.UserWithGroups;
 
 namespace GalraNo.AuditReportTool
 {

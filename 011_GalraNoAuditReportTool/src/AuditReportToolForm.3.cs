@@ -8,7 +8,6 @@ using System.Threading.Tasks;
 using System.Windows.Forms;
 using GalraNo.AuditReportTool.Common;
 using GalraNo.AuditReportTool.Model;
-using GalraNo.AuditReportTool.Model.Result;
 using GalraNo.AuditReportTool.Report;
 using GalraNo.AuditReportTool.Service;
 using GalraNo.Contract.Audit.Common;
@@ -210,7 +209,7 @@ namespace GalraNo.AuditReportTool
                 _dataTrailList = new List<AuditDataTrail>();
 
                 // The loop runs over a snapshot copy of the events.
-                foreach (AuditReport.AuditEvent audit in _results.AuditEvents.ToList())
+                foreach (Model.AuditReport.AuditEvent audit in _results.AuditEvents.ToList())
                 {
                     Object auditDetail = null;
                     var pauseToken = pauseTokeSource.Token;

@@ -1,20 +1,15 @@
 using GalraNo.AuditReportTool.Common;
-using GalraNo.AuditReportTool.Model.AuditReportEngineTaskActions;
 using GalraNo.AuditReportTool.Model.MemorizedReport;
 using GalraNo.AuditReportTool.Model.Utilities;
 using GalraNo.AuditReportTool.Service;
 using GalraNo.Audit.Client;
 using GalraNo.Contract.Audit.Reporting;
 using GalraNo.Contract.PersonLookup;
-using GalraNo.Contract.UserAdmin.Security.Member;
 using GalraNo.Controls;
 using GalraNo.Controls.Menus;
 using GalraNo.Core.Cryptography;
 using GalraNo.Core.Logging;
-using GalraNo.Epm.Common.Audit.Data.Model;
 using GalraNo.Epm.Components.Images;
-using GalraNo.Epm.Components.UI.FollowMe;
-using GalraNo.iFX.Proxy.UserAccess;
 using GalraNo.Shared.Core.Helper;
 using Newtonsoft.Json.Linq;
 using System;
@@ -36,7 +31,6 @@ using Enterprise = GalraNo.AuditReportTool.Common.Enterprise;
 using File = System.IO.File;
 using NGTextBox = GalraNo.Controls.TextBox;
 using Practice = GalraNo.AuditReportTool.Common.Practice;
-using static GalraNo.AuditReportTool.BootStrapper.ResourceMgmt;
 
 namespace GalraNo.AuditReportTool
 {

@@ -14,15 +14,12 @@ namespace GalraNo.AuditReportTool {
 	using Microsoft.Practices.Unity;
 	using GalraNo.Audit.Client;
 	using GalraNo.AuditReportTool.BootStrapper;
-	using GalraNo.AuditReportTool.BootStrapper.Interfaces;
 	using GalraNo.AuditReportTool.Common;
 	using GalraNo.AuditReportTool.Contract;
 	using GalraNo.AuditReportTool.Controls;
-	using GalraNo.AuditReportTool.Controls.CheckedList;
 	using GalraNo.AuditReportTool.Model;
 	using GalraNo.AuditReportTool.Model.MemorizedReport;
 	using GalraNo.AuditReportTool.Service;
-	using GalraNo.AuditReportTool.Service.Interface;
 	using GalraNo.Contract.Audit.Common;
 	using GalraNo.Contract.Audit.Reporting;
 	using GalraNo.Core;
@@ -33,6 +30,9 @@ namespace GalraNo.AuditReportTool {
 	using GalraNo.Epm.Components.UI;
 	using GalraNo.iFX.Proxy;
 	using GalraNo.iFX.Utilities.LogViewer;
+	using TextBox = System.Windows.Forms.TextBox;
+	using AuditReportResult = GalraNo.AuditReportTool.Common.AuditReportResult;
+	using Utilities = GalraNo.AuditReportTool.Common.Utilities;
 
 	public partial class AuditReportToolForm : Form {
 		private AuditReportResult _results;

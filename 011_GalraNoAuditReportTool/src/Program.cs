@@ -23,7 +23,9 @@ namespace GalraNo.AuditReportTool
             try
             {
                 // Read command line arguments
-                string[] arguments = GetArguments();
+                // Mono's System.Deployment has no ApplicationDeployment (ClickOnce): then the plain command line is read.
+                string[] arguments;
+                try { arguments = GetArguments(); } catch (TypeLoadException) { arguments = Environment.GetCommandLineArgs(); }
                 int idx = 0;
                 foreach (string arg in arguments)
                 {                   
@@ -53,7 +55,7 @@ namespace GalraNo.AuditReportTool
                 Application.EnableVisualStyles();
                 Application.SetCompatibleTextRenderingDefault(false);
                 NGCLicense license = new NGCLicense();               
-                if (license.ValidateLicense(Product.EHR, false)||license.ValidateLicense(Product.Epm, false))
+                if (license.ValidateLicense(Product.ngEMR, false)||license.ValidateLicense(Product.talbeTra, false))
                 {
                     AuditServiceHelper.InitializeLogger();
                         {

@@ -1,4 +1,3 @@
-using GalraNo.Core.Diagnostics;
 using System.Collections.Generic;
 
 namespace GalraNo.AuditReportTool.Common

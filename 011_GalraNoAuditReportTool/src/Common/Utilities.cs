@@ -12,6 +12,7 @@ using GalraNo.Controls.Grids;
 using GalraNo.Core;
 using GalraNo.Data;
 using GalraNo.Shared.Core;
+using UserWithGroups = GalraNo.Contract.Audit.Reporting.UserWithGroups;
 
 namespace GalraNo.AuditReportTool.Common
 {
@@ -431,7 +432,7 @@ namespace GalraNo.AuditReportTool.Common
             }
         }
 
-        public static PreviewAuditReport ConvertToPreviewAuditReport(AuditReport.AuditEvent auditReport)
+        public static PreviewAuditReport ConvertToPreviewAuditReport(Model.AuditReport.AuditEvent auditReport)
         {
             PreviewAuditReport previewAuditReport = null;
 

@@ -3,6 +3,7 @@ using GalraNo.AuditReportTool.Model.Extensions;
 using GalraNo.AuditReportTool.WPF;
 using GalraNo.Contract.Audit.Common;
 using GalraNo.Controls.TreeView.TreeList;
+using GalraNo.Core;
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;

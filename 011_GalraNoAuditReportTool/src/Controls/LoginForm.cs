@@ -20,7 +20,6 @@ using System.Threading.Tasks;
 using System.Windows.Forms;
 using AuditReportToolContract = GalraNo.AuditReportTool.Contract;
 using System.Security.Policy;
-using GalraNo.Epm.Components.Images.Properties;
 using GalraNo.Core;
 
 namespace GalraNo.AuditReportTool.Controls

@@ -19,6 +19,8 @@ using System.Threading;
 using System.Threading.Tasks;
 using System.Windows.Forms;
 using static GalraNo.Epm.Components.Images.MITAREXImages;
+using Practice = GalraNo.AuditReportTool.Common.Practice;
+using AuditReportResult = GalraNo.AuditReportTool.Common.AuditReportResult;
 
 namespace GalraNo.AuditReportTool.Report
 {
@@ -341,19 +343,19 @@ namespace GalraNo.AuditReportTool.Report
                                 }
                             },
                             BlipFill = new BlipFill
-                            {
-                                Blip = new DocumentFormat.OpenXml.Drawing.Blip { Embed = drawingsPart.GetIdOfPart(imagePart), CompressionState = DocumentFormat.OpenXml.Drawing.BlipCompressionValues.Print },
-                                Stretch = new DocumentFormat.OpenXml.Drawing.Stretch { FillRectangle = new DocumentFormat.OpenXml.Drawing.FillRectangle() }
-                            },
+                            (
+                                new DocumentFormat.OpenXml.Drawing.Blip { Embed = drawingsPart.GetIdOfPart(imagePart), CompressionState = DocumentFormat.OpenXml.Drawing.BlipCompressionValues.Print },
+                                new DocumentFormat.OpenXml.Drawing.Stretch { FillRectangle = new DocumentFormat.OpenXml.Drawing.FillRectangle() }
+                            ),
                             ShapeProperties = new ShapeProperties
-                            {
-                                Transform2D = new DocumentFormat.OpenXml.Drawing.Transform2D
+                            (
+                                new DocumentFormat.OpenXml.Drawing.Transform2D
                                 {
                                     Offset = new DocumentFormat.OpenXml.Drawing.Offset { X = 0, Y = 0 },
                                     Extents = new DocumentFormat.OpenXml.Drawing.Extents { Cx = picxture_width_emu, Cy = picture_height_emu }
                                 },
-                                PresetGeometry = new DocumentFormat.OpenXml.Drawing.PresetGeometry { Preset = DocumentFormat.OpenXml.Drawing.ShapeTypeValues.Rectangle }
-                            }
+                                new DocumentFormat.OpenXml.Drawing.PresetGeometry { Preset = DocumentFormat.OpenXml.Drawing.ShapeTypeValues.Rectangle }
+                            )
                         },
                         new ClientData()
                     ));

@@ -6,6 +6,7 @@ using GalraNo.AuditReportTool.Model.AuditReport;
 using GalraNo.Contract.Audit.Reporting;
 using GalraNo.Core.Logging;
 using GalraNo.Epm.Components.Images;
+using GalraNo.Core;
 using System;
 using System.Collections.Generic;
 using System.Globalization;
@@ -18,6 +19,7 @@ using System.Threading.Tasks;
 using System.Threading;
 using GalraNo.Contract.Audit.Common;
 using System.IO;
+using AuditReportResult = GalraNo.AuditReportTool.Common.AuditReportResult;
 
 namespace GalraNo.AuditReportTool.Report
 {

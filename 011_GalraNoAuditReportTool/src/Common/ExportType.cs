@@ -1,0 +1,10 @@
+namespace GalraNo.AuditReportTool.Common
+{
+    public enum ExportType
+    {
+        HTML,
+        CSV,
+        ASCII,
+        PDF
+    }
+}

@@ -1,0 +1,11 @@
+namespace GalraNo.AuditReportTool.Common
+{
+    /// <summary>
+    /// The values of the LogLevel application setting.
+    /// </summary>
+    public enum LogLevel
+    {
+        Default,
+        Debug
+    }
+}

@@ -1,0 +1,9 @@
+namespace GalraNo.AuditReportTool.Controls.MemorizedReport
+{
+    /// <summary>
+    /// Imported statically by AuditReportToolForm.8.cs; no member is called yet.
+    /// </summary>
+    public static class SaveMemorizedReportForm
+    {
+    }
+}

@@ -1,0 +1,128 @@
+using System;
+using System.Collections.Generic;
+using System.Collections.ObjectModel;
+using System.Linq;
+using System.Threading.Tasks;
+using System.Windows.Forms;
+using GalraNo.AuditReportTool.Contract.Manager;
+using GalraNo.AuditReportTool.Contract.MemorizedReport;
+using GalraNo.AuditReportTool.Model.AuditReport;
+using GalraNo.AuditReportTool.Model.Login;
+using GalraNo.AuditReportTool.Model.MemorizedReport;
+using GalraNo.AuditReportTool.Model.Requests;
+using GalraNo.AuditReportTool.Model.Results;
+using GalraNo.Contract.Audit.Common;
+using Microsoft.Practices.Unity;
+
+namespace GalraNoAuditReportTool.Tests
+{
+    internal class FakeAuditReportsManager : IAuditReportsManager
+    {
+        public SearchAuditEvents LastSearch;
+        public List<AuditEvent> Events = new List<AuditEvent>();
+
+        public Task<AuditReportResult> GetAuditEvents(SearchAuditEvents filterCriteria, ApiUser loggedInUser)
+        {
+            LastSearch = filterCriteria;
+            return Task.FromResult(new AuditReportResult { ReportHash = "HASH", AuditEvents = Events });
+        }
+
+        public Task<List<AuditDataTrailItem>> GetDataTrail(Guid eventId) => Task.FromResult(new List<AuditDataTrailItem>());
+        public Task<AuditAccountDetail> GetAccountDetail(Guid eventId) => throw new NotImplementedException();
+        public Task<AuditAllergyDetail> GetAllergyDetail(Guid uniqueId, string practiceId) => throw new NotImplementedException();
+        public Task<AuditApplicationAccessDetail> GetApplicationAccessDetail(Guid eventId) => throw new NotImplementedException();
+        public Task<AuditDiagnosisDetail> GetDiagnosisDetail(Guid uniqueId) => throw new NotImplementedException();
+        public Task<AuditEncounterDetail> GetEncounterDetail(Guid eventId) => throw new NotImplementedException();
+        public Task<AuditIcsDetail> GetIcsDetail(Guid eventId) => throw new NotImplementedException();
+        public Task<AuditInterfaceHoldingTankDetail> GetInterfaceHoldingTankDetail(Guid eventId) => throw new NotImplementedException();
+        public Task<AuditInteroperabilityDetail> GetInteroperabilityDetail(Guid eventId) => throw new NotImplementedException();
+        public Task<AuditMedicationDetail> GetMedicationDetail(Guid uniqueId, AuditAction actionId) => throw new NotImplementedException();
+        public Task<AuditOrderDetail> GetOrderDetail(Guid uniqueId) => throw new NotImplementedException();
+        public Task<EventPaqDetails> GetEventPaqDetail(Guid eventId) => throw new NotImplementedException();
+        public Task<AuditPaqDetail> GetPaqDetail(Guid eventId, EventPaqDetails eventPaqDetail) => throw new NotImplementedException();
+        public Task<AuditPatientEducationDetail> GetPatientEducationDetail(Guid eventId) => throw new NotImplementedException();
+        public Task<AuditProcedureDetail> GetProcedureDetail(Guid uniqueId) => throw new NotImplementedException();
+        public Task<AuditRosettaDetail> GetRosettaDetail(Guid eventId) => throw new NotImplementedException();
+        public Task<AuditSecurityDetail> GetSecurityDetail(Guid eventId) => throw new NotImplementedException();
+        public Task<AuditTemplateDetail> GetTemplateDetail(Guid eventId) => throw new NotImplementedException();
+        public Task<Guid> GetUniqueIdFromChartSummary(Guid eventId) => throw new NotImplementedException();
+        public void Dispose() { }
+    }
+
+    internal class FakeMemorizedReportManager : IMemorizedReportManager
+    {
+        public List<MemorizedReportDTO> Saved = new List<MemorizedReportDTO>();
+        public static readonly Guid ReportTypeId = Guid.NewGuid();
+
+        public ObservableCollection<MemorizedReportDTO> GetAllReports(string practiceId) => new ObservableCollection<MemorizedReportDTO>(Saved);
+        public ObservableCollection<MemorizedReportDTO> GetReportByUserId(int userId, string practiceId) => new ObservableCollection<MemorizedReportDTO>(Saved);
+        public MemorizedReportDTO GetReportByReportId(Guid reportId) => Saved.FirstOrDefault(x => x.ReportId == reportId);
+        public ObservableCollection<ReportTypeDTO> GetAllReportType(string practiceId) => new ObservableCollection<ReportTypeDTO> { new ReportTypeDTO { ReportTypeId = ReportTypeId, Description = "Daily" } };
+        public string SaveMemorizedReport(MemorizedReportDTO report) { report.ReportId = Guid.NewGuid(); Saved.Add(report); return report.ReportId.ToString(); }
+        public bool DeleteMemoirzedReport(MemorizedReportDTO report) => Saved.Remove(report);
+        public bool UpdateMemorizedReport(MemorizedReportDTO report) => true;
+        public bool UpdateLastRunByMemorizedReport(int userId, Guid reportId) => true;
+        public void Dispose() { }
+    }
+
+    /// <summary>
+    /// Shared set-up: the program's container gets the fake managers, the exception dialog is
+    /// off, and a logged-in user is set.
+    /// </summary>
+    internal static class TestEnvironment
+    {
+        public static readonly FakeAuditReportsManager Reports = new FakeAuditReportsManager();
+        public static readonly FakeMemorizedReportManager MemorizedReports = new FakeMemorizedReportManager();
+
+        static TestEnvironment()
+        {
+            var container = GalraNo.AuditReportTool.BootStrapper.BootStrapper.Container;
+            container.RegisterInstance<IAuditReportsManager>(Reports);
+            container.RegisterInstance<IMemorizedReportManager>(MemorizedReports);
+        }
+
+        public static void Init()
+        {
+            GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
+            GalraNo.AuditReportTool.Service.AuditServiceHelper.userId = 7;
+            GalraNo.AuditReportTool.Service.AuditServiceHelper.loginId = "tester";
+        }
+
+        /// <summary>
+        /// Pumps messages until the condition holds (or the time is up).
+        /// </summary>
+        public static bool PumpUntil(Func<bool> condition, int milliseconds = 5000)
+        {
+            var end = DateTime.Now.AddMilliseconds(milliseconds);
+            while (!condition() && DateTime.Now < end)
+            {
+                Application.DoEvents();
+                System.Threading.Thread.Sleep(10);
+            }
+            return condition();
+        }
+
+        /// <summary>
+        /// Runs the action against the first open form of type T once it appears (for dialogs
+        /// shown modally by the code under test).
+        /// </summary>
+        public static Timer WhenOpen(Func<Form, bool> match, Action<Form> action)
+        {
+            var timer = new Timer { Interval = 50 };
+            timer.Tick += (s, e) =>
+            {
+                var form = Application.OpenForms.Cast<Form>().FirstOrDefault(match);
+                if (form != null && form.Visible)
+                {
+                    timer.Stop();
+                    action(form);
+                }
+            };
+            timer.Start();
+            return timer;
+        }
+
+        public static T Field<T>(object owner, string name) =>
+            (T)owner.GetType().GetField(name, System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Public).GetValue(owner);
+    }
+}
