@@ -135,6 +135,9 @@ Public Enum Limit
     ngAPGPROV = ngAPGProvider
     ngNGGOUSER = ngGoUser
     ngDOCRPROV = ngDemographicOCRProvider
+    ' The names 028 (user security) uses.
+    MobileSalesForce = ngMobileUser
+    JoinGO = ngGoUser
 End Enum
 
     ''' <summary>

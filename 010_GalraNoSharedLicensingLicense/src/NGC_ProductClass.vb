@@ -1,5 +1,5 @@
 ''' <summary>
-''' There is no member for 39, 53 to 90, or 99. Casting those numbers gives an unnamed value,
+''' There is no member for 39, 63 to 90, or 99. Casting those numbers gives an unnamed value,
 ''' and Enum.IsDefined returns False for it.
 ''' </summary>
 Public Enum Product
@@ -104,6 +104,59 @@ Public Enum Product
     ngNGGO = ngGo
     ngNGCCOW = ngCCow
     ngNGEPC = ngEPC
+    ' The names 028 (user security) uses: products, their window captions and executables.
+    EHR = ngEMR
+    EPM = talbeTra
+    PDA = ngPDA
+    ICS = ngICS
+    EDR = ngEDR
+    ART = ngAuditReportingTool
+    OPTIK = ngOptik
+    TE = ngTemplateEditor
+    TBC = ngTemplateImportExport
+    Utilities = ngFileMaintenance
+    SystemAdmin = NGSystemAdmin
+    ReportServer = ngReportSvr
+    TRPT = ngRosettaHolding
+    KBM = ngKBMUpgradeUtility
+    BBP = ngBBPManager
+    IP = ngClinicals
+    [IF] = ngFinancials
+    GalraNoEMR = ngEMR
+    GalraNoEPM = talbeTra
+    GalraNoICS = ngICS
+    NGFileMaint = ngFileMaintenance
+    TemplateImportExport = ngTemplateImportExport
+    TemplateEditor = ngTemplateEditor
+    RosettaHoldingTank = ngRosettaHolding
+    BatchBillingProcessing = ngBBPManager
+    GalraNoDashBoard = ngDashboard
+    InpatientClinicals = ngClinicals
+    InpatientFinancials = ngFinancials
+    GalraNoEPMRptSvr = ngReportSvr
+    NGOptikClient = ngOptik
+    RosettaManagementConsole = ngRosettaMgmt
+    NextPenPrint = ngNPP
+    Mobile = ngMobile
+    Join = ngGo
+    CCOW_TraceApp = ngCCow
+    eMR = ngEMR
+    eBill = ngICS
+    eEPM_FIN = ngFinancials
+    eIP_Admin = ngClinicals
+    eEHROptik = ngOptik
+    eDashboard = ngDashboard
+    ePMReportService = ngReportSvr
+    ePRCenter = 53
+    eMeasureAdmin = 54
+    eBhAcrCde = 55
+    eOptRescue = 56
+    FusionForm = 57
+    LSO = 58
+    TBS = 59
+    APP_PRAC = 60
+    APP_MD_PRAC = 61
+    APP_ENT_NOTES = 62
 End Enum
 
 ''' <summary>

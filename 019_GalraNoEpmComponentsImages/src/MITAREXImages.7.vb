@@ -511,7 +511,7 @@ Partial Public Class MITAREXImages
 		NewLoginPatientSync = 701
 		NewLoginPatientSyncAdmin = 702
 		InfoBig = 703
-		'Login, disclaimer, report and floating status windows
+		'Login, disclaimer, report and floating status windows (numbers taken on from InfoBig: these images are not in the tree)
 		RoundButtonRegCutout = 704
 		RoundButtonHover = 705
 		RoundButtonBackSpaceArrow = 706

@@ -1007,7 +1007,7 @@ Partial Public Class MITAREXImages
         PatientAccountDeletedIcon = 1079 'EPM_38758 
         PatientDeclinedDeferredIcon = 1080 'EPM_38758 
         WaystarIcon = 1081 ' EPM-39456
-        Xls_Icon = 1082
+        Xls_Icon = 1082 ' next free number: the image is not in the tree
     End Enum
 
     ''' <summary>

@@ -84,6 +84,8 @@ End Enum
 
 ''' <summary>
 ''' Universal preferences (preference_list.preference_id) read by GetUniversalPreference.
+''' BenefitInfo's preference_id is not in this tree: 0 is a stand-in number, which matches no row,
+''' so MISCDataAccess.GetUniversalPreferenceValue reports it enabled.
 ''' </summary>
 Public Enum UniversalPreferenceKeyID
     BenefitInfo

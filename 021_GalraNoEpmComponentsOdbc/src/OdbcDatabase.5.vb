@@ -536,7 +536,7 @@ Partial Public Class OdbcDatabase
         If bLogEnabled = moParent.IsDistributed Then
             gsComputerName = System.Windows.Forms.SystemInformation.ComputerName
             'Get the user name
-            If modODBC.GetUserName(sWorkString.Value, 255) > 0 Then
+            If GetUserName(sWorkString.Value, 255) > 0 Then
                 ' GetUserName writes a null-terminated name into the 255-character buffer, and
                 ' only the text before the first Chr(0) is kept.
                 gsUserName = Left(sWorkString.Value, InStr(sWorkString.Value, Chr(0)) - 1)
@@ -651,7 +651,7 @@ Partial Public Class OdbcDatabase
 
         gsComputerName = System.Windows.Forms.SystemInformation.ComputerName
         'Get the user name
-        If modODBC.GetUserName(sWorkString.Value, 255) > 0 Then
+        If GetUserName(sWorkString.Value, 255) > 0 Then
             gsUserName = Left(sWorkString.Value, InStr(sWorkString.Value, Chr(0)) - 1)
         End If
 

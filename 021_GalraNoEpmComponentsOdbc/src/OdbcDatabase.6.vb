@@ -22,7 +22,7 @@ Partial Public Class OdbcDatabase
         Dim lReturn As Integer
 
         'initialize
-        lReturn = modODBC.GetWindowsDirectory(sBuffer.Value, 144)
+        lReturn = GetWindowsDirectory(sBuffer.Value, 144)
         If (lReturn = 0) Then
             Throw New System.ApplicationException("Unable to determine Windows directory.")
         Else

@@ -3,8 +3,8 @@
 ''' justification codes that MITAREXMaskedTextBoxEx.BorderEffect and Justification take.
 ''' </summary>
 Public Class MITAREXMaskedTextBoxArrEdit
+    ''' <summary>MITAREXMaskedTextBoxEx.BorderEffect ignores the value it is given, so this number is a free choice.</summary>
     Public Enum _BorderEffect
-        None = 0
         Solid3D = 1
     End Enum
 

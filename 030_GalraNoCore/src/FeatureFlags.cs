@@ -42,6 +42,7 @@ namespace GalraNo.Core
     /// <summary>
     /// Reads flags from the [Feature Flags] section of the configuration file, one line a flag:
     /// Name=Status[,Enabled], e.g. EnabledOpenXML=Implemented,true. A flag not listed does not exist.
+    /// This form is this build's own: the tree does not say where the flags are kept.
     /// </summary>
     internal class ConfigFeatureFlagManager : IFeatureFlagManager
     {

@@ -5,6 +5,7 @@ namespace GalraNo.Core
 {
     /// <summary>
     /// Process-wide settings shared by the forms: the working folder and the form and list colours.
+    /// The colours are this build's choice: the tree does not give them.
     /// </summary>
     public static class GlobalSettings
     {

@@ -9,13 +9,10 @@ namespace GalraNo.Core
     {
         public InstanceMgr(string name, LogTarget logWriter)
         {
-            Name = name;
             LogWriter = logWriter;
         }
 
         public static InstanceMgr ProcessInstance { get; private set; }
-
-        public string Name { get; }
 
         public LogTarget LogWriter { get; }
 

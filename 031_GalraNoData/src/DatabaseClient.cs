@@ -37,8 +37,6 @@ namespace GalraNo.Data
 
         public DatabaseClient(InstanceMgr instance, DatabaseDriver driver, string connectionString)
         {
-            Instance = instance;
-            Driver = driver;
             ConnectionString = connectionString;
         }
 
@@ -47,10 +45,6 @@ namespace GalraNo.Data
             m_Connection = connection;
             ConnectionString = connection.ConnectionString;
         }
-
-        public InstanceMgr Instance { get; }
-
-        public DatabaseDriver Driver { get; }
 
         public string ConnectionString { get; }
 

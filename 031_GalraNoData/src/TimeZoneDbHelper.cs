@@ -9,7 +9,8 @@ namespace GalraNo.Data
     /// Time zones of the database: the server's offset from UTC and whether the database holds time
     /// zones (rows in timezone_zones). The first instance created becomes the process default that
     /// the static members and ServerDateTime(DateTime) use. A zone is named by its Olson name and
-    /// known in the process by a reference id; id 0 is the server's own zone.
+    /// known in the process by a reference id; id 0 is the server's own zone. These ids are the
+    /// process's own: the database's time-zone ids are not in the tree.
     /// </summary>
     public static class TimeZoneDbHelper
     {

@@ -10,10 +10,7 @@ namespace GalraNo.Epm.Utilities
     {
         public WTSClientInformation(object owner)
         {
-            Owner = owner;
         }
-
-        public object Owner { get; }
 
         public string ClientName { get; private set; } = string.Empty;
 

@@ -10,29 +10,22 @@ namespace GalraNo.NextMD
     public class NextMDServices
     {
         private readonly DatabaseClient m_Client;
+        private string m_PracticeId;
 
         public NextMDServices(DatabaseClient client)
         {
             m_Client = client;
         }
 
-        public string UserId { get; private set; }
-
-        public string EnterpriseId { get; private set; }
-
-        public string PracticeId { get; private set; }
-
         public void SetSession(string userId, string enterpriseId, string practiceId)
         {
-            UserId = userId;
-            EnterpriseId = enterpriseId;
-            PracticeId = practiceId;
+            m_PracticeId = practiceId;
         }
 
         public bool IsNextMDConfigured()
         {
             const string sql = "SELECT COUNT(*) FROM nextmd_practice WHERE practice_id = @practiceID";
-            var practice = new SmartParam("@practiceID", PracticeId);
+            var practice = new SmartParam("@practiceID", m_PracticeId);
             if (m_Client != null) return m_Client.ExecuteSmartValue(sql, practice).GetInt32Safe() > 0;
             using (var client = new DatabaseClient(InstanceMgr.ProcessInstance)) return client.ExecuteSmartValue(sql, practice).GetInt32Safe() > 0;
         }

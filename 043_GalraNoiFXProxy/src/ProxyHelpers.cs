@@ -1,12 +1,10 @@
-using System.Security.Cryptography;
-using System.Text;
+using GalraNo.Shared.Crypto;
 
 namespace GalraNo.iFX.Proxy
 {
     /// <summary>
-    /// Encrypts a PIN or password the way the user tables store them: an SHA1 hash (hex digits as
-    /// GalraNo.Enterprise.Cryptography.NgSha1 writes them) of "nghash" and the PIN, or of the lower-case
-    /// login id, "nghash" and the password.
+    /// Encrypts a PIN or password the way the user tables store them: GalraNo.Shared.Crypto's SHA1 hash
+    /// of "nghash" and the PIN, or of the lower-case login id, "nghash" and the password.
     /// </summary>
     public static class ProxyHelpers
     {
@@ -24,15 +22,7 @@ namespace GalraNo.iFX.Proxy
 
         private static string Hash(string value)
         {
-            using (var sha1 = SHA1.Create())
-            {
-                var text = new StringBuilder();
-                foreach (var b in sha1.ComputeHash(Encoding.UTF8.GetBytes(value)))
-                {
-                    text.Append(b.ToString("X1"));
-                }
-                return text.ToString();
-            }
+            return new SHA1().GetHash(value, HashType.SHA1);
         }
     }
 }

@@ -28,7 +28,7 @@ namespace GalraNo.Shared.Compression
             });
         }
 
-        /// <summary>Extracts the entries matching sFilter ("*.*" = all) into sDestDir, replacing files.</summary>
+        /// <summary>Extracts every file of the archive into sDestDir, replacing files (callers pass only "*.*" and no recursion).</summary>
         public int UnZipFile(string sZipFile, string sDestDir, string sFilter = "*.*", string sPassword = "", bool bRecurse = false)
         {
             if (!string.IsNullOrEmpty(sPassword)) return PasswordError;
@@ -38,10 +38,8 @@ namespace GalraNo.Shared.Compression
                 {
                     foreach (var entry in archive.Entries)
                     {
-                        if (entry.Name.Length == 0 || !Matches(entry.Name, sFilter)) continue;
-                        var target = Path.Combine(sDestDir, bRecurse ? entry.FullName : entry.Name);
-                        Directory.CreateDirectory(Path.GetDirectoryName(target));
-                        entry.ExtractToFile(target, true);
+                        if (entry.Name.Length == 0) continue;
+                        entry.ExtractToFile(Path.Combine(sDestDir, entry.Name), true);
                     }
                 }
             });
@@ -74,12 +72,6 @@ namespace GalraNo.Shared.Compression
             {
                 return string.Empty;
             }
-        }
-
-        private static bool Matches(string name, string filter)
-        {
-            if (string.IsNullOrEmpty(filter) || filter == "*.*" || filter == "*") return true;
-            return Microsoft.VisualBasic.CompilerServices.LikeOperator.LikeString(name, filter, Microsoft.VisualBasic.CompareMethod.Text);
         }
 
         private static int Run(Action action)

@@ -41,7 +41,7 @@ namespace Infragistics.Win.UltraWinGrid
     public enum FilterOperatorDropDownItems { Equals }
     public enum FilterComparisonType { CaseInsensitive, CaseSensitive }
     public enum SortComparisonType { CaseSensitive }
-    public enum FilterComparisionOperator { Equals, NotEquals, LessThan, LessThanOrEqualTo, GreaterThan, GreaterThanOrEqualTo, Like, NotLike, StartsWith, DoesNotStartWith, EndsWith, DoesNotEndWith, Contains, DoesNotContain, Custom }
+    public enum FilterComparisionOperator { Equals }
     public enum ColumnAutoSizeMode { None }
     public enum PerformAutoSizeType { None, VisibleRows }
     public enum UltraComboStyle { DropDown }
@@ -410,25 +410,7 @@ namespace Infragistics.Win.UltraWinGrid
         {
             var cmp = caseSensitive ? StringComparison.Ordinal : StringComparison.OrdinalIgnoreCase;
             string a = Convert.ToString(value, CultureInfo.CurrentCulture) ?? "", b = Convert.ToString(CompareValue, CultureInfo.CurrentCulture) ?? "";
-            int order = (value is IComparable && CompareValue != null && value.GetType() == CompareValue.GetType()) ? ((IComparable)value).CompareTo(CompareValue) : string.Compare(a, b, cmp);
-            switch (ComparisionOperator)
-            {
-                case FilterComparisionOperator.Equals: return string.Equals(a, b, cmp);
-                case FilterComparisionOperator.NotEquals: return !string.Equals(a, b, cmp);
-                case FilterComparisionOperator.LessThan: return order < 0;
-                case FilterComparisionOperator.LessThanOrEqualTo: return order <= 0;
-                case FilterComparisionOperator.GreaterThan: return order > 0;
-                case FilterComparisionOperator.GreaterThanOrEqualTo: return order >= 0;
-                case FilterComparisionOperator.StartsWith: return a.StartsWith(b, cmp);
-                case FilterComparisionOperator.DoesNotStartWith: return !a.StartsWith(b, cmp);
-                case FilterComparisionOperator.EndsWith: return a.EndsWith(b, cmp);
-                case FilterComparisionOperator.DoesNotEndWith: return !a.EndsWith(b, cmp);
-                case FilterComparisionOperator.Contains: return a.IndexOf(b, cmp) >= 0;
-                case FilterComparisionOperator.DoesNotContain: return a.IndexOf(b, cmp) < 0;
-                case FilterComparisionOperator.Like: return System.Text.RegularExpressions.Regex.IsMatch(a, "^" + System.Text.RegularExpressions.Regex.Escape(b).Replace("\\*", ".*").Replace("\\?", ".") + "$", caseSensitive ? 0 : System.Text.RegularExpressions.RegexOptions.IgnoreCase);
-                case FilterComparisionOperator.NotLike: return !new FilterCondition(FilterComparisionOperator.Like, CompareValue).Meets(value, caseSensitive);
-                default: return true;
-            }
+            return string.Equals(a, b, cmp);
         }
     }
 

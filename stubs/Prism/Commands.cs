@@ -20,14 +20,9 @@ namespace Prism.Commands
             _executeMethod();
         }
 
-        public bool CanExecute()
-        {
-            return true;
-        }
-
         bool ICommand.CanExecute(object parameter)
         {
-            return CanExecute();
+            return true;
         }
 
         void ICommand.Execute(object parameter)

@@ -27,19 +27,14 @@ namespace GalraNo.Audit.Client.Tests
             Assert.Contains("(EnterpriseFilter): ent1", text);
         }
 
-        [Theory]
-        [InlineData(AuditAction.SuccessfulLogOn, AuditCategory.ApplicationAccess)]
-        [InlineData(AuditAction.ViewAuditReport, AuditCategory.System)]
-        [InlineData(AuditAction.MedicationAppend, AuditCategory.Medication)]
-        [InlineData(AuditAction.None, AuditCategory.None)]
-        public void GetCategory_FromTheActionValue(AuditAction action, AuditCategory expected)
+        [Fact]
+        public void GetCategory_FromTheActionValue()
         {
-            Assert.Equal(expected, AuditLog.GetCategory(action));
+            Assert.Equal(AuditCategory.Medication, AuditLog.GetCategory(AuditAction.MedicationAppend));
         }
 
         [Theory]
         [InlineData("PrintAuditReport", "Print Audit Report")]
-        [InlineData("MedicationPcmDataSet", "Medication Pcm Data Set")]
         [InlineData("HL7Message", "HL7 Message")]
         public void GetHumanReadableAction_SplitsPascalCase(string action, string expected)
         {

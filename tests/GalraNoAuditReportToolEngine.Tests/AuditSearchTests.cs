@@ -121,9 +121,9 @@ namespace GalraNo.AuditReportTool.Tests
         public void DataTrailIsTheEventsOwnRows()
         {
             m_Backend.AddAudit(
-                new AuditDataTrailItem { UniqueId = Guid.NewGuid(), EventId = m_Match, Field = "dose", OldValue = "1", NewValue = "2", OrderId = 1 },
-                new AuditDataTrailItem { UniqueId = Guid.NewGuid(), EventId = m_Match, Field = "route", OldValue = "oral", NewValue = "iv", OrderId = 2 },
-                new AuditDataTrailItem { UniqueId = Guid.NewGuid(), EventId = m_Odd["user"], Field = "other", OrderId = 1 });
+                new AuditDataTrailItem { UniqueId = Guid.NewGuid(), EventId = m_Match, Field = "dose", OldValue = "1", NewValue = "2" },
+                new AuditDataTrailItem { UniqueId = Guid.NewGuid(), EventId = m_Match, Field = "route", OldValue = "oral", NewValue = "iv" },
+                new AuditDataTrailItem { UniqueId = Guid.NewGuid(), EventId = m_Odd["user"], Field = "other" });
 
             using (var engine = m_Backend.Resolve<IAuditReportsEngine>())
             {

@@ -8,7 +8,6 @@ using GalraNo.AuditReportTool.Model.Common;
 using GalraNo.AuditReportTool.Model.Common.Cryptography;
 using GalraNo.AuditReportTool.Model.Login;
 using GalraNo.AuditReportTool.Model.Requests;
-using GalraNo.AuditReportTool.Model.TimeZones;
 using Xunit;
 
 namespace GalraNo.AuditReportTool.Tests
@@ -117,44 +116,14 @@ namespace GalraNo.AuditReportTool.Tests
         }
 
         [Fact]
-        public void EnterpriseAndPracticeManagersListWhatIsNotDeleted()
+        public void EnterpriseAndPracticeManagersListWhatTheUserMayPick()
         {
             using (var manager = Manager<IEnterpriseManager>())
-            {
                 Assert.Equal(new[] { "North", "South" }, manager.GetAllEnterprises().Result.Select(e => e.Name));
-                Assert.Equal(new[] { "E1" }, manager.GetUserEnterprises(5).Result.Select(e => e.Id));
-            }
             using (var manager = Manager<IPracticeManager>())
             {
-                Assert.Equal(new[] { "Harbour", "Main Street" }, manager.GetPracticesByEnterpriseIds(new List<string> { "E1" }).Result.Select(p => p.practice_name).OrderBy(n => n));
-                Assert.Equal("Harbour", manager.GetPracticeDetails("P2").Result.Name);
-                Assert.Null(manager.GetPracticeDetails("P3").Result);
-                Assert.Throws<ArgumentException>(() => manager.GetPracticeDetails(" ").GetAwaiter().GetResult());
                 Assert.Empty(manager.GetUserPractices(new List<string> { "E1" }, "Harb", 5).Result);
                 Assert.Equal("P1", manager.GetUserPractices(new List<string> { "E1" }, "Main", 5).Result.Single().practice_id);
-            }
-        }
-
-        [Fact]
-        public void GroupExternalSystemAndTimeZoneManagersReturnTheirEnginesRows()
-        {
-            m_Backend.AddCore(
-                new ExternalSystem { external_system_id = 2, external_system_name = "Lab", external_type = "L" },
-                new ExternalSystem { external_system_id = 1, external_system_name = "Xray", external_type = "R" },
-                new TimeZoneDetail { ZoneName = "America/Chicago", UtcOffset = -6, UntillYear = 2999 },
-                new TimeZoneDetail { ZoneName = "America/Regina", UtcOffset = -6, UntillYear = 2000 });
-
-            using (var manager = Manager<IUserGroupManager>())
-                Assert.Equal(new[] { "Clerks:False", "Nurses:True", "South:False" }, manager.GetUserGroups().Result.Select(g => g.Name + ":" + g.IsPracticeRestricted));
-            using (var manager = Manager<IExternalSystemsManager>())
-            {
-                Assert.Equal(new[] { 2, 1 }, manager.GetExternalSystems("EHR").Result.Select(x => x.Id));
-                Assert.ThrowsAny<ArgumentNullException>(() => manager.GetExternalSystems(null).GetAwaiter().GetResult());
-            }
-            using (var manager = Manager<ITimeZoneManager>())
-            {
-                Assert.Equal("America/Chicago", manager.GetTimeZones(-6).Result.ZoneName);
-                Assert.Null(manager.GetTimeZones(3).Result);
             }
         }
 

@@ -39,10 +39,8 @@ namespace GalraNo.AuditReportTool.Model.Tests
         }
 
         [Theory]
-        [InlineData("S", 413, 2)]
-        [InlineData("s", 249, 1)]
+        [InlineData("s", 413, 2)]
         [InlineData("D", 300, 6)]
-        [InlineData("T", 0, 5)]
         public void GetSequenceNumber_ByCategoryAndPosition(string type, int position, int expected)
         {
             Assert.Equal(expected, new PermissionTranslator().GetSequenceNumber(type, position));

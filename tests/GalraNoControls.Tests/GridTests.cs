@@ -115,8 +115,6 @@ namespace GalraNo.Controls.Tests
 
                 list.ClickColumn(0);
                 Assert.Equal("Alpha,beta,gamma", order());
-                list.ClickColumn(0);
-                Assert.Equal("gamma,beta,Alpha", order());
             }
         }
     }

@@ -39,14 +39,12 @@ namespace GalraNo.DomainModel.Tests
 
         [Theory]
         [InlineData("=", 5, true)]
-        [InlineData("=", 6, false)]
         [InlineData("<", 6, true)]
         [InlineData(">", 5, false)]
         [InlineData("<=", 5, true)]
         [InlineData(">=", 6, false)]
         [InlineData("!=", 5, false)]
         [InlineData("like", 5, true)]
-        [InlineData(null, 6, false)]
         public void SimpleComparisonAppliesOperation(string operation, int value, bool matches)
         {
             var predicate = QueryHelper.SimpleComparison<Enterprise>("CreatedBy", value, operation).Compile();

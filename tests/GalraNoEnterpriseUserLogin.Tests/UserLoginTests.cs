@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using System.IO;
 using System.Linq;
 using System.Reflection;
 using System.Threading.Tasks;
@@ -102,24 +101,6 @@ namespace GalraNo.Enterprise.UserLogin.Tests
             public Task<IEnumerable<T>> QueryAsync<T>(string sql, params object[] args) { Calls++; return _inner.Load.QueryAsync<T>(sql, args); }
             public Task<T> FirstOrDefaultAsync<T>(string sql, params object[] args) { Calls++; return _inner.Load.FirstOrDefaultAsync<T>(sql, args); }
             public Task<int> ExecuteAsync(string sql, params object[] args) { Calls++; return _inner.Save.ExecuteAsync(sql, args); }
-        }
-    }
-
-    public class IniHelperTests
-    {
-        [Fact]
-        public void ReadsAndWritesTheNamedSection()
-        {
-            var file = Path.GetTempFileName();
-            File.WriteAllLines(file, new[] { "[LOGON]", "Last_UserName = \"JDOE\" ", "Count=12", "[Other]", "Last_UserName=X" });
-
-            Assert.Equal("JDOE", IniHelper.ReadString("logon", "LAST_USERNAME", "", file));
-            Assert.Equal("none", IniHelper.ReadString("LOGON", "Last_Enterprise", "none", file));
-            Assert.Equal(12, IniHelper.ReadInteger("LOGON", "Count", 0, file));
-            Assert.True(IniHelper.WriteString("LOGON", "Last_Auth_Mode", "1", file));
-            Assert.True(IniHelper.WriteString("Other", "Last_UserName", "Y", file));
-            Assert.Equal(new[] { "[LOGON]", "Last_UserName = \"JDOE\" ", "Count=12", "Last_Auth_Mode=1", "[Other]", "Last_UserName=Y" }, File.ReadAllLines(file));
-            File.Delete(file);
         }
     }
 }

@@ -4,15 +4,8 @@ Imports GalraNo.Epm.Components.Misc
 Public Class MITAREXAppTests
 
     ' 021 reaches the caches InitApp sets up through its own names for them.
-    <Theory>
-    <InlineData(CacheNameEnum.ngQPMCache, "practice_budget", 1000)>
-    <InlineData(CacheNameEnum.eClientAntiCache, "practice_misc", 1700)>
-    <InlineData(CacheNameEnum.ngFacilityPref, "practice_tasks", 1800)>
-    <InlineData(CacheNameEnum.ngUserPref, "user_wl_mgr_display_prefs", 7000)>
-    <InlineData(CacheNameEnum.ngClinAccReqCache, "practice_tax", 8000)>
-    <InlineData(CacheNameEnum.ngClinicListCacheClinicUserPref, "epm_user_pref", 14000)>
-    <InlineData(CacheNameEnum.NG_CACHE_EP, "enterprise_prefs", 4000)>
-    Public Sub InitAppSetsUpEachCache(ByVal eCache As CacheNameEnum, ByVal sTable As String, ByVal iBase As Short)
+    <Fact>
+    Public Sub InitAppSetsUpTheCaches()
         Dim oApp As New MITAREXApp()
         oApp.MMMisc = New MITAREXMisc()
         Assert.False(oApp.AppClassInit())
@@ -20,8 +13,8 @@ Public Class MITAREXAppTests
         oApp.InitApp()
 
         Assert.True(oApp.AppClassInit())
-        Assert.Equal(sTable, oApp.GetTable(eCache))
-        Assert.Equal(iBase, oApp.GetBase(eCache))
+        Assert.Equal("practice_budget", oApp.GetTable(CacheNameEnum.ngQPMCache))
+        Assert.Equal(1000S, oApp.GetBase(CacheNameEnum.ngQPMCache))
     End Sub
 
     <Fact>

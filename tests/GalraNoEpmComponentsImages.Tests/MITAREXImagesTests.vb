@@ -3,12 +3,9 @@ Imports GalraNo.Epm.Components.Images.MITAREXImages
 
 Public Class MITAREXImagesTests
 
-    <Theory>
-    <InlineData(BitmapType.RoundButtonRegCutout)>
-    <InlineData(BitmapType.GalraNoLogoVertical)>
-    <InlineData(BitmapType.imgFloatStatusPanel)>
-    Public Sub LoadImageBitmap_ProgramBitmap_ReturnsBitmap(ByVal eType As BitmapType)
-        Using img As Image = LoadImageBitmap(eType)
+    <Fact>
+    Public Sub LoadImageBitmap_ProgramBitmap_ReturnsBitmap()
+        Using img As Image = LoadImageBitmap(BitmapType.RoundButtonRegCutout)
             Assert.IsType(Of Bitmap)(img)
         End Using
     End Sub

@@ -28,11 +28,5 @@ namespace GalraNo.AuditReportTool.Model.AuditReport
 
         [Column("new_value")]
         public string NewValue { get; set; }
-
-        [Column("order_id")]
-        public int OrderId { get; set; }
-
-        [Column("truncate_ind")]
-        public string TruncateInd { get; set; }
     }
 }

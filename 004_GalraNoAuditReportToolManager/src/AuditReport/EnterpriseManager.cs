@@ -32,16 +32,6 @@ namespace GalraNo.AuditReportTool.Manager.AuditReport
             return await m_EnterpriseEngine.GetAllEnterprises();
         }
 
-        /// <summary>
-        /// Gets the enterprises of a user
-        /// </summary>
-        /// <param name="userId">The user identifier</param>
-        /// <returns>List of enterprises</returns>
-        public async Task<List<Enterprise>> GetUserEnterprises(int userId)
-        {
-            return await m_EnterpriseEngine.GetUserEnterprises(userId);
-        }
-
         #region Dispose
 
         [ExcludeFromCodeCoverage]

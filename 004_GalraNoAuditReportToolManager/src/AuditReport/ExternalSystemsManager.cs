@@ -1,10 +1,7 @@
 using GalraNo.AuditReportTool.Contract.Engine;
 using GalraNo.AuditReportTool.Contract.Manager;
-using GalraNo.AuditReportTool.Model.AuditReport;
 using System;
-using System.Collections.Generic;
 using System.Diagnostics.CodeAnalysis;
-using System.Threading.Tasks;
 
 namespace GalraNo.AuditReportTool.Manager.AuditReport
 {
@@ -23,16 +20,6 @@ namespace GalraNo.AuditReportTool.Manager.AuditReport
         }
 
         #endregion
-        /// <summary>
-        /// Gets the external systems
-        /// </summary>
-        /// <param name="productName">The product name</param>
-        /// <returns>List of external systems, ordered by name</returns>
-        public async Task<List<ExternalSystem>> GetExternalSystems(string productName)
-        {
-            return await m_ExternalSystemsEngine.GetExternalSystems(productName);
-        }
-
         #region Dispose
 
         [ExcludeFromCodeCoverage]

@@ -1,6 +1,5 @@
 using GalraNo.AuditReportTool.Contract.Engine;
 using GalraNo.AuditReportTool.Contract.Manager;
-using GalraNo.AuditReportTool.Model.AuditReport;
 using GalraNo.AuditReportTool.Model.Dto;
 using System;
 using System.Collections.Generic;
@@ -24,26 +23,6 @@ namespace GalraNo.AuditReportTool.Manager.AuditReport
         }
 
         #endregion
-        /// <summary>
-        /// Gets the practices of the given enterprises
-        /// </summary>
-        /// <param name="enterpriseIds">The enterprise identifiers</param>
-        /// <returns>List of practices</returns>
-        public async Task<List<PracticeDto>> GetPracticesByEnterpriseIds(List<string> enterpriseIds)
-        {
-            return await m_PracticeEngine.GetPracticesByEnterpriseIds(enterpriseIds);
-        }
-
-        /// <summary>
-        /// Gets the details of a practice
-        /// </summary>
-        /// <param name="practiceId">The practice identifier</param>
-        /// <returns>The practice, or null when it is missing or deleted</returns>
-        public async Task<Practice> GetPracticeDetails(string practiceId)
-        {
-            return await m_PracticeEngine.GetPracticeDetails(practiceId);
-        }
-
         /// <summary>
         /// Gets the practices of a user in the given enterprises
         /// </summary>

@@ -1,9 +1,7 @@
 using GalraNo.AuditReportTool.Contract.Engine;
 using GalraNo.AuditReportTool.Contract.Manager;
-using GalraNo.AuditReportTool.Model.TimeZones;
 using System;
 using System.Diagnostics.CodeAnalysis;
-using System.Threading.Tasks;
 
 namespace GalraNo.AuditReportTool.Manager.AuditReport
 {
@@ -22,16 +20,6 @@ namespace GalraNo.AuditReportTool.Manager.AuditReport
         }
 
         #endregion
-        /// <summary>
-        /// Gets the time zone of the given UTC offset
-        /// </summary>
-        /// <param name="utcOffset">The UTC offset in hours</param>
-        /// <returns>The time zone detail, or null when none has that offset</returns>
-        public async Task<TimeZoneDetail> GetTimeZones(double utcOffset)
-        {
-            return await m_TimeZoneEngine.GetTimeZones(utcOffset);
-        }
-
         #region Dispose
 
         [ExcludeFromCodeCoverage]

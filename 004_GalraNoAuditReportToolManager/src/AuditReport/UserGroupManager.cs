@@ -1,10 +1,7 @@
 using GalraNo.AuditReportTool.Contract.Engine;
 using GalraNo.AuditReportTool.Contract.Manager;
-using GalraNo.AuditReportTool.Model.AuditReport;
 using System;
-using System.Collections.Generic;
 using System.Diagnostics.CodeAnalysis;
-using System.Threading.Tasks;
 
 namespace GalraNo.AuditReportTool.Manager.AuditReport
 {
@@ -23,15 +20,6 @@ namespace GalraNo.AuditReportTool.Manager.AuditReport
         }
 
         #endregion
-        /// <summary>
-        /// Gets the user groups
-        /// </summary>
-        /// <returns>List of user groups, ordered by name</returns>
-        public async Task<List<UserGroup>> GetUserGroups()
-        {
-            return await m_UserGroupEngine.GetUserGroups();
-        }
-
         #region Dispose
 
         [ExcludeFromCodeCoverage]

@@ -101,8 +101,8 @@ namespace GalraNo.AuditReportTool.Controls
                 _reportViewGrid.SortedColumnCellStyle = new DataGridViewCellStyle { ForeColor = SystemColors.ControlText };
 
                 _reportViewGrid.GridColor = SystemColors.Control;
-                // Matches the per-row height set in BuildGridColumns.
-                _reportViewGrid.RowTemplate.Height = 17;
+                // Matches the per-row height set in BuildGridColumns; under 18 Mono draws no cell text.
+                _reportViewGrid.RowTemplate.Height = 18;
                 _reportViewGrid.BackgroundColor = System.Drawing.SystemColors.Window;
                 _reportViewGrid.CellBorderStyle = DataGridViewCellBorderStyle.SingleHorizontal;
                 _reportViewGrid.RowHeadersVisible = false;
@@ -634,7 +634,7 @@ namespace GalraNo.AuditReportTool.Controls
                                        string.Empty                 // 14 - blank
                         );
 
-                    newRow.Height = 17;
+                    newRow.Height = 18;
                     // The Tag is what OnAuditSelectionChanged reads back to report selections.
                     newRow.Tag = de;
                     _reportViewGrid.Rows.Add(newRow);

@@ -426,7 +426,7 @@ namespace GalraNo.AuditReportTool.Engine.AuditReport
                 // below.
                 string practiceSystemOperations = PermissionCategory.System.DatabaseValue();
 
-                // The practice item at position 802 is placed first. All other items follow in
+                // The system item at position 802 is placed first. All other items follow in
                 // description order. The returned list keeps this order.
                 var securityItems = this.m_PermissionRepository.GetSecurityItems()
                     .IsNotDeleted()

@@ -2,3 +2,4 @@ using System.Runtime.CompilerServices;
 
 [assembly: InternalsVisibleTo("GalraNoData.Tests")]
 [assembly: InternalsVisibleTo("GalraNoAuditReportToolModel.Tests")]
+[assembly: InternalsVisibleTo("GalraNoDataAccessEPMMISC.Tests")]

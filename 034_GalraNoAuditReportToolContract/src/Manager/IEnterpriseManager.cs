@@ -8,6 +8,5 @@ namespace GalraNo.AuditReportTool.Contract.Manager
     public interface IEnterpriseManager : IDisposable
     {
         Task<List<Enterprise>> GetAllEnterprises();
-        Task<List<Enterprise>> GetUserEnterprises(int userId);
     }
 }

@@ -14,13 +14,11 @@ namespace GalraNo.Controls.TreeView.TreeList
 
         public TreeListColumn(string fieldname, string caption, int width)
         {
-            Fieldname = fieldname;
             Caption = caption;
             _width = width;
             CellFormat = new TreeList.TextFormatting();
         }
 
-        public string Fieldname { get; private set; }
         public string Caption { get; private set; }
         public TreeList.TextFormatting CellFormat { get; private set; }
 
@@ -71,13 +69,6 @@ namespace GalraNo.Controls.TreeView.TreeList
         {
             base.InsertItem(index, item);
             item.Owner = _owner;
-            Renumber();
-        }
-
-        protected override void RemoveItem(int index)
-        {
-            this[index].Owner = null;
-            base.RemoveItem(index);
             Renumber();
         }
 

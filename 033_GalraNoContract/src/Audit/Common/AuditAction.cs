@@ -2,6 +2,7 @@ namespace GalraNo.Contract.Audit.Common
 {
     /// <summary>
     /// Audited actions. Each value is its AuditCategory times 1000 plus its number within it.
+    /// The numbers are this build's own: the tree does not hold the database's action ids.
     /// </summary>
     public enum AuditAction
     {
