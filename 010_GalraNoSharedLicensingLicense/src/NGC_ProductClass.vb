@@ -1,5 +1,5 @@
 ''' <summary>
-''' There is no member for 39, 63 to 90, or 99. Casting those numbers gives an unnamed value,
+''' There is no member for 39, 58 to 90, or 99. Casting those numbers gives an unnamed value,
 ''' and Enum.IsDefined returns False for it.
 ''' </summary>
 Public Enum Product
@@ -147,16 +147,16 @@ Public Enum Product
     eEHROptik = ngOptik
     eDashboard = ngDashboard
     ePMReportService = ngReportSvr
-    ePRCenter = 53
-    eMeasureAdmin = 54
-    eBhAcrCde = 55
-    eOptRescue = 56
-    FusionForm = 57
-    LSO = 58
-    TBS = 59
-    APP_PRAC = 60
-    APP_MD_PRAC = 61
-    APP_ENT_NOTES = 62
+    ePRCenter = ngEDR
+    eMeasureAdmin = ngPopHealth
+    FusionForm = ngNPD
+    eBhAcrCde = ngICSBarcode
+    eOptRescue = ngICSOCR
+    LSO = 53
+    TBS = 54
+    APP_PRAC = 55
+    APP_MD_PRAC = 56
+    APP_ENT_NOTES = 57
 End Enum
 
 ''' <summary>

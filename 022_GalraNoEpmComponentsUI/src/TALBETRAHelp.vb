@@ -13,6 +13,8 @@ Public Class TALBETRAHelp
     Public Enum HelpMode As Integer
         ngTitleEnabled = 0
         ngTitleDisabled = 1
+        Graphic = ngTitleEnabled
+        text = ngTitleDisabled
     End Enum
 
     Private msTitleText As String

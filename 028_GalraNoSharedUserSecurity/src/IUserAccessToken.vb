@@ -32,6 +32,29 @@ Public Interface IUserAccessToken
     Function UpdateAccess(ByVal sType As String, ByVal nPermPos As Integer, ByVal bPrefLocation As Boolean) As Boolean
     Function UpdateAccess(ByVal sType As String, ByVal nPermPos As Integer, ByVal sLocationId As String) As Boolean
 
+    Event LoginScreenDisplayed(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    ReadOnly Property LimitEPMPrefLocations() As Boolean
+    ReadOnly Property LimitEHRPrefLocations() As Boolean
+    ReadOnly Property LimitEPMReportLocations() As Boolean
+    ReadOnly Property LimitEHRReportLocations() As Boolean
+    ReadOnly Property PreferredLocations() As List(Of String)
+    ReadOnly Property AllPreferredLocations() As List(Of String)
+    Function GetLoginScreen_ForceLogon() As Boolean
+    Function GetLoginScreen() As Boolean
+    Function GetLoginScreen(ByVal connectionString As String, Optional ByVal initialLogon As Boolean = False) As Boolean
+    Function GetLoginScreen(ByVal initialLogon As Boolean) As Boolean
+    Function GetLoginScreenBySessionId(ByVal sID As String) As Boolean
+    Function GetLoginScreenFromINI(ByRef sIni As String) As Boolean
+    Function GetStationID() As String
+    Sub BringAppInFocus(eProduct As GalraNo.Shared.Licensing.License.Product, sStationID As String, iUserID As Integer)
+    Sub LaunchApp(ByRef sPath As String)
+    Sub LaunchExternalApp(sPath As String)
+    Sub LaunchWebURI(Optional ByVal sUri As String = "")
+    Function GetApplicationExeByProductName(productName As String) As String
+    Sub WriteLoginInfoToINI()
+    Sub frmLogin_Shown(sender As Object, e As EventArgs)
+    Sub DeleteQRFiles()
+
 End Interface
 
 ''' <summary>

@@ -253,9 +253,9 @@ Partial Public Class NGCUserAccessToken
         Dim fRtnVal As Boolean = False
 
         ' A caller passing GsmModeNotKnown gets the mode stored on the instance.
-        If iGsmMode = GsmMode.GsmModeNotKnown Then iGsmMode = miGSMMode
+        If iGsmMode = UserSecurity.GsmMode.GsmModeNotKnown Then iGsmMode = miGSMMode
 
-        If iGsmMode = GsmMode.GsmModeOpenWindows Then
+        If iGsmMode = UserSecurity.GsmMode.GsmModeOpenWindows Then
             strSQLQuery.Append("SELECT external_system_id, external_system_name, external_gsm_id, external_type ")
             strSQLQuery.Append("FROM external_system e ")
 

@@ -61,14 +61,6 @@ Partial Public Class NGCUserAccessToken
     '*** GSM stuff ******
     '********************
 
-    '** GSM error codes
-    Private Const GSM_SOCK_ERROR As Integer = &H1B80007 '+28966919
-    Private Const GSM_ALLOC_ERROR As Integer = &H1B80001 '+28966913
-    Private Const GSM_LOCK_ERROR As Integer = &H1B80002 '+28966914
-    Private Const GSM_SOCK_INVALID_ADDRESS As Integer = &H1B80008 '+28966920
-    Private Const GSM_INVALID_SESSIONHANDLE As Integer = &H1B80019 '+28966937
-    Private Const GSM_NOT_FOUND As Integer = &H1B80012 '+28966930
-    Private Const GSM_TIMEOUT As Integer = &H1B80005 '+28966917
 
     '*** GSM Login parameters
     '* for management of child sessions

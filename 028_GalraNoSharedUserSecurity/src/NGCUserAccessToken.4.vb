@@ -6,8 +6,6 @@ Imports GalraNo.Core
 Partial Public Class NGCUserAccessToken
     Implements IUserAccessToken
 
-    Private moPermissionSet As GalraNo.[Shared].PermissionSets.PermissionSet
-
     Public Sub LoadLocationOverrides()
 
         Dim sSQL As New StringBuilder

@@ -44,26 +44,26 @@ Partial Friend Class frmLogonSecure
         ' database mode; every other case hides the keypad.
         If mbAllowPIN = True And mbAuthMode = modUtilityModule.AuthenticationMode.GalraNoClientDb Then
 
-            img0Reg.ImageReg = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_OFF)
-            img0Reg.ImageHover = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_HOVER)
-            img1Reg.ImageReg = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_OFF)
-            img1Reg.ImageHover = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_HOVER)
-            img2Reg.ImageReg = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_OFF)
-            img2Reg.ImageHover = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_HOVER)
-            img3Reg.ImageReg = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_OFF)
-            img3Reg.ImageHover = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_HOVER)
-            img4Reg.ImageReg = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_OFF)
-            img4Reg.ImageHover = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_HOVER)
-            img5Reg.ImageReg = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_OFF)
-            img5Reg.ImageHover = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_HOVER)
-            img6Reg.ImageReg = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_OFF)
-            img6Reg.ImageHover = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_HOVER)
-            img7Reg.ImageReg = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_OFF)
-            img7Reg.ImageHover = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_HOVER)
-            img8Reg.ImageReg = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_OFF)
-            img8Reg.ImageHover = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_HOVER)
-            img9Reg.ImageReg = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_OFF)
-            img9Reg.ImageHover = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_HOVER)
+            img0Reg.ImageReg = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_OFF)
+            img0Reg.ImageHover = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_HOVER)
+            img1Reg.ImageReg = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_OFF)
+            img1Reg.ImageHover = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_HOVER)
+            img2Reg.ImageReg = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_OFF)
+            img2Reg.ImageHover = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_HOVER)
+            img3Reg.ImageReg = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_OFF)
+            img3Reg.ImageHover = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_HOVER)
+            img4Reg.ImageReg = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_OFF)
+            img4Reg.ImageHover = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_HOVER)
+            img5Reg.ImageReg = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_OFF)
+            img5Reg.ImageHover = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_HOVER)
+            img6Reg.ImageReg = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_OFF)
+            img6Reg.ImageHover = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_HOVER)
+            img7Reg.ImageReg = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_OFF)
+            img7Reg.ImageHover = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_HOVER)
+            img8Reg.ImageReg = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_OFF)
+            img8Reg.ImageHover = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_HOVER)
+            img9Reg.ImageReg = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_OFF)
+            img9Reg.ImageHover = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_HOVER)
 
             img0Reg.Text = "0"
             img1Reg.Text = "1"
@@ -76,21 +76,21 @@ Partial Friend Class frmLogonSecure
             img8Reg.Text = "8"
             img9Reg.Text = "9"
 
-            imgEraseReg.ImageReg = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_OFF)
-            imgEraseReg.ImageHover = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_HOVER)
+            imgEraseReg.ImageReg = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_OFF)
+            imgEraseReg.ImageHover = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_HOVER)
             imgEraseReg.Text = "C"
             imgEraseReg.Font = New Font("Arial", 14, FontStyle.Bold)
 
-            imgBackReg.ImageForeground = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_FGRND)
-            imgBackReg.ImageReg = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_OFF)
-            imgBackReg.ImageHover = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGON_HOVER)
+            imgBackReg.ImageForeground = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_FGRND)
+            imgBackReg.ImageReg = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_OFF)
+            imgBackReg.ImageHover = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGON_HOVER)
 
             ' The background is picked from mbBypassEntPract here, and in the other branch
             ' also from whether the mode value is zero.
             If mbBypassEntPract = True Then
-                pnlBG.BackgroundImage = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGONBG_PIN)
+                pnlBG.BackgroundImage = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGONBG_PIN)
             Else
-                pnlBG.BackgroundImage = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGONBG_ENTPIN)
+                pnlBG.BackgroundImage = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGONBG_ENTPIN)
             End If
 
 
@@ -140,17 +140,17 @@ Partial Friend Class frmLogonSecure
 
             If mbBypassEntPract = True Then
                 If mbAuthMode <> 0 Then
-                    pnlBG.BackgroundImage = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGONBG_EXT)
+                    pnlBG.BackgroundImage = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGONBG_EXT)
                 Else
-                    pnlBG.BackgroundImage = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGONBG_PRACT_EXT)
+                    pnlBG.BackgroundImage = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGONBG_PRACT_EXT)
                 End If
             Else
 
                 If mbAuthMode <> 0 Then
-                    pnlBG.BackgroundImage = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGONBG_ENT)
+                    pnlBG.BackgroundImage = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGONBG_ENT)
                 Else
 
-                    pnlBG.BackgroundImage = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.LOGONBG)
+                    pnlBG.BackgroundImage = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.LOGONBG)
                 End If
 
             End If
@@ -158,8 +158,8 @@ Partial Friend Class frmLogonSecure
         End If
 
         ' The close button images are set in every mode.
-        imgCloseReg.ImageReg = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.MAIN_MENU_CLOSE_BUTTON_REG)
-        imgCloseReg.ImageHover = Epm.Images.MITAREXImages.LoadImageBitmap(Epm.Images.MITAREXImages.BitmapType.MAIN_MENU_CLOSE_BUTTON_HOVER)
+        imgCloseReg.ImageReg = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.MAIN_MENU_CLOSE_BUTTON_REG)
+        imgCloseReg.ImageHover = Epm.Components.Images.MITAREXImages.LoadImageBitmap(Epm.Components.Images.MITAREXImages.BitmapType.MAIN_MENU_CLOSE_BUTTON_HOVER)
 
     End Sub
 

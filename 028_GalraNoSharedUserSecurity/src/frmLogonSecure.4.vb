@@ -292,7 +292,7 @@ Partial Friend Class frmLogonSecure
             WriteToLoginLogFile("Returning frmLogonSecure.GetUser @user_id=" & sID & " login_id=" & sUserID)
 
         ElseIf bMode = "GET_USER_FROM_LOGINID" Then
-            sPW = oSHA.GetHash(LCase(sID) & "nghash" & sPassword.Trim, HashType.Base64)
+            sPW = HashPassword(sID, sPassword)
             sSQLParams.Add(New SmartParam("@login_id", sID, ParameterDirection.Input))
             sSQLParams.Add(New SmartParam("@password", sPW, ParameterDirection.Input))
             sSQLText = "SELECT user_id FROM user_mstr where login_id = @login_id and password = @password "
@@ -312,7 +312,7 @@ Partial Friend Class frmLogonSecure
             WriteToLoginLogFile("Returning frmLogonSecure.GetUser @login_id=" & sID & " user_id=" & sUserID)
 
         ElseIf bMode = "GET_USER_FROM_PIN" Then
-            sPIN = oSHA.GetHash("nghash" & sID.Trim, HashType.Base64)
+            sPIN = HashPin(sID)
             sSQLParams.Add(New SmartParam("@pin", sPIN, ParameterDirection.Input))
             sSQLText = "SELECT user_id FROM user_mstr where pin_id = @pin "
 

@@ -29,6 +29,7 @@ Module modUtilityModule
         GalraNoClientDb = 0
         ActiveDirectory
         WindowsIntegrated
+        Normal = GalraNoClientDb
     End Enum
 
 
@@ -212,7 +213,7 @@ Module modUtilityModule
             FileOpen(iFileNum, sFileName, OpenMode.Append, OpenAccess.Write, OpenShare.LockWrite, -1)
             iError = Err.Number
             If iError = 0 Then
-                Dim sSeconds As String = Trim(Timer)
+                Dim sSeconds As String = Trim(DateAndTime.Timer)
                 If InStr(1, sSeconds, ".") > 0 And InStr(1, sSeconds, ".") < Len(sSeconds) Then
                     sSeconds = Mid(sSeconds, InStr(1, sSeconds, ".") + 1)
                 Else
@@ -283,7 +284,7 @@ Module modUtilityModule
             FileOpen(iFileNum, LoginLogPath & "GalraNoLoginLog.txt", OpenMode.Append, OpenAccess.Write, OpenShare.LockWrite, -1)
             iError = Err.Number
             If iError = 0 Then
-                sSeconds = Trim(Timer)
+                sSeconds = Trim(DateAndTime.Timer)
                 If InStr(1, sSeconds, ".") > 0 And InStr(1, sSeconds, ".") < Len(sSeconds) Then
                     sSeconds = Mid(sSeconds, InStr(1, sSeconds, ".") + 1)
                 End If

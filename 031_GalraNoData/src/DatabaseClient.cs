@@ -139,6 +139,7 @@ namespace GalraNo.Data
                     database = Convert.ToString(key?.GetValue("Database")) ?? string.Empty;
                 }
             }
+            if (server.Length == 0 && string.IsNullOrEmpty(dsn)) throw new ArgumentException("No data source is configured for the DSN.", nameof(dsn));
             var builder = new SqlConnectionStringBuilder { DataSource = server.Length == 0 ? dsn : server };
             if (database.Length > 0) builder.InitialCatalog = database;
             if (string.IsNullOrEmpty(uid))

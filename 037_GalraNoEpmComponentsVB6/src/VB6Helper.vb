@@ -117,6 +117,14 @@ Public NotInheritable Class VB6Helper
         Return CSng(Twips * ScreenDpi().Height / TwipsPerInch)
     End Function
 
+    Public Shared Function PixelsToTwipsX(ByVal Pixels As Double) As Single
+        Return CSng(Pixels * TwipsPerInch / ScreenDpi().Width)
+    End Function
+
+    Public Shared Function PixelsToTwipsY(ByVal Pixels As Double) As Single
+        Return CSng(Pixels * TwipsPerInch / ScreenDpi().Height)
+    End Function
+
     Private Shared Function ScreenDpi() As SizeF
         If mDpi.IsEmpty Then
             Using g As Graphics = Graphics.FromHwnd(IntPtr.Zero)

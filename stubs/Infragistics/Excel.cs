@@ -6,12 +6,12 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Globalization;
 using System.IO;
-using System.IO.Compression;
 using System.Linq;
-using System.Security;
-using System.Text;
+using DocumentFormat.OpenXml;
+using DocumentFormat.OpenXml.Packaging;
 using Infragistics.Documents.Excel;
 using Infragistics.Win.UltraWinGrid;
+using X = DocumentFormat.OpenXml.Spreadsheet;
 
 namespace Infragistics.Documents.Excel
 {
@@ -76,36 +76,36 @@ namespace Infragistics.Documents.Excel
 
         public void Save(Stream stream)
         {
-            using (var zip = new ZipArchive(stream, ZipArchiveMode.Create, true))
+            using (var document = SpreadsheetDocument.Create(stream, SpreadsheetDocumentType.Workbook))
             {
-                void Part(string name, string xml) { using (var w = new StreamWriter(zip.CreateEntry(name).Open(), new UTF8Encoding(false))) w.Write(xml); }
-                const string head = "<?xml version=\"1.0\" encoding=\"UTF-8\" standalone=\"yes\"?>";
+                var book = document.AddWorkbookPart();
+                var sheetList = new X.Sheets();
+                book.Workbook = new X.Workbook(sheetList);
                 var sheets = Worksheets.Count == 0 ? new List<Worksheet> { new Worksheet(this, "Sheet1") } : Worksheets.ToList();
-                Part("[Content_Types].xml", head + "<Types xmlns=\"http://schemas.openxmlformats.org/package/2006/content-types\"><Default Extension=\"rels\" ContentType=\"application/vnd.openxmlformats-package.relationships+xml\"/><Default Extension=\"xml\" ContentType=\"application/xml\"/><Override PartName=\"/xl/workbook.xml\" ContentType=\"application/vnd.openxmlformats-officedocument.spreadsheetml.sheet.main+xml\"/>"
-                    + string.Concat(sheets.Select((s, i) => "<Override PartName=\"/xl/worksheets/sheet" + (i + 1) + ".xml\" ContentType=\"application/vnd.openxmlformats-officedocument.spreadsheetml.worksheet+xml\"/>")) + "</Types>");
-                Part("_rels/.rels", head + "<Relationships xmlns=\"http://schemas.openxmlformats.org/package/2006/relationships\"><Relationship Id=\"rId1\" Type=\"http://schemas.openxmlformats.org/officeDocument/2006/relationships/officeDocument\" Target=\"xl/workbook.xml\"/></Relationships>");
-                Part("xl/workbook.xml", head + "<workbook xmlns=\"http://schemas.openxmlformats.org/spreadsheetml/2006/main\" xmlns:r=\"http://schemas.openxmlformats.org/officeDocument/2006/relationships\"><sheets>"
-                    + string.Concat(sheets.Select((s, i) => "<sheet name=\"" + SecurityElement.Escape(SheetName(s.Name, i)) + "\" sheetId=\"" + (i + 1) + "\" r:id=\"rId" + (i + 1) + "\"/>")) + "</sheets></workbook>");
-                Part("xl/_rels/workbook.xml.rels", head + "<Relationships xmlns=\"http://schemas.openxmlformats.org/package/2006/relationships\">"
-                    + string.Concat(sheets.Select((s, i) => "<Relationship Id=\"rId" + (i + 1) + "\" Type=\"http://schemas.openxmlformats.org/officeDocument/2006/relationships/worksheet\" Target=\"worksheets/sheet" + (i + 1) + ".xml\"/>")) + "</Relationships>");
                 for (int i = 0; i < sheets.Count; i++)
                 {
-                    var sb = new StringBuilder(head + "<worksheet xmlns=\"http://schemas.openxmlformats.org/spreadsheetml/2006/main\"><sheetData>");
+                    var data = new X.SheetData();
                     foreach (var row in sheets[i].Rows.Used)
                     {
-                        sb.Append("<row r=\"").Append(row.Index + 1).Append("\">");
+                        var xrow = new X.Row { RowIndex = (uint)(row.Index + 1) };
                         foreach (var cell in row.Used)
                         {
                             var v = cell.Value.Value;
-                            sb.Append("<c r=\"").Append(ColumnName(cell.Key)).Append(row.Index + 1).Append('"');
+                            var xcell = new X.Cell { CellReference = ColumnName(cell.Key) + (row.Index + 1) };
                             if (v is double || v is int || v is long || v is decimal || v is float || v is short)
-                                sb.Append("><v>").Append(Convert.ToString(v, CultureInfo.InvariantCulture)).Append("</v></c>");
+                                xcell.CellValue = new X.CellValue(Convert.ToString(v, CultureInfo.InvariantCulture));
                             else
-                                sb.Append(" t=\"inlineStr\"><is><t xml:space=\"preserve\">").Append(SecurityElement.Escape(Convert.ToString(v, CultureInfo.CurrentCulture))).Append("</t></is></c>");
+                            {
+                                xcell.DataType = X.CellValues.InlineString;
+                                xcell.InlineString = new X.InlineString(new X.Text(Convert.ToString(v, CultureInfo.CurrentCulture)) { Space = SpaceProcessingModeValues.Preserve });
+                            }
+                            xrow.Append(xcell);
                         }
-                        sb.Append("</row>");
+                        data.Append(xrow);
                     }
-                    Part("xl/worksheets/sheet" + (i + 1) + ".xml", sb.Append("</sheetData></worksheet>").ToString());
+                    var part = book.AddNewPart<WorksheetPart>();
+                    part.Worksheet = new X.Worksheet(data);
+                    sheetList.Append(new X.Sheet { Name = SheetName(sheets[i].Name, i), SheetId = (uint)(i + 1), Id = book.GetIdOfPart(part) });
                 }
             }
         }

@@ -27,7 +27,8 @@ namespace GalraNoAuditReportTool.Tests
             return Task.FromResult(new AuditReportResult { ReportHash = "HASH", AuditEvents = Events });
         }
 
-        public Task<List<AuditDataTrailItem>> GetDataTrail(Guid eventId) => Task.FromResult(new List<AuditDataTrailItem>());
+        public List<AuditDataTrailItem> Trail = new List<AuditDataTrailItem>();
+        public Task<List<AuditDataTrailItem>> GetDataTrail(Guid eventId) => Task.FromResult(Trail.Where(t => t.EventId == eventId).ToList());
         public Task<AuditAccountDetail> GetAccountDetail(Guid eventId) => throw new NotImplementedException();
         public Task<AuditAllergyDetail> GetAllergyDetail(Guid uniqueId, string practiceId) => throw new NotImplementedException();
         public Task<AuditApplicationAccessDetail> GetApplicationAccessDetail(Guid eventId) => throw new NotImplementedException();

@@ -27,5 +27,22 @@ namespace GalraNoAuditReportTool.Tests
                 Assert.False(await result);
             }
         }
+
+        [Fact]
+        public void Logon_WithoutEnterpriseAndPractice_IsRefusedWithAMessage()
+        {
+            using (var login = new LoginForm())
+            {
+                bool messageShown = false;
+                var closer = WhenOpen(f => f.GetType().Name.Contains("MessageBox"), f => { messageShown = true; f.Close(); });
+                var validate = typeof(LoginForm).GetMethod("ValidateEnterpriseSelection", BindingFlags.Instance | BindingFlags.NonPublic);
+
+                bool result = (bool)validate.Invoke(login, null);
+
+                closer.Stop();
+                Assert.True(messageShown);
+                Assert.False(result);
+            }
+        }
     }
 }

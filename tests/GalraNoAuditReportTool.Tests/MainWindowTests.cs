@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using GalraNo.AuditReportTool;
@@ -51,5 +52,58 @@ namespace GalraNoAuditReportTool.Tests
                 Assert.Equal(string.Empty, Field<TextBox>(form, "txtEnterprises").Text);
             }
         }
+
+        [Fact]
+        public void CsvExportButton_WritesTheSearchedEventsAndTheirDataTrailsToTheChosenFile()
+        {
+            Init();
+            var first = new AuditEvent { Id = Guid.NewGuid(), CategoryId = AuditCategory.System, ActionId = AuditAction.PrintAuditReport, EventMessage = "first event" };
+            Reports.Events = new List<AuditEvent> { first, new AuditEvent { Id = Guid.NewGuid(), CategoryId = AuditCategory.System, ActionId = AuditAction.ViewAuditReport, EventMessage = "second event" } };
+            Reports.Trail = new List<AuditDataTrailItem> { new AuditDataTrailItem { EventId = first.Id, Location = "Chart", Field = "Name", OldValue = "a", NewValue = "b", Description = "renamed" } };
+            string file = Path.Combine(Path.GetTempPath(), "art-" + Guid.NewGuid().ToString("N") + ".csv");
+            using (var form = new AuditReportToolForm("1.0"))
+            {
+                Init();
+                form.Show();
+                PumpUntil(() => form.Visible);
+                Field<Button>(form, "btnActions").PerformClick();
+                Field<Button>(form, "btnSelectAllNodes").PerformClick();
+                form.SearchButton.PerformClick();
+                Assert.True(PumpUntil(() => Field<object>(form, "_results") != null));
+                WhenOpen(f => f.Text.StartsWith("Save Advanced Audit Report to CSV"), f =>
+                {
+                    var name = AllControls(f).OfType<ComboBox>().First(c => c.Text.StartsWith("AuditReport_CSV"));
+                    name.Text = file;
+                    ((Button)f.AcceptButton).PerformClick();
+                });
+                bool completed = false;
+                WhenOpen(f => f.GetType().Name.Contains("MessageBox"), f => { completed = true; f.Close(); });
+
+                Field<ToolStripButton>(form, "_csvExportTsButton").PerformClick();
+
+                Assert.True(PumpUntil(() => completed, 15000));
+            }
+            string trails = file.Replace(".csv", "._DataTrails.csv");
+            try
+            {
+                var events = File.ReadAllLines(file);
+                Assert.Equal(3, events.Length);
+                Assert.Contains("second event", events[2]);
+                var trailLines = File.ReadAllLines(trails);
+                Assert.Equal(2, trailLines.Length);
+                Assert.Contains(first.Id.ToString(), trailLines[1]);
+                Assert.Contains("renamed", trailLines[1]);
+            }
+            finally
+            {
+                File.Delete(file);
+                File.Delete(trails);
+                File.Delete(file.Replace(".csv", "._Filters.csv"));
+                Reports.Trail.Clear();
+            }
+        }
+
+        private static IEnumerable<Control> AllControls(Control parent) =>
+            parent.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(AllControls(c)));
     }
 }

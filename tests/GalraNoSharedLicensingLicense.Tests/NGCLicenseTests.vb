@@ -1,14 +1,11 @@
-Imports GalraNo.Epm.Components.Misc
-Imports GalraNo.Epm.Components.Odbc
 Imports GalraNo.Shared.Licensing.License
 
 Public Class NGCLicenseTests
 
     <Fact>
     Public Sub ValidateLicense_RefusesEhrAndEpm_WhenNoLicenceCanBeRead()
-        Dim oMisc As New MITAREXMisc With {.SuppressMessageBox = True}
-        Dim oODBC As New NGEPMCDB With {.MMMisc = oMisc}
-        Dim oLicense As New NGCLicense(oMisc, oODBC)
+        Dim oLicense As New NGCLicense()
+        oLicense.MMMisc.SuppressMessageBox = True
 
         Assert.False(oLicense.ValidateLicense(Product.ngEMR, False))
         Assert.False(oLicense.ValidateLicense(Product.talbeTra, False))

@@ -91,6 +91,8 @@ namespace GalraNo.AuditReportTool.Controls
             // LoadImages and PositionImages both branch on AllowPin and must agree on which
             // controls are visible. The enterprise, practice and Logon controls start disabled
             // until Authenticate succeeds.
+            AllowPin = Utilities.GetPreferenceValue(Constants.AllowPin) == "1";
+            PinFocus = Utilities.GetPreferenceValue(Constants.SetFocus2Pin) == "1";
             LoadImages();
             PositionImages();
             EnableEnterprisePracticeDropDown(false);
