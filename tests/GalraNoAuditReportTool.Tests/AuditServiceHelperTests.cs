@@ -15,6 +15,21 @@ namespace GalraNoAuditReportTool.Tests
     public class AuditServiceHelperTests
     {
         [Theory]
+        [InlineData("PW", false, true)]
+        [InlineData("XX", false, false)]
+        [InlineData("PW", true, false)]
+        public async Task AuthenticateUser_GoesThroughTheAuthorizationFilter(string givenPassword, bool locked, bool accepted)
+        {
+            Init();
+            Users.User = new GalraNo.AuditReportTool.Model.Login.ApiUser { Id = 3, Password = "PW", AccountLocked = locked };
+            AuditServiceHelper.Instance.SetApiEncryptedPassword("Tester", givenPassword);
+
+            var user = await AuditServiceHelper.Instance.AuthenticateUser(false);
+
+            Assert.Equal(accepted, user != null);
+        }
+
+        [Theory]
         [InlineData(true, false)]
         [InlineData(false, true)]
         public async Task GenerateReport_PassesTheFilterToTheManager_AndReturnsItsEvents(bool useStart, bool useStop)

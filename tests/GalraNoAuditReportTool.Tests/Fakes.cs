@@ -7,6 +7,8 @@ using System.Windows.Forms;
 using GalraNo.AuditReportTool.Contract.Manager;
 using GalraNo.AuditReportTool.Contract.MemorizedReport;
 using GalraNo.AuditReportTool.Model.AuditReport;
+using GalraNo.AuditReportTool.Model.Context;
+using GalraNo.AuditReportTool.Model.Dto;
 using GalraNo.AuditReportTool.Model.Login;
 using GalraNo.AuditReportTool.Model.MemorizedReport;
 using GalraNo.AuditReportTool.Model.Requests;
@@ -66,6 +68,20 @@ namespace GalraNoAuditReportTool.Tests
         public void Dispose() { }
     }
 
+    internal class FakeUserManager : IUserManager
+    {
+        public ApiUser User;
+        public Task<IAuthContext> GetAuthContext(string username, string enterpriseOverride, string practiceOverride) => Task.FromResult<IAuthContext>(User);
+        public Task<UserDto> GetUserByLoginId(string username) => throw new NotImplementedException();
+        public Task<IAuthContext> GetAuthContext(int userId, string enterpriseOverride, string practiceOverride) => throw new NotImplementedException();
+        public Task<LoginDefaults> GetLoginDefaults(int userId, ApiUser loggedInUser) => throw new NotImplementedException();
+        public Task<bool> SetLoginDefaults(int userId, string enterpriseId, string practiceId, Guid locationId, Guid providerId, string timeZone) => throw new NotImplementedException();
+        public Task<List<GalraNo.AuditReportTool.Model.Security.UserAccessPermission>> GetUserPermissions(int userId, string practiceId, string enterpriseId, ApiUser loggedInUser) => throw new NotImplementedException();
+        public Task<List<UserLookupResult>> GetUserLookup(UserLookupRequest criteria) => throw new NotImplementedException();
+        public Task<string> GetAuditDBConnectionString() => throw new NotImplementedException();
+        public void Dispose() { }
+    }
+
     /// <summary>
     /// Shared set-up: the program's container gets the fake managers, the exception dialog is
     /// off, and a logged-in user is set.
@@ -74,12 +90,14 @@ namespace GalraNoAuditReportTool.Tests
     {
         public static readonly FakeAuditReportsManager Reports = new FakeAuditReportsManager();
         public static readonly FakeMemorizedReportManager MemorizedReports = new FakeMemorizedReportManager();
+        public static readonly FakeUserManager Users = new FakeUserManager();
 
         static TestEnvironment()
         {
             var container = GalraNo.AuditReportTool.BootStrapper.BootStrapper.Container;
             container.RegisterInstance<IAuditReportsManager>(Reports);
             container.RegisterInstance<IMemorizedReportManager>(MemorizedReports);
+            container.RegisterInstance<IUserManager>(Users);
         }
 
         public static void Init()

@@ -156,8 +156,8 @@ namespace GalraNo.AuditReportTool.Service
         }
 
         /// <summary>
-        /// Returns the user whose stored password matches the one given to SetApiEncryptedPassword,
-        /// else null.
+        /// Signs the login with the password given to SetApiEncryptedPassword, as AuthorizationFilter
+        /// checks it against the stored password; returns the user, or null when the filter refuses.
         /// </summary>
         public async Task<ApiUser> AuthenticateUser(bool showStatus)
         {
@@ -165,15 +165,12 @@ namespace GalraNo.AuditReportTool.Service
             {
                 return await WithStatus(showStatus, async () =>
                 {
-                    using (IUserManager userManager = Resolve<IUserManager>())
-                    {
-                        var user = await userManager.GetUserByLoginId(loginId);
-                        if (user == null || !string.Equals(user.password, _encryptedPassword, StringComparison.OrdinalIgnoreCase))
-                            return null;
-
-                        _loggedInUser = await userManager.GetAuthContext(loginId, null, null) as ApiUser;
-                        return _loggedInUser;
-                    }
+                    var hashProvider = Resolve<Model.Common.Cryptography.IHashProvider>();
+                    string loginTime = DateTime.UtcNow.ToString("o", CultureInfo.InvariantCulture);
+                    string request = loginId.ToLower() + loginTime + "ART" + "GET" + hashProvider.Md5("Authentication").ToUpper();
+                    string signature = hashProvider.HmacHash(System.Text.Encoding.UTF8.GetBytes(request), System.Text.Encoding.UTF8.GetBytes(_encryptedPassword ?? string.Empty));
+                    _loggedInUser = await new AuthorizationFilter().AuthenticateUser(loginId, signature, null, null, loginTime);
+                    return _loggedInUser;
                 });
             }
             catch (Exception ex)
