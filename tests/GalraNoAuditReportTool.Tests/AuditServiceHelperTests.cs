@@ -66,5 +66,20 @@ namespace GalraNoAuditReportTool.Tests
             Assert.Equal("HASH", result.ReportHash);
             Assert.Equal(Reports.Events, result.AuditEvents);
         }
+
+        [Fact]
+        public async Task GetAuditRecordDetailFromCAS_ReadsTheSnakeCaseDetailThroughTheCategorysResolver()
+        {
+            Init();
+            var auditEvent = new AuditEvent
+            {
+                CategoryId = AuditCategory.ApplicationAccess,
+                AuditEventDetails = "{\"attempt_number\":3,\"successful\":true,\"invalid_password\":\"pw\",\"invalid_login_id\":\"jdoe\"}"
+            };
+
+            var detail = Assert.IsType<ApplicationAccessDetail>(await AuditServiceHelper.Instance.GetAuditRecordDetailFromCAS(auditEvent, false));
+
+            Assert.Equal(new object[] { 3, true, "pw", "jdoe" }, new object[] { detail.AttemptNumber, detail.SuccessfulIndicator, detail.InvalidPasswordId, detail.InvalidLoginId });
+        }
     }
 }

@@ -459,9 +459,9 @@ namespace GalraNo.AuditReportTool.Service
         }
 
         /// <summary>
-        /// A Central Audit Service record carries its detail as JSON. Chart items hold only their
-        /// unique id, whose detail is read through the CAS manager; other kinds are read from the
-        /// JSON into the detail class named after the category (Audit{Category}Detail).
+        /// A Central Audit Service record carries its detail as JSON with snake_case keys. Chart
+        /// items hold only their unique id, whose detail is read through the CAS manager; other
+        /// kinds are read into their detail class through the category's contract resolver.
         /// </summary>
         public async Task<object> GetAuditRecordDetailFromCAS(AuditEvent auditEvent, bool showStatus)
         {
@@ -473,8 +473,21 @@ namespace GalraNo.AuditReportTool.Service
                 return await WithStatus(showStatus, async () =>
                 {
                     string category = auditEvent.CategoryId.ToString();
-                    var json = Newtonsoft.Json.Linq.JObject.Parse(auditEvent.AuditEventDetails);
-                    Guid uniqueId = json.Value<string>("UniqueId") is string id && Guid.TryParse(id, out Guid parsed) ? parsed : Guid.Empty;
+                    string details = auditEvent.AuditEventDetails;
+                    switch (category)
+                    {
+                        case "Account": return (object)FromCasJson<AccountDetail>(details, AccountDetailContractResolver.Instance);
+                        case "ApplicationAccess": return FromCasJson<ApplicationAccessDetail>(details, ApplicationAccessDetailContractResolver.Instance);
+                        case "Encounter": return FromCasJson<EncounterDetail>(details, EncounterDetailContractResolver.Instance);
+                        case "Ics": return FromCasJson<IcsDetail>(details, IcsDetailContractResolver.Instance);
+                        case "InterfaceHoldingTank": return FromCasJson<InterfaceHoldingTankDetail>(details, InterfaceHoldingTankDetailContractResolver.Instance);
+                        case "Interoperability": return FromCasJson<InteroperabilityDetail>(details, InteroperabilityDetailContractResolver.Instance);
+                        case "PatientEducation": return FromCasJson<PatientEducationDetail>(details, PatientEducationDetailContractResolver.Instance);
+                        case "Rosetta": return FromCasJson<RosettaDetail>(details, RosettaDetailContractResolver.Instance);
+                        case "Security": return FromCasJson<SecurityDetailMap>(details, SecurityDetailContractResolver.Instance);
+                        case "Template": return FromCasJson<TemplateDetail>(details, TemplateDetailContractResolver.Instance);
+                    }
+                    Guid uniqueId = FromCasJson<EventChartSummaryDetail>(details, EventChartSummaryDetailContractResolver.Instance).UniqueId ?? Guid.Empty;
 
                     using (ICasAuditReportsManager manager = Resolve<ICasAuditReportsManager>())
                     {
@@ -485,14 +498,10 @@ namespace GalraNo.AuditReportTool.Service
                             case "Procedure": return await manager.GetProcedureDetail(uniqueId);
                             case "Order": return await manager.GetOrderDetail(uniqueId);
                             case "Medication": return await manager.GetMedicationDetail(uniqueId, auditEvent.ActionId);
-                            case "Paq": return await manager.GetPaqDetail(auditEvent.Id, json.ToObject<EventPaqDetails>());
+                            case "Paq": return await manager.GetPaqDetail(auditEvent.Id, FromCasJson<EventPaqDetails>(details, EventPaqDetailContractResolver.Instance));
                         }
                     }
-
-                    Type detailType = typeof(AuditEvent).Assembly.GetType(typeof(AuditEvent).Namespace + ".Audit" + category + "Detail");
-                    if (detailType == null)
-                        throw new Exception(string.Format(CultureInfo.CurrentCulture, Resources.ExceptionUnknownAuditTypeFound, " " + category));
-                    return JsonConvert.DeserializeObject(auditEvent.AuditEventDetails, detailType);
+                    throw new Exception(string.Format(CultureInfo.CurrentCulture, Resources.ExceptionUnknownAuditTypeFound, " " + category));
                 });
             }
             catch (Exception ex)
@@ -539,6 +548,11 @@ namespace GalraNo.AuditReportTool.Service
         #endregion
 
         #region Helpers
+
+        private static T FromCasJson<T>(string json, Newtonsoft.Json.Serialization.IContractResolver resolver)
+        {
+            return JsonConvert.DeserializeObject<T>(json, new JsonSerializerSettings { ContractResolver = resolver });
+        }
 
         private T Resolve<T>()
         {
