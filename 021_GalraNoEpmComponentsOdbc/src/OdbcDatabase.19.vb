@@ -101,12 +101,7 @@ Partial Public Class OdbcDatabase
             End While
 
             lNumRows = colRows.Count
-            ReDim asSQLData(iNumCols, lNumRows)
-            For lRow As Integer = 1 To lNumRows
-                For iCol = 1 To iNumCols
-                    asSQLData(iCol, lRow) = colRows(lRow - 1)(iCol)
-                Next
-            Next
+            asSQLData = RowsToArray(colRows, iNumCols)
             cTrans.Rows = lNumRows
 
             ' A subset leaves the result open for the next pass until its last rows are read.
@@ -136,21 +131,7 @@ Partial Public Class OdbcDatabase
     ''' DBLoadCodeListFileArray result.
     ''' </summary>
     Public Function DBLoadCodeListFile(ByVal cCtrl As Object, ByVal sCodeListFile As String, ByVal iFormat As Integer, Optional ByVal bShowHiddenItems As Boolean = False) As Short Implements IDatabase.DBLoadCodeListFile
-        Dim asCodeDesc(,) As String = Nothing
-        Dim iReturn As Short
-
-        If cCtrl Is Nothing Then Return -1
-        iReturn = DBLoadCodeListFileArray(asCodeDesc, sCodeListFile, CShort(iFormat), bShowHiddenItems)
-        If iReturn <> -1 OrElse asCodeDesc Is Nothing OrElse UBound(asCodeDesc, 1) < 2 Then Return iReturn
-
-        If IsComboEx(cCtrl) Then
-            cCtrl.Clear()
-            If iFormat <> TransTypeFormat.mmFormatNoDeselect Then DBAddComboDeselect(cCtrl)
-        Else
-            cCtrl.Items.Clear()
-        End If
-        FillCodeListControl(cCtrl, asCodeDesc)
-        Return iReturn
+        Return LoadCodeListControl(Me, cCtrl, sCodeListFile, iFormat, bShowHiddenItems)
     End Function
 
     ''' <summary>

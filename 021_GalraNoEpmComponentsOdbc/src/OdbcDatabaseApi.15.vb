@@ -87,12 +87,7 @@ Partial Public Class OdbcDatabaseApi
                 iFetch = SQLFetch(lHstmt)
             End While
             lNumRows = colRows.Count
-            ReDim asSQLData(iNumCols, lNumRows)
-            For lRow As Integer = 1 To lNumRows
-                For iCol = 1 To iNumCols
-                    asSQLData(iCol, lRow) = colRows(lRow - 1)(iCol)
-                Next
-            Next
+            asSQLData = RowsToArray(colRows, iNumCols)
             cTrans.Rows = lNumRows
             If cTrans.Subset Then cTrans.SubsetLast = (iFetch = SQL_NO_DATA)
             DBEndTrans(macConstants(meConnectionID).Hdbc, lHstmt, "DBLoadArray")
@@ -104,20 +99,7 @@ Partial Public Class OdbcDatabaseApi
 
     ''' <summary>As OdbcDatabase.DBLoadCodeListFile: a combo or list filled from a code list file.</summary>
     Public Function DBLoadCodeListFile(ByVal cCtrl As Object, ByVal sCodeListFile As String, ByVal iFormat As Integer, Optional ByVal bShowHiddenItems As Boolean = False) As Short Implements IDatabase.DBLoadCodeListFile
-        Dim asCodeDesc(,) As String = Nothing
-        Dim iReturn As Short
-
-        If cCtrl Is Nothing Then Return -1
-        iReturn = DBLoadCodeListFileArray(asCodeDesc, sCodeListFile, CShort(iFormat), bShowHiddenItems)
-        If iReturn <> -1 OrElse asCodeDesc Is Nothing OrElse UBound(asCodeDesc, 1) < 2 Then Return iReturn
-        If IsComboEx(cCtrl) Then
-            cCtrl.Clear()
-            If iFormat <> TransTypeFormat.mmFormatNoDeselect Then DBAddComboDeselect(cCtrl)
-        Else
-            cCtrl.Items.Clear()
-        End If
-        FillCodeListControl(cCtrl, asCodeDesc)
-        Return iReturn
+        Return LoadCodeListControl(Me, cCtrl, sCodeListFile, iFormat, bShowHiddenItems)
     End Function
 
     ''' <summary>A code list file as a table Column1..ColumnN (code, description), optionally "&lt;none&gt;" first.</summary>

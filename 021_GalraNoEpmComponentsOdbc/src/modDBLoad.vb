@@ -48,6 +48,40 @@ Friend Module modDBLoad
         End Select
     End Sub
 
+    ''' <summary>
+    ''' Fills a combo or list with a code list file through the database's DBLoadCodeListFileArray:
+    ''' unless iFormat is mmFormatNoDeselect a combo gets the "&lt;none&gt;" item first. Returns the
+    ''' DBLoadCodeListFileArray result (both database classes' DBLoadCodeListFile).
+    ''' </summary>
+    Public Function LoadCodeListControl(ByVal oDB As IDatabase, ByVal cCtrl As Object, ByVal sCodeListFile As String, ByVal iFormat As Integer, ByVal bShowHiddenItems As Boolean) As Short
+        Dim asCodeDesc(,) As String = Nothing
+        Dim iReturn As Short
+
+        If cCtrl Is Nothing Then Return -1
+        iReturn = oDB.DBLoadCodeListFileArray(asCodeDesc, sCodeListFile, CShort(iFormat), bShowHiddenItems)
+        If iReturn <> -1 OrElse asCodeDesc Is Nothing OrElse UBound(asCodeDesc, 1) < 2 Then Return iReturn
+
+        If IsComboEx(cCtrl) Then
+            cCtrl.Clear()
+            If iFormat <> TransTypeFormat.mmFormatNoDeselect Then oDB.DBAddComboDeselect(cCtrl)
+        Else
+            cCtrl.Items.Clear()
+        End If
+        FillCodeListControl(cCtrl, asCodeDesc)
+        Return iReturn
+    End Function
+
+    ''' <summary>Loaded rows (each indexed from 1 by column) as asSQLData(column, row), both from 1.</summary>
+    Public Function RowsToArray(ByVal colRows As List(Of String()), ByVal iNumCols As Short) As String(,)
+        Dim asSQLData(iNumCols, colRows.Count) As String
+        For lRow As Integer = 1 To colRows.Count
+            For iCol As Integer = 1 To iNumCols
+                asSQLData(iCol, lRow) = colRows(lRow - 1)(iCol)
+            Next
+        Next
+        Return asSQLData
+    End Function
+
     ''' <summary>Whether a control is one of the combos that take the "&lt;none&gt;" item.</summary>
     Public Function IsComboEx(ByVal cCtrl As Object) As Boolean
         Return InStr(1, ",SSCOMBOBOXEX,AXSSCOMBOBOXEX,NGEPMCCOMBOEX,", "," & UCase(TypeName(cCtrl)) & ",") > 0
