@@ -8,8 +8,8 @@ namespace GalraNo.Shared.Crypto
     /// <summary>
     /// Blowfish over 8-byte blocks (ECB) for stored passwords and licence text (021
     /// EncryptPassword/DecryptPassword, 010 NGCLicense). The plain text is ASCII padded with NUL
-    /// characters to whole blocks; the encrypted text is hex, two digits per byte - the form 001's
-    /// NGBlowFish reads.
+    /// characters to whole blocks; the encrypted text is hex, two digits per byte. 001's NGBlowFish
+    /// hands on to it.
     /// </summary>
     public class Blowfish
     {
