@@ -134,7 +134,9 @@ namespace GalraNoAuditReportTool.Tests
                 if (form != null && form.Visible)
                 {
                     timer.Stop();
-                    action(form);
+                    // A dialog can be visible before its controls are filled: try again next tick.
+                    try { action(form); }
+                    catch (InvalidOperationException) { timer.Start(); }
                 }
             };
             timer.Start();
