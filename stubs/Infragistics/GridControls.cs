@@ -388,7 +388,6 @@ namespace Infragistics.Win.UltraWinGrid
 
         public UltraCombo()
         {
-            Height = 21;
             textbox.Location = new Point(2, 3);
             textbox.Width = Width - button.Width - 4;
             textbox.Anchor = AnchorStyles.Left | AnchorStyles.Right | AnchorStyles.Top;
@@ -407,6 +406,7 @@ namespace Infragistics.Win.UltraWinGrid
             rowsView.View.CellClick += (s, e) => { var r = rowsView.RowOf(e.RowIndex); if (r != null) { SelectedRow = r; CloseUp(); } };
         }
 
+        protected override Size DefaultSize => new Size(100, 21);
         public Appearance Appearance { get; set; } = new Appearance();
         public Appearance ButtonAppearance { get; set; } = new Appearance();
         public CharacterCasing CharacterCasing { get => textbox.CharacterCasing; set => textbox.CharacterCasing = value; }

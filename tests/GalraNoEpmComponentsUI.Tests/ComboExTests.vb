@@ -1,3 +1,5 @@
+Imports System.Reflection
+
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class ComboExTests
@@ -15,6 +17,39 @@ Public Class ComboExTests
             cbo.ListIndex = 1
             Assert.Equal("Beta", cbo.Text)
             Assert.Equal(1, cbo.ListIndex)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ClickOnTheArrowOpensTheListAndPickingAnItemSetsTheValue()
+        Using frm As New Form(), cbo As New MITAREXComboEx()
+            frm.Controls.Add(cbo)
+            frm.Show()
+            cbo.AddItem("Alpha")
+            cbo.AddItem("Beta")
+            cbo.AddItem("Gamma")
+            Assert.Equal(New Size(244, 21), cbo.Size)
+
+            ' The click goes to the innermost visible control under the arrow, as a mouse click does.
+            Dim target As Control = cbo
+            Dim pt As New Point(cbo.Width - 8, cbo.Height \ 2)
+            Dim child = target.GetChildAtPoint(pt, GetChildAtPointSkip.Invisible)
+            Do Until child Is Nothing
+                pt.Offset(-child.Left, -child.Top)
+                target = child
+                child = target.GetChildAtPoint(pt, GetChildAtPointSkip.Invisible)
+            Loop
+            Assert.True(target.Enabled)
+            Dim onClick = GetType(Control).GetMethod("OnClick", BindingFlags.Instance Or BindingFlags.NonPublic)
+            onClick.Invoke(target, {EventArgs.Empty})
+            Assert.True(cbo.IsDroppedDown)
+
+            ' A click on the list's second row picks it.
+            Dim list = CType(target.Parent.GetType().GetField("dropDown", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(target.Parent), ToolStripDropDown)
+            Dim rows = CType(CType(list.Items(0), ToolStripControlHost).Control, DataGridView)
+            GetType(DataGridView).GetMethod("OnCellClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(rows, {New DataGridViewCellEventArgs(0, 1)})
+            Assert.Equal("Beta", cbo.Value)
+            Assert.False(cbo.IsDroppedDown)
         End Using
     End Sub
 End Class
