@@ -70,6 +70,7 @@ Partial Public Class OdbcDatabase
                             IniHelper.WriteString("ENVIRONMENT", "ErrorLogfile", gsErrorLogfile, msIniFileName)
                         End If
                     End If
+                    mcMisc.ErrorLogfile = gsErrorLogfile
                     If mbReportServer Then
                         ' A report server reads ReportSource1 instead of Source1 and also hands
                         ' the DSN to mcMisc.RptServerDsn.

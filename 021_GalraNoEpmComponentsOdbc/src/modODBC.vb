@@ -14,14 +14,11 @@ Friend Module modODBC
     Public geSourceApp As SourceApplication
     Public DbmsList As DBMSList
     Public Const DBMAXCONTROLS As Short = 450
-    Public Declare Function GetTempPath Lib "kernel32" Alias "GetTempPathA" (ByVal nBufferLength As Integer, ByVal lpBuffer As String) As Integer
-    Public Declare Function GetTempFileName Lib "kernel32" Alias "GetTempFileNameA" (ByVal lpszPath As String, ByVal lpPrefixString As String, ByVal wUnique As Integer, ByVal lpTempFileName As String) As Integer
     Public Declare Function GlobalAlloc Lib "kernel32" (ByVal wFlags As Integer, ByVal dwBytes As Integer) As Integer
     Public Declare Function GlobalFree Lib "kernel32" (ByVal hMem As Integer) As Integer
     Public Declare Function GlobalLock Lib "kernel32" (ByVal hMem As Integer) As Integer
     Public Declare Function GlobalSize Lib "kernel32" (ByVal hMem As Integer) As Integer
     Public Declare Function GlobalUnlock Lib "kernel32" (ByVal hMem As Integer) As Integer
-    Public Declare Function GetShortPathName Lib "kernel32" Alias "GetShortPathNameA" (ByVal lpszLongPath As String, ByVal lpszShortPath As String, ByVal cchBuffer As Integer) As Integer
 
     '=============================================================================
     ' ***  declarations for SQL

@@ -1,13 +1,14 @@
-// Stand-in for kernel32.dll GetWindowsDirectoryA and advapi32.dll GetUserNameA.
+// Stand-in for kernel32.dll GetWindowsDirectoryA, GetTempPathA, GetShortPathNameA, GetTempFileNameA and advapi32.dll
+// GetUserNameA.
 using System;
 using System.IO;
 
 namespace Kernel32
 {
     /// <summary>
-    /// The two system look-ups 021's database start (ReadIniSettings, DBInitEnvironment) makes, written
-    /// into the caller's fixed-length buffer as the Windows functions do: the text, a NUL, and the rest of
-    /// the buffer as it was.
+    /// The system look-ups 021's database start (ReadIniSettings, DBInitEnvironment, DBInitDSN) and its temp
+    /// files (GetTempFile) make, written into the caller's fixed-length buffer as the Windows functions do:
+    /// the text, a NUL, and the rest of the buffer as it was.
     /// </summary>
     public static class SystemApi
     {
@@ -40,6 +41,61 @@ namespace Kernel32
                 lpBuffer = Fill(lpBuffer, name);
             nSize = needed;
             return fits ? 1 : 0;
+        }
+
+        /// <summary>
+        /// The temp folder, with its closing separator. Returns the path's length, or the size needed (NUL
+        /// included) when nBufferLength is too small.
+        /// </summary>
+        public static int GetTempPath(int nBufferLength, ref string lpBuffer)
+        {
+            var folder = Path.GetTempPath();
+            if (folder.Length + 1 > nBufferLength)
+                return folder.Length + 1;
+            lpBuffer = Fill(lpBuffer, folder);
+            return folder.Length;
+        }
+
+        /// <summary>
+        /// The short (8.3) form of the path: on a system without 8.3 names, the path itself. Returns its
+        /// length, or the size needed (NUL included) when cchBuffer is too small.
+        /// </summary>
+        public static int GetShortPathName(string lpszLongPath, ref string lpszShortPath, int cchBuffer)
+        {
+            if (lpszLongPath.Length + 1 > cchBuffer)
+                return lpszLongPath.Length + 1;
+            lpszShortPath = Fill(lpszShortPath, lpszLongPath);
+            return lpszLongPath.Length;
+        }
+
+        /// <summary>
+        /// With wUnique 0 (as every caller passes it): names the file &lt;path&gt;&lt;first three characters of
+        /// the prefix&gt;&lt;hex number&gt;.TMP, the number taken from the clock and counted up past names
+        /// already taken, creates it empty and returns the number; 0 when the file cannot be created.
+        /// </summary>
+        public static int GetTempFileName(string lpszPath, string lpPrefixString, int wUnique, ref string lpTempFileName)
+        {
+            var folder = lpszPath.Split('\0')[0];
+            var prefix = lpPrefixString.Length > 3 ? lpPrefixString.Substring(0, 3) : lpPrefixString;
+            var unique = Environment.TickCount & 0xFFFF;
+            for (var tries = 0; tries < 0xFFFF; tries++)
+            {
+                unique = unique % 0xFFFF + 1;
+                var name = Path.Combine(folder, prefix + unique.ToString("X") + ".TMP");
+                if (File.Exists(name))
+                    continue;
+                try
+                {
+                    new FileStream(name, FileMode.CreateNew).Dispose();
+                }
+                catch (IOException)
+                {
+                    return 0;
+                }
+                lpTempFileName = Fill(lpTempFileName, name);
+                return unique;
+            }
+            return 0;
         }
 
         private static string Fill(string buffer, string text)
