@@ -1,0 +1,129 @@
+Imports System.Linq
+Imports System.Net
+Imports System.Net.Sockets
+Imports System.Text
+Imports System.Threading
+
+' Plays SQL Server's part on 127.0.0.1 for the SqlClient connection 021 opens (TDS 7.4, no TLS, any SQL
+' login): the server-name query gets one row, a transaction request its answer, and every other statement
+' the error of a missing table, as a core database that holds none of the start's tables answers.
+Friend NotInheritable Class TdsResponder
+    Implements IDisposable
+
+    Private ReadOnly moListener As New TcpListener(IPAddress.Loopback, 0)
+
+    Public Sub New()
+        moListener.Start()
+        Call New Thread(AddressOf Accept) With {.IsBackground = True}.Start()
+    End Sub
+
+    ''' <summary>The data source, "127.0.0.1,port".</summary>
+    Public ReadOnly Property Server As String
+        Get
+            Return "127.0.0.1," & DirectCast(moListener.LocalEndpoint, IPEndPoint).Port
+        End Get
+    End Property
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        moListener.Stop()
+    End Sub
+
+    Private Sub Accept()
+        Try
+            Do
+                Dim oClient As TcpClient = moListener.AcceptTcpClient()
+                Call New Thread(Sub() Serve(oClient)) With {.IsBackground = True}.Start()
+            Loop
+        Catch
+            ' Stopped.
+        End Try
+    End Sub
+
+    Private Shared Sub Serve(ByVal oClient As TcpClient)
+        Using oClient
+            Try
+                Dim oStream As NetworkStream = oClient.GetStream()
+                Dim bType As Byte
+                Dim abMessage As Byte() = ReadMessage(oStream, bType)
+                While abMessage IsNot Nothing
+                    Dim oReply As New MemoryStream()
+                    Dim iHeaders As Integer = If(abMessage.Length >= 4, BitConverter.ToInt32(abMessage, 0), 0)
+                    Select Case bType
+                        Case &H12 ' pre-login: version 15.0.2000, encryption not supported
+                            oReply.Write(New Byte() {0, 0, 21, 0, 6, 1, 0, 27, 0, 1, 2, 0, 28, 0, 1, 4, 0, 29, 0, 1, &HFF, 15, 0, 7, &HD0, 0, 0, 2, 0, 0}, 0, 30)
+                        Case &H10 ' login: database, collation and packet size, then the acknowledgement
+                            Token(oReply, &HE3, Bytes(New Byte() {1}, BVar("NGProd"), BVar("master")))
+                            Token(oReply, &HE3, New Byte() {7, 5, 9, 4, &HD0, 0, &H34, 0})
+                            Token(oReply, &HE3, Bytes(New Byte() {4}, BVar("4096"), BVar("4096")))
+                            Token(oReply, &HAD, Bytes(New Byte() {1, &H74, 0, 0, 4}, BVar("Microsoft SQL Server"), New Byte() {15, 0, 7, &HD0}))
+                            Done(oReply, 0, 0)
+                        Case &HE ' transaction manager: begin (5) opens transaction 1, commit and rollback end it
+                            Dim iRequest As Integer = BitConverter.ToUInt16(abMessage, iHeaders)
+                            Token(oReply, &HE3, If(iRequest = 5, New Byte() {8, 8, 1, 0, 0, 0, 0, 0, 0, 0, 0}, New Byte() {CByte(If(iRequest = 7, 9, 10)), 0, 8, 1, 0, 0, 0, 0, 0, 0, 0}))
+                            Done(oReply, 0, 0)
+                        Case 1 ' SQL batch
+                            If Encoding.Unicode.GetString(abMessage, iHeaders, abMessage.Length - iHeaders).Contains("@@SERVERNAME") Then
+                                ' One nvarchar column without a name, one row.
+                                oReply.Write(Bytes(New Byte() {&H81, 1, 0, 0, 0, 0, 0, 1, 0, &HE7, &H40, &H1F, 9, 4, &HD0, 0, &H34}, BVar(""), New Byte() {&HD1, 14, 0}, Encoding.Unicode.GetBytes("STANDIN")), 0, 35)
+                                Done(oReply, &H10, 1)
+                            Else
+                                Dim sText As String = "Invalid object name."
+                                Token(oReply, &HAA, Bytes(BitConverter.GetBytes(208), New Byte() {1, 16}, BitConverter.GetBytes(CUShort(sText.Length)), Encoding.Unicode.GetBytes(sText), BVar("STANDIN"), BVar(""), BitConverter.GetBytes(1)))
+                                Done(oReply, 2, 0)
+                            End If
+                        Case 6 ' attention
+                            Done(oReply, &H20, 0)
+                        Case Else
+                            Done(oReply, 0, 0)
+                    End Select
+                    Dim abReply As Byte() = oReply.ToArray()
+                    oStream.Write(Bytes(New Byte() {4, 1, CByte((abReply.Length + 8) >> 8), CByte((abReply.Length + 8) And &HFF), 0, 0, 1, 0}, abReply), 0, abReply.Length + 8)
+                    abMessage = ReadMessage(oStream, bType)
+                End While
+            Catch ex As IOException
+                ' The client has gone.
+            End Try
+        End Using
+    End Sub
+
+    ' The packets of one message joined, or Nothing when the client has gone.
+    Private Shared Function ReadMessage(ByVal oStream As Stream, ByRef bType As Byte) As Byte()
+        Dim oBody As New MemoryStream()
+        Do
+            Dim abHeader As Byte() = ReadN(oStream, 8)
+            If abHeader Is Nothing Then Return Nothing
+            bType = abHeader(0)
+            Dim abPart As Byte() = ReadN(oStream, (CInt(abHeader(2)) << 8 Or abHeader(3)) - 8)
+            If abPart Is Nothing Then Return Nothing
+            oBody.Write(abPart, 0, abPart.Length)
+            If (abHeader(1) And 1) <> 0 Then Return oBody.ToArray()
+        Loop
+    End Function
+
+    Private Shared Function ReadN(ByVal oStream As Stream, ByVal iCount As Integer) As Byte()
+        Dim abData(iCount - 1) As Byte
+        Dim iRead As Integer = 0
+        While iRead < iCount
+            Dim iGot As Integer = oStream.Read(abData, iRead, iCount - iRead)
+            If iGot <= 0 Then Return Nothing
+            iRead += iGot
+        End While
+        Return abData
+    End Function
+
+    Private Shared Sub Token(ByVal oReply As Stream, ByVal bToken As Byte, ByVal abBody As Byte())
+        oReply.Write(Bytes(New Byte() {bToken}, BitConverter.GetBytes(CUShort(abBody.Length)), abBody), 0, abBody.Length + 3)
+    End Sub
+
+    Private Shared Sub Done(ByVal oReply As Stream, ByVal iStatus As UShort, ByVal lRows As Long)
+        oReply.Write(Bytes(New Byte() {&HFD}, BitConverter.GetBytes(iStatus), New Byte() {0, 0}, BitConverter.GetBytes(lRows)), 0, 13)
+    End Sub
+
+    Private Shared Function BVar(ByVal sText As String) As Byte()
+        Return Bytes(New Byte() {CByte(sText.Length)}, Encoding.Unicode.GetBytes(sText))
+    End Function
+
+    Private Shared Function Bytes(ByVal ParamArray aParts As Byte()()) As Byte()
+        Return aParts.SelectMany(Function(abPart) abPart).ToArray()
+    End Function
+End Class
