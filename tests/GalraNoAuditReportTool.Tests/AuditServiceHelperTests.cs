@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Linq;
 using System.Threading.Tasks;
 using GalraNo.AuditReportTool.Common;
 using AuditEvent = GalraNo.AuditReportTool.Model.AuditReport.AuditEvent;
@@ -7,6 +8,8 @@ using AuditReportResult = GalraNo.AuditReportTool.Common.AuditReportResult;
 using GalraNo.AuditReportTool.Service;
 using GalraNo.Contract.Audit.Common;
 using GalraNo.Contract.Audit.Reporting;
+using GalraNo.Contract.PersonLookup;
+using Core = GalraNo.AuditReportTool.DataAccess.Model;
 using Xunit;
 using static GalraNoAuditReportTool.Tests.TestEnvironment;
 
@@ -80,6 +83,37 @@ namespace GalraNoAuditReportTool.Tests
             var detail = Assert.IsType<ApplicationAccessDetail>(await AuditServiceHelper.Instance.GetAuditRecordDetailFromCAS(auditEvent, false));
 
             Assert.Equal(new object[] { 3, true, "pw", "jdoe" }, new object[] { detail.AttemptNumber, detail.SuccessfulIndicator, detail.InvalidPasswordId, detail.InvalidLoginId });
+        }
+
+        [Fact]
+        public void Login_MakesTheChosenEnterpriseAndPracticeTheContextOfThePersonLookup()
+        {
+            using (var backend = new Backend())
+            {
+                Guid first = Guid.NewGuid(), second = Guid.NewGuid();
+                backend.AddCore(new Core.UserMasterEntry { user_id = 5, login_id = "ann", password = "PW", delete_ind = "N" },
+                    new Core.SecurityGroup { group_id = 10, enterprise_id = "E1", practice_id = "P1" },
+                    new Core.SecurityGroup { group_id = 11, enterprise_id = "E1", practice_id = "P2" },
+                    new Core.UserGroupXref { user_id = 5, group_id = 10 }, new Core.UserGroupXref { user_id = 5, group_id = 11 },
+                    Backend.Person(first, "Anna", "Parker"), Backend.Person(second, "Bert", "Palmer"),
+                    new Core.Patient { person_id = first, enterprise_id = "E1", practice_id = "P1", med_rec_nbr = "1" },
+                    new Core.Patient { person_id = second, enterprise_id = "E1", practice_id = "P2", med_rec_nbr = "2" });
+
+                Assert.Equal(new[] { first }, Task.Run(() => LogInAndLookUp("P1")).Result);
+                Assert.Equal(new[] { second }, Task.Run(() => LogInAndLookUp("P2")).Result);
+            }
+        }
+
+        /// <summary>
+        /// As the login window and the person lookup call the helper.
+        /// </summary>
+        private static async Task<IEnumerable<Guid>> LogInAndLookUp(string practiceId)
+        {
+            var helper = AuditServiceHelper.Instance;
+            helper.SetApiEncryptedPassword("ann", "PW");
+            AuditServiceHelper.userId = (await helper.AuthenticateUser(false)).Id;
+            Assert.True(await helper.SetEnterpriseAndPractice("E1", practiceId));
+            return (await helper.GetPersons(new FilterCriteria { LastName = "P" })).Select(p => p.PersonId);
         }
     }
 }

@@ -216,6 +216,8 @@ namespace GalraNo.AuditReportTool.Service
 
                 if (!await userManager.SetLoginDefaults(userId, enterpriseId, practiceId, context.LocationId, context.ProviderId, context.TimeZone))
                     return false;
+                // The context takes its enterprise and practice from the login defaults just stored.
+                _loggedInUser = await userManager.GetAuthContext(userId, enterpriseId, practiceId) as ApiUser;
 
                 loginDefaults.EnterpriseId = enterpriseId;
                 loginDefaults.PracticeId = practiceId;
