@@ -29,6 +29,35 @@ namespace GalraNo.Contract.Audit.Common
         MedicationPcmDataSet = 5004,
         MedicationStatusSet = 5005,
         MedicationStatusMarkedClinicalIncorrect = 5006,
-        MedicationStatusMarkedClinicalCorrect = 5007
+        MedicationStatusMarkedClinicalCorrect = 5007,
+        MedicationPrescribe = 5008,
+
+        AccountView = 6001,
+
+        EncounterView = 7001,
+
+        IcsDocumentView = 8001,
+
+        InterfaceHoldingTankMessageHold = 9001,
+
+        InteroperabilityMessageReceive = 10001,
+
+        PatientEducationProvide = 11001,
+
+        RosettaAgentRun = 12001,
+
+        SecurityPermissionSet = 13001,
+
+        TemplateView = 14001,
+
+        PaqSignOff = 15001,
+
+        AllergyAdd = 16001,
+
+        DiagnosisAdd = 17001,
+
+        OrderAdd = 18001,
+
+        ProcedureAdd = 19001
     }
 }

@@ -11,6 +11,20 @@ namespace GalraNo.Contract.Audit.Common
         System = 2,
         HealthMaintenance = 3,
         HsProtocols = 4,
-        Medication = 5
+        Medication = 5,
+        Account = 6,
+        Encounter = 7,
+        Ics = 8,
+        InterfaceHoldingTank = 9,
+        Interoperability = 10,
+        PatientEducation = 11,
+        Rosetta = 12,
+        Security = 13,
+        Template = 14,
+        Paq = 15,
+        Allergy = 16,
+        Diagnosis = 17,
+        Order = 18,
+        Procedure = 19
     }
 }

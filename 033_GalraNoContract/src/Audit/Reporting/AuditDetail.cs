@@ -7,8 +7,18 @@ namespace GalraNo.Contract.Audit.Reporting
     /// Base of the category-specific detail of an audit event.
     /// </summary>
     [DataContract]
-    public abstract class AuditDetail
+    public abstract class AuditDetail : IExtensibleDataObject
     {
+        [DataMember]
+        public Guid EventId { get; set; }
+
+        [DataMember]
+        public string Details { get; set; }
+
+        [DataMember]
+        public bool IsRecordTampered { get; set; }
+
+        public ExtensionDataObject ExtensionData { get; set; }
     }
 
     [DataContract]
