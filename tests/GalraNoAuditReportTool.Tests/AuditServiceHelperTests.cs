@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Linq;
 using System.Threading.Tasks;
 using GalraNo.AuditReportTool.Common;
 using AuditEvent = GalraNo.AuditReportTool.Model.AuditReport.AuditEvent;
@@ -80,6 +81,22 @@ namespace GalraNoAuditReportTool.Tests
             var detail = Assert.IsType<ApplicationAccessDetail>(await AuditServiceHelper.Instance.GetAuditRecordDetailFromCAS(auditEvent, false));
 
             Assert.Equal(new object[] { 3, true, "pw", "jdoe" }, new object[] { detail.AttemptNumber, detail.SuccessfulIndicator, detail.InvalidPasswordId, detail.InvalidLoginId });
+        }
+
+        [Fact]
+        public async Task GetAuditRecordDetailFromCAS_ReadsAccountAndSecurityRows_AndTheDetailIsHeadedByTheTamperFlag()
+        {
+            Init();
+            var account = Assert.IsType<AccountDetail>(await AuditServiceHelper.Instance.GetAuditRecordDetailFromCAS(new AuditEvent { CategoryId = AuditCategory.Account, AuditEventDetails = "{\"account_id\":\"A-17\"}" }, false));
+            var security = Assert.IsType<SecurityDetailMap>(await AuditServiceHelper.Instance.GetAuditRecordDetailFromCAS(new AuditEvent { CategoryId = AuditCategory.Security, AuditEventDetails = "{\"permission_position\":12,\"permission_type\":\"W\"}" }, false));
+            Assert.Equal(new object[] { "A-17", 12, "W" }, new object[] { account.AccountId, security.PermPos, security.PermissionType });
+
+            using (var control = new GalraNo.AuditReportTool.Controls.AuditDetailControl())
+            {
+                control.DisplayAudit(account, null, true);
+                var nodes = Field<GalraNo.AuditReportTool.Controls.TreeListViewExtended>(control, "_auditDisplayControl").Nodes;
+                Assert.Equal("Is Record Tampered", nodes.First()[0]);
+            }
         }
     }
 }

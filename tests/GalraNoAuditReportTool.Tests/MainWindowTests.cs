@@ -103,6 +103,29 @@ namespace GalraNoAuditReportTool.Tests
             }
         }
 
+        [Fact]
+        public void Grid_PaintsTheActionTypeOfASearchedEvent()
+        {
+            Init();
+            Reports.Events = new List<AuditEvent> { new AuditEvent { Id = Guid.NewGuid(), CategoryId = AuditCategory.Security, ActionId = AuditAction.SecurityPermissionSet, ActionType = ActionType.Delete, EventMessage = "permission removed" } };
+            using (var form = new AuditReportToolForm("1.0"))
+            {
+                Init();
+                form.Show();
+                PumpUntil(() => form.Visible);
+                Field<Button>(form, "btnActions").PerformClick();
+                Field<Button>(form, "btnSelectAllNodes").PerformClick();
+                form.SearchButton.PerformClick();
+                var grid = Field<DataGridView>(Field<object>(form, "_auditViewControl"), "_reportViewGrid");
+                Assert.True(PumpUntil(() => grid.Rows.Count > 0));
+
+                using (var bitmap = new System.Drawing.Bitmap(grid.Width, grid.Height))
+                    grid.DrawToBitmap(bitmap, new System.Drawing.Rectangle(0, 0, grid.Width, grid.Height));
+
+                Assert.Equal("Delete", grid.Rows[0].Cells[5].FormattedValue);
+            }
+        }
+
         private static IEnumerable<Control> AllControls(Control parent) =>
             parent.Controls.Cast<Control>().SelectMany(c => new[] { c }.Concat(AllControls(c)));
     }
