@@ -4,3 +4,4 @@ using System.Runtime.CompilerServices;
 [assembly: InternalsVisibleTo("GalraNoAuditReportToolEngine.Tests")]
 [assembly: InternalsVisibleTo("GalraNoAuditReportToolManager.Tests")]
 [assembly: InternalsVisibleTo("GalraNoAuditReportToolBootStrapper.Tests")]
+[assembly: InternalsVisibleTo("GalraNoAuditReportTool.Tests")]
