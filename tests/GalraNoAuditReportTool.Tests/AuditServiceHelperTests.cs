@@ -1,9 +1,16 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
+using System.Reflection;
 using System.Threading.Tasks;
 using GalraNo.AuditReportTool.Common;
+using GalraNo.AuditReportTool.Model.Login;
 using AuditEvent = GalraNo.AuditReportTool.Model.AuditReport.AuditEvent;
+using AuditAccountDetail = GalraNo.AuditReportTool.Model.AuditReport.AuditAccountDetail;
+using AuditSecurityDetail = GalraNo.AuditReportTool.Model.AuditReport.AuditSecurityDetail;
+using EventAuditMasterEntry = GalraNo.AuditReportTool.DataAccess.Model.EventAuditMasterEntry;
+using EventAccount = GalraNo.AuditReportTool.DataAccess.Model.EventAccount;
+using EventSecurityItem = GalraNo.AuditReportTool.DataAccess.Model.EventSecurityItem;
 using AuditReportResult = GalraNo.AuditReportTool.Common.AuditReportResult;
 using GalraNo.AuditReportTool.Service;
 using GalraNo.Contract.Audit.Common;
@@ -66,6 +73,28 @@ namespace GalraNoAuditReportTool.Tests
             Assert.Equal(500, search.RestrictReportBy);
             Assert.Equal("HASH", result.ReportHash);
             Assert.Equal(Reports.Events, result.AuditEvents);
+        }
+
+        [Fact]
+        public void GenerateReport_OnTheAuditDatabase_FindsAccountAndSecurityEvents_WhoseDetailTheManagerReads()
+        {
+            using (var backend = new Backend())
+            {
+                Guid account = Guid.NewGuid(), security = Guid.NewGuid();
+                backend.AddAudit(
+                    new EventAuditMasterEntry { event_id = account, category_id = (int)AuditCategory.Account, action_id = (int)AuditAction.AccountView, action_type = (int)ActionType.Change, event_timestamp = DateTime.Now, hash_code = "a" },
+                    new EventAuditMasterEntry { event_id = security, category_id = (int)AuditCategory.Security, action_id = (int)AuditAction.SecurityPermissionSet, action_type = (int)ActionType.Delete, event_timestamp = DateTime.Now.AddMinutes(-1), hash_code = "s" },
+                    new EventAccount { event_id = account, acct_id = "A-17" },
+                    new EventSecurityItem { event_id = security, perm_pos = 12, permission_type = "W" });
+                typeof(AuditServiceHelper).GetField("_loggedInUser", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(AuditServiceHelper.Instance, new ApiUser { Id = 7 });
+
+                var found = Task.Run(() => AuditServiceHelper.Instance.GenerateReport(new AuditFilterData { Actions = new[] { AuditAction.AccountView, AuditAction.SecurityPermissionSet }, LimitResultCount = 10 })).Result.AuditEvents;
+                var details = found.Select(e => Task.Run(() => AuditServiceHelper.Instance.GetAuditRecordDetail(e.Id, e.CategoryId, e.ActionId, false)).Result).ToArray();
+
+                Assert.Equal(new[] { account, security }, found.Select(e => e.Id));
+                Assert.Equal("A-17", Assert.IsType<AuditAccountDetail>(details[0]).AccountId);
+                Assert.Equal(12, Assert.IsType<AuditSecurityDetail>(details[1]).PermPos);
+            }
         }
 
         [Fact]
