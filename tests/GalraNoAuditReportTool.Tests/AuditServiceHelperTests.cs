@@ -4,6 +4,11 @@ using System.Linq;
 using System.Threading.Tasks;
 using GalraNo.AuditReportTool.Common;
 using AuditEvent = GalraNo.AuditReportTool.Model.AuditReport.AuditEvent;
+using AuditAccountDetail = GalraNo.AuditReportTool.Model.AuditReport.AuditAccountDetail;
+using AuditSecurityDetail = GalraNo.AuditReportTool.Model.AuditReport.AuditSecurityDetail;
+using EventAuditMasterEntry = GalraNo.AuditReportTool.DataAccess.Model.EventAuditMasterEntry;
+using EventAccount = GalraNo.AuditReportTool.DataAccess.Model.EventAccount;
+using EventSecurityItem = GalraNo.AuditReportTool.DataAccess.Model.EventSecurityItem;
 using AuditReportResult = GalraNo.AuditReportTool.Common.AuditReportResult;
 using GalraNo.AuditReportTool.Service;
 using GalraNo.Contract.Audit.Common;
@@ -71,6 +76,30 @@ namespace GalraNoAuditReportTool.Tests
         }
 
         [Fact]
+        public void GenerateReport_OnTheAuditDatabase_FindsAccountAndSecurityEvents_WhoseDetailTheManagerReads()
+        {
+            using (var backend = new Backend())
+            {
+                Guid account = Guid.NewGuid(), security = Guid.NewGuid();
+                backend.AddAudit(
+                    new EventAuditMasterEntry { event_id = account, category_id = (int)AuditCategory.Account, action_id = (int)AuditAction.AccountView, action_type = (int)ActionType.Change, event_timestamp = DateTime.Now, hash_code = "a" },
+                    new EventAuditMasterEntry { event_id = security, category_id = (int)AuditCategory.Security, action_id = (int)AuditAction.SecurityPermissionSet, action_type = (int)ActionType.Delete, event_timestamp = DateTime.Now.AddMinutes(-1), hash_code = "s" },
+                    new EventAccount { event_id = account, acct_id = "A-17" },
+                    new EventSecurityItem { event_id = security, perm_pos = 12, permission_type = "W" });
+                backend.AddCore(new Core.UserMasterEntry { user_id = 5, login_id = "ann", password = "PW", delete_ind = "N" },
+                    new Core.SecurityGroup { group_id = 10, enterprise_id = "E1", practice_id = "P1" }, new Core.UserGroupXref { user_id = 5, group_id = 10 });
+                Task.Run(() => LogIn("P1")).Wait();
+
+                var found = Task.Run(() => AuditServiceHelper.Instance.GenerateReport(new AuditFilterData { Actions = new[] { AuditAction.AccountView, AuditAction.SecurityPermissionSet }, LimitResultCount = 10 })).Result.AuditEvents;
+                var details = found.Select(e => Task.Run(() => AuditServiceHelper.Instance.GetAuditRecordDetail(e.Id, e.CategoryId, e.ActionId, false)).Result).ToArray();
+
+                Assert.Equal(new[] { account, security }, found.Select(e => e.Id));
+                Assert.Equal("A-17", Assert.IsType<AuditAccountDetail>(details[0]).AccountId);
+                Assert.Equal(12, Assert.IsType<AuditSecurityDetail>(details[1]).PermPos);
+            }
+        }
+
+        [Fact]
         public async Task GetAuditRecordDetailFromCAS_ReadsTheSnakeCaseDetailThroughTheCategorysResolver()
         {
             Init();
@@ -109,11 +138,32 @@ namespace GalraNoAuditReportTool.Tests
         /// </summary>
         private static async Task<IEnumerable<Guid>> LogInAndLookUp(string practiceId)
         {
+            await LogIn(practiceId);
+            return (await AuditServiceHelper.Instance.GetPersons(new FilterCriteria { LastName = "P" })).Select(p => p.PersonId);
+        }
+
+        private static async Task LogIn(string practiceId)
+        {
             var helper = AuditServiceHelper.Instance;
             helper.SetApiEncryptedPassword("ann", "PW");
             AuditServiceHelper.userId = (await helper.AuthenticateUser(false)).Id;
             Assert.True(await helper.SetEnterpriseAndPractice("E1", practiceId));
-            return (await helper.GetPersons(new FilterCriteria { LastName = "P" })).Select(p => p.PersonId);
+        }
+
+        [Fact]
+        public async Task GetAuditRecordDetailFromCAS_ReadsAccountAndSecurityRows_AndTheDetailIsHeadedByTheTamperFlag()
+        {
+            Init();
+            var account = Assert.IsType<AccountDetail>(await AuditServiceHelper.Instance.GetAuditRecordDetailFromCAS(new AuditEvent { CategoryId = AuditCategory.Account, AuditEventDetails = "{\"account_id\":\"A-17\"}" }, false));
+            var security = Assert.IsType<SecurityDetailMap>(await AuditServiceHelper.Instance.GetAuditRecordDetailFromCAS(new AuditEvent { CategoryId = AuditCategory.Security, AuditEventDetails = "{\"permission_position\":12,\"permission_type\":\"W\"}" }, false));
+            Assert.Equal(new object[] { "A-17", 12, "W" }, new object[] { account.AccountId, security.PermPos, security.PermissionType });
+
+            using (var control = new GalraNo.AuditReportTool.Controls.AuditDetailControl())
+            {
+                control.DisplayAudit(account, null, true);
+                var nodes = Field<GalraNo.AuditReportTool.Controls.TreeListViewExtended>(control, "_auditDisplayControl").Nodes;
+                Assert.Equal("Is Record Tampered", nodes.First()[0]);
+            }
         }
     }
 }
