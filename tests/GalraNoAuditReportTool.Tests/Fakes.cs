@@ -102,6 +102,16 @@ namespace GalraNoAuditReportTool.Tests
 
         public static void Init()
         {
+            // Mono's WindowsFormsSynchronizationContext resumes every await through one control, made on
+            // the first thread that used Windows Forms; xunit may run a later test on another thread, whose
+            // awaits would then never resume. That control is made anew on the test's own thread.
+            var resumer = typeof(WindowsFormsSynchronizationContext).GetField("invoke_control", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Static);
+            if (resumer != null && ((Control)resumer.GetValue(null))?.InvokeRequired != false)
+            {
+                var control = new Control();
+                control.CreateControl();
+                resumer.SetValue(null, control);
+            }
             GalraNo.Core.ExceptionHandling.ExceptionHandler.ShowGUI = false;
             GalraNo.AuditReportTool.Service.AuditServiceHelper.userId = 7;
             GalraNo.AuditReportTool.Service.AuditServiceHelper.loginId = "tester";
