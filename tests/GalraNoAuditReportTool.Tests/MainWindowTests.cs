@@ -63,12 +63,7 @@ namespace GalraNoAuditReportTool.Tests
             string file = Path.Combine(Path.GetTempPath(), "art-" + Guid.NewGuid().ToString("N") + ".csv");
             using (var form = new AuditReportToolForm("1.0"))
             {
-                Init();
-                form.Show();
-                PumpUntil(() => form.Visible);
-                Field<Button>(form, "btnActions").PerformClick();
-                Field<Button>(form, "btnSelectAllNodes").PerformClick();
-                form.SearchButton.PerformClick();
+                SearchAllActions(form);
                 Assert.True(PumpUntil(() => Field<object>(form, "_results") != null));
                 WhenOpen(f => f.Text.StartsWith("Save Advanced Audit Report to CSV"), f =>
                 {
@@ -110,12 +105,7 @@ namespace GalraNoAuditReportTool.Tests
             Reports.Events = new List<AuditEvent> { new AuditEvent { Id = Guid.NewGuid(), CategoryId = AuditCategory.Security, ActionId = AuditAction.SecurityPermissionSet, ActionType = ActionType.Delete, EventMessage = "permission removed" } };
             using (var form = new AuditReportToolForm("1.0"))
             {
-                Init();
-                form.Show();
-                PumpUntil(() => form.Visible);
-                Field<Button>(form, "btnActions").PerformClick();
-                Field<Button>(form, "btnSelectAllNodes").PerformClick();
-                form.SearchButton.PerformClick();
+                SearchAllActions(form);
                 var grid = Field<DataGridView>(Field<object>(form, "_auditViewControl"), "_reportViewGrid");
                 Assert.True(PumpUntil(() => grid.Rows.Count > 0));
 
@@ -124,6 +114,19 @@ namespace GalraNoAuditReportTool.Tests
 
                 Assert.Equal("Delete", grid.Rows[0].Cells[5].FormattedValue);
             }
+        }
+
+        /// <summary>
+        /// Shows the main window, checks every action and searches, as a user does.
+        /// </summary>
+        private static void SearchAllActions(AuditReportToolForm form)
+        {
+            Init();
+            form.Show();
+            PumpUntil(() => form.Visible);
+            Field<Button>(form, "btnActions").PerformClick();
+            Field<Button>(form, "btnSelectAllNodes").PerformClick();
+            form.SearchButton.PerformClick();
         }
 
         private static IEnumerable<Control> AllControls(Control parent) =>
