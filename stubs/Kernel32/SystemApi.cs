@@ -22,10 +22,7 @@ namespace Kernel32
             var folder = Environment.GetFolderPath(Environment.SpecialFolder.Windows);
             if (folder.Length == 0)
                 folder = AppDomain.CurrentDomain.BaseDirectory.TrimEnd(Path.DirectorySeparatorChar);
-            if (folder.Length + 1 > nSize)
-                return folder.Length + 1;
-            lpBuffer = Fill(lpBuffer, folder);
-            return folder.Length;
+            return FillPath(ref lpBuffer, folder, nSize);
         }
 
         /// <summary>
@@ -49,11 +46,7 @@ namespace Kernel32
         /// </summary>
         public static int GetTempPath(int nBufferLength, ref string lpBuffer)
         {
-            var folder = Path.GetTempPath();
-            if (folder.Length + 1 > nBufferLength)
-                return folder.Length + 1;
-            lpBuffer = Fill(lpBuffer, folder);
-            return folder.Length;
+            return FillPath(ref lpBuffer, Path.GetTempPath(), nBufferLength);
         }
 
         /// <summary>
@@ -62,10 +55,7 @@ namespace Kernel32
         /// </summary>
         public static int GetShortPathName(string lpszLongPath, ref string lpszShortPath, int cchBuffer)
         {
-            if (lpszLongPath.Length + 1 > cchBuffer)
-                return lpszLongPath.Length + 1;
-            lpszShortPath = Fill(lpszShortPath, lpszLongPath);
-            return lpszLongPath.Length;
+            return FillPath(ref lpszShortPath, lpszLongPath, cchBuffer);
         }
 
         /// <summary>
@@ -96,6 +86,18 @@ namespace Kernel32
                 return unique;
             }
             return 0;
+        }
+
+        /// <summary>
+        /// Writes the path into the buffer and returns its length, or returns the size needed (NUL included)
+        /// when the buffer is too small.
+        /// </summary>
+        private static int FillPath(ref string buffer, string path, int size)
+        {
+            if (path.Length + 1 > size)
+                return path.Length + 1;
+            buffer = Fill(buffer, path);
+            return path.Length;
         }
 
         private static string Fill(string buffer, string text)
