@@ -2,6 +2,7 @@ using System;
 using System.Data;
 using System.Data.Common;
 using System.Data.SqlClient;
+using System.Transactions;
 using GalraNo.Core;
 using GalraNo.Core.Configuration;
 using GalraNo.Core.Logging;
@@ -10,7 +11,8 @@ using Microsoft.Win32;
 namespace GalraNo.Data
 {
     /// <summary>
-    /// One SQL Server connection, opened on first use and closed on Dispose. Without a connection
+    /// One SQL Server connection, opened on first use and closed on Dispose (or, when it joined a
+    /// transaction that has not ended by then, when that transaction ends). Without a connection
     /// string the data source comes from the configuration file (DSN, UID, PWD); the DSN's server and
     /// database are read from its INI section (ADODBServer, ADODBName) or else from its ODBC entry.
     /// Every value goes to the server as a parameter.
@@ -19,6 +21,7 @@ namespace GalraNo.Data
     {
         private const string OdbcKey = @"Software\ODBC\ODBC.INI\";
         private DbConnection m_Connection;
+        private Transaction m_Transaction;
 
         public DatabaseClient(InstanceMgr instance)
             : this(instance, AppConfig.Instance.GetDSN())
@@ -56,7 +59,15 @@ namespace GalraNo.Data
         {
             get
             {
-                if (Connection.State == ConnectionState.Closed) m_Connection.Open();
+                if (Connection.State == ConnectionState.Closed)
+                {
+                    DbConnection connection = m_Connection;
+                    connection.Open();
+                    // The connection joined the ambient transaction, if any. A Dispose that comes
+                    // before that transaction ends leaves the connection to be closed when it ends.
+                    m_Transaction = Transaction.Current;
+                    if (m_Transaction != null) m_Transaction.TransactionCompleted += (sender, e) => { m_Transaction = null; if (m_Connection != connection) connection.Dispose(); };
+                }
                 return m_Connection;
             }
         }
@@ -156,7 +167,7 @@ namespace GalraNo.Data
 
         public void Dispose()
         {
-            m_Connection?.Dispose();
+            if (m_Transaction == null) m_Connection?.Dispose();
             m_Connection = null;
         }
     }
