@@ -67,10 +67,10 @@ namespace GalraNo.AuditReportTool.Model.Options
 
         /// <summary>
         /// Rows with empty enterprise_id and practice_id act as global rows. The CASE takes the
-        /// value from a matching row (u2) for the same user and item when that row has non-empty
-        /// ids, and otherwise keeps u1's own value.
+        /// value from the requested enterprise and practice's row (u2) for the same user and item
+        /// when u1 is another row, and otherwise keeps u1's own value.
         /// </summary>
-        private const string GET_USER_PREFERENCES = @"SELECT DISTINCT u1.user_id, u1.item_name, CASE WHEN u2.user_id IS NOT NULL AND u2.enterprise_id <> '' AND u2.practice_id <> '' THEN u2.item_value ELSE u1.item_value END AS item_value FROM user_pref u1 WITH (NOLOCK) LEFT JOIN user_mstr um WITH (NOLOCK) ON u1.user_id = um.user_id LEFT JOIN user_pref u2 WITH (NOLOCK) ON u1.user_id = u2.user_id AND u1.item_name = u2.item_name AND u1.enterprise_id <> u2.enterprise_id AND u1.practice_id <> u2.practice_id WHERE (u1.user_id = -1 OR um.delete_ind = 'N') AND ((u1.enterprise_id = '' AND u1.practice_id = '' ) OR (u1.enterprise_id = @enterprise_id AND u1.practice_id = @practice_id))";
+        private const string GET_USER_PREFERENCES = @"SELECT DISTINCT u1.user_id, u1.item_name, CASE WHEN u2.user_id IS NOT NULL AND u2.enterprise_id <> '' AND u2.practice_id <> '' THEN u2.item_value ELSE u1.item_value END AS item_value FROM user_pref u1 WITH (NOLOCK) LEFT JOIN user_mstr um WITH (NOLOCK) ON u1.user_id = um.user_id LEFT JOIN user_pref u2 WITH (NOLOCK) ON u1.user_id = u2.user_id AND u1.item_name = u2.item_name AND u1.enterprise_id <> u2.enterprise_id AND u1.practice_id <> u2.practice_id AND u2.enterprise_id = @enterprise_id AND u2.practice_id = @practice_id WHERE (u1.user_id = -1 OR um.delete_ind = 'N') AND ((u1.enterprise_id = '' AND u1.practice_id = '' ) OR (u1.enterprise_id = @enterprise_id AND u1.practice_id = @practice_id))";
         private const string GET_USER_PREFERENCES_INVALIDATE = "SELECT [row_timestamp] FROM [dbo].[user_pref] WHERE ([enterprise_id] = '' AND [practice_id] = '') OR ([enterprise_id] = @enterprise_id AND [practice_id] = @practice_id) ORDER BY [row_timestamp] DESC";
 
         private const string GET_APPOINTMENT_SCHEDULING_USER_PREFERENCES = "SELECT {0} FROM as_prefs a WITH (NOLOCK) LEFT JOIN user_mstr u WITH (NOLOCK) on a.user_id = u.user_id WHERE a.practice_id = @practice_id AND (a.user_id = -1 OR u.delete_ind = 'N')";
