@@ -39,14 +39,16 @@ namespace GalraNo.Shared.Core.Email
     }
     
     /// <summary>
-    /// Keeps one SMTP client and reuses its connection and authentication between sends until
-    /// disposed.
+    /// Keeps one SMTP client and reuses its connection and authentication between sends to the
+    /// same host with the same credentials until disposed; one send runs at a time.
     /// </summary>
     internal class MailKitEmailService : IEmailService, IDisposable
     {
         private ISmtpClient _smtpClient;
         private bool _disposedValue;
         private HashSet<string> _emailAddresses;
+        private readonly object _sendLock = new object();
+        private object _connectionSettings;
 
         /// <summary>
         /// Gets or sets the message.
@@ -72,6 +74,8 @@ namespace GalraNo.Shared.Core.Email
         {
             if (info == null) throw new ArgumentNullException(nameof(info));
 
+            lock (_sendLock)
+            {
             // Validation appends to ErrorMessage, so it is cleared first; a non-empty ErrorMessage
             // after validation is what marks the info as invalid.
             ErrorMessage = string.Empty;
@@ -95,12 +99,17 @@ namespace GalraNo.Shared.Core.Email
                 ErrorMessage = ex.Message;
                 return false;
             }
+            }
         }
         
         private void SendEmail(MimeMessage message, EmailInfo info)
         {
             // Always uses StartTls and login authentication, even when the Authentication type is
             // not Basic.
+            var settings = (info.Host, info.Port, info.CredentialName, info.Credential);
+            if (_smtpClient.IsConnected && !Equals(_connectionSettings, settings))
+                _smtpClient.Disconnect(true);
+            _connectionSettings = settings;
             if (!_smtpClient.IsConnected)
                 _smtpClient.ConnectAsync(info.Host, info.Port, SecureSocketOptions.StartTls).Wait();
             if (!_smtpClient.IsAuthenticated)
