@@ -180,6 +180,7 @@ namespace GalraNo.Controls.Buttons
             }
             if (!Enabled && Visible && !String.IsNullOrEmpty(toolTip.GetToolTip(this))) 
             {
+                Application.RemoveMessageFilter(this);
                 Application.AddMessageFilter(this);
             }
         }//end CheckMessageFilter
@@ -210,6 +211,10 @@ namespace GalraNo.Controls.Buttons
             if (disposing && components != null)
             {
                 components.Dispose();
+            }
+            if (disposing)
+            {
+                Application.RemoveMessageFilter(this);
             }
             base.Dispose(disposing);
         }//end Dispose
