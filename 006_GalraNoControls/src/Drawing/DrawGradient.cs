@@ -5,6 +5,7 @@ using System.Drawing.Drawing2D;
 using GalraNo.Core.Configuration;
 using System.Diagnostics;
 using System.ComponentModel;
+using System.Globalization;
 
 namespace GalraNo.Controls.Drawing
 {
@@ -86,10 +87,10 @@ namespace GalraNo.Controls.Drawing
                 return;
             for (int i = 0; i < sArray.Length; i++)
             {
-                // Convert.ToDecimal uses the current culture, so in a culture with a comma decimal
-                // separator a value like "0,5" has already been split apart. A non-number throws,
+                // Values are parsed with the invariant culture, so a dot is always the decimal
+                // separator. A non-number throws,
                 // and the setter does not catch it.
-                float a = (float)Convert.ToDecimal(sArray[i]);
+                float a = (float)Convert.ToDecimal(sArray[i], CultureInfo.InvariantCulture);
                 // An out-of-range value stops the loop, but the entries before it have already
                 // been overwritten. For example, "0.2, 0.3, 1.5, ..." changes the first two
                 // entries only.
