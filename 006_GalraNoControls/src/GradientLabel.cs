@@ -254,9 +254,9 @@ namespace GalraNo.Controls
 					using (Pen pItem = new Pen(	m_DrawGrad.NGBorderBeginColor, 
 												(float)m_DrawGrad.NGBorderWidth))
 					{
-						// The border is drawn around the clip rectangle, so a partial repaint
-						// draws border lines inside the label at that region's edges.
-						pevent.Graphics.DrawRectangle(pItem, pevent.ClipRectangle);
+						// The border is drawn around the client area, so a partial repaint
+						// keeps it at the label's outer edges.
+						pevent.Graphics.DrawRectangle(pItem, 0, 0, this.ClientSize.Width - 1, this.ClientSize.Height - 1);
 					}
 				}
 
@@ -272,7 +272,7 @@ namespace GalraNo.Controls
 					using (Pen pItem = new Pen(	m_DrawGrad.NGBorderBeginColor, 
 												(float)m_DrawGrad.NGBorderWidth))
 					{
-						pevent.Graphics.DrawRectangle(pItem, pevent.ClipRectangle);
+						pevent.Graphics.DrawRectangle(pItem, 0, 0, this.ClientSize.Width - 1, this.ClientSize.Height - 1);
 					}
 				}
 
