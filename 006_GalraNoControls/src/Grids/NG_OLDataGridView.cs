@@ -572,7 +572,13 @@ namespace GalraNo.Controls.Grids
                         this.dataGridView1.Controls.Add(control);
                         // One control per row index: any earlier entry for this row is replaced so
                         // that CellPainting toggles only the latest control.
-                        if (this.controlArray.ContainsKey(e.RowIndex)) { this.controlArray.Remove(e.RowIndex); }
+                        if (this.controlArray.ContainsKey(e.RowIndex))
+                        {
+                            Control oldControl = this.controlArray[e.RowIndex];
+                            if (!oldControl.IsDisposed) { oldControl.Visible = false; }
+                            this.dataGridView1.Controls.Remove(oldControl);
+                            this.controlArray.Remove(e.RowIndex);
+                        }
                         this.controlArray.Add(e.RowIndex, control);
                     }
 
