@@ -86,7 +86,7 @@ namespace GalraNo.Controls.Grids
             set
             {
                 _description2 = value;
-                OnPropertyChanged("Description");
+                OnPropertyChanged("Description2");
             }
         }
 
@@ -197,11 +197,11 @@ namespace GalraNo.Controls.Grids
         {
             add
             {
-                _changed += new PropertyChangedEventHandler(value.Invoke);
+                _changed += value;
             }
             remove
             {
-                _changed -= new PropertyChangedEventHandler(value.Invoke);
+                _changed -= value;
             }
         }
 
