@@ -63,9 +63,13 @@ namespace GalraNo.Controls.Grids
             }
 
             // If values are equal.
-            else if (xValue.Equals(yValue))
+            else if (object.Equals(xValue, yValue))
             {
                 result = 0;
+            }
+            else if (xValue == null)
+            {
+                result = -1;
             }
             else
             {
