@@ -87,6 +87,22 @@ namespace GalraNo.Controls.Tests
             }
         }
 
+        [Fact]
+        public void SortableBindingList_SortsNullValuesFirstAndRaisesReset()
+        {
+            var list = new SortableBindingList<NG_OLDataGridViewData>();
+            list.Add(new NG_OLDataGridViewData { Title = "beta" });
+            list.Add(new NG_OLDataGridViewData { Title = null });
+            list.Add(new NG_OLDataGridViewData { Title = "alpha" });
+            int resets = 0;
+            list.ListChanged += (s, e) => { if (e.ListChangedType == ListChangedType.Reset) resets++; };
+
+            ((IBindingList)list).ApplySort(TypeDescriptor.GetProperties(typeof(NG_OLDataGridViewData))["Title"], ListSortDirection.Ascending);
+
+            Assert.Equal(new[] { null, "alpha", "beta" }, list.Select(d => d.Title));
+            Assert.Equal(1, resets);
+        }
+
         private class ClickableListView : NGListView
         {
             public void ClickColumn(int column) => OnColumnClick(new ColumnClickEventArgs(column));

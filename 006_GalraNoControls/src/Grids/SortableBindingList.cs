@@ -30,6 +30,7 @@ namespace GalraNo.Controls.Grids
                 // List.Sort is unstable, so items with equal keys may change their relative order.
                 itemsList.Sort(PropComparer);
                 _isSorted = true;
+                this.OnListChanged(new ListChangedEventArgs(ListChangedType.Reset, -1));
             }
             else
             {
