@@ -313,7 +313,7 @@ namespace GalraNo.Controls
 
 		public void SetCellFontStyle(int rowIndex, int colIndex, FontStyle fontStyle)
 		{
-			dgDataGrid.ColumnHeadersDefaultCellStyle.Font = new Font(dgDataGrid.Font, fontStyle);
+			dgDataGrid.Rows[rowIndex].Cells[colIndex].Style.Font = new Font(dgDataGrid.Font, fontStyle);
 		}
 
 		public void SetColumnNames(string column1Name, string column2Name, string column3Name, string column4Name, string column5Name)
