@@ -183,7 +183,7 @@ namespace GalraNo.Controls.MacControls
             protected override void OnHandleCreated(EventArgs e)
             {
                 base.OnHandleCreated(e);
-                CueText = String.Empty;
+                CueText = m_CueText;
             }
         #endregion
 
