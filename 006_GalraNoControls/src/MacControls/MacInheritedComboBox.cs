@@ -177,9 +177,9 @@ namespace GalraNo.Controls.MacControls
                         format.LineAlignment = StringAlignment.Center;
                         format.FormatFlags = StringFormatFlags.LineLimit;
 
-                        // Example: a 120x21 clip gives a text box starting at y 3 that is 90 wide
+                        // Example: a 120x21 control gives a text box starting at y 3 that is 90 wide
                         // and 15 high. That leaves 30 pixels for the button and a gap.
-                        var textRectangle = pevent.ClipRectangle;
+                        var textRectangle = this.ClientRectangle;
                         textRectangle.X = TextIndent;
                         textRectangle.Y = 3;
                         textRectangle.Width -= _downyButtonWidth + 10;
@@ -214,10 +214,10 @@ namespace GalraNo.Controls.MacControls
                 System.Drawing.Rectangle r = new System.Drawing.Rectangle();
                 // The button starts one button width plus both borders from the right edge, so a
                 // right edge of 120 gives x 96.
-                r.X = e.ClipRectangle.Right - (_downyButtonWidth + _borderWidth * 2);
-                r.Y = e.ClipRectangle.Top;
-                r.Width = e.ClipRectangle.Width - _downyButtonWidth;
-                r.Height = e.ClipRectangle.Height;
+                r.X = this.ClientRectangle.Right - (_downyButtonWidth + _borderWidth * 2);
+                r.Y = this.ClientRectangle.Top;
+                r.Width = this.ClientRectangle.Width - _downyButtonWidth;
+                r.Height = this.ClientRectangle.Height;
 
                 using (LinearGradientBrush brush = new LinearGradientBrush(r, Color.LightGray, Color.WhiteSmoke, LinearGradientMode.Vertical))
                 {
