@@ -121,7 +121,7 @@ namespace GalraNo.Controls.MacControls
         #region Protected Overridded Functions
             protected override void OnPaint(PaintEventArgs e)
             {
-                // OnPaintComboButton fills the whole clip area with the gradient after this text
+                // OnPaintComboButton fills the whole client area with the gradient after this text
                 // is drawn. It then redraws the border and the text on top.
                 base.OnPaint(e);
                 OnPaintBackground(e);
@@ -207,12 +207,12 @@ namespace GalraNo.Controls.MacControls
                 using (SolidBrush brush500 = new SolidBrush(forecolor))
                 {
                     Rectangle r = new Rectangle();
-                    // The gradient covers the whole clip rectangle from its top-left corner. It
+                    // The gradient covers the whole client area from its top-left corner. It
                     // paints over the text and the focus highlight drawn in OnPaintBackground.
                     r.X = 0;
                     r.Y = 0;
-                    r.Width = e.ClipRectangle.Width;
-                    r.Height = e.ClipRectangle.Height;
+                    r.Width = this.ClientRectangle.Width;
+                    r.Height = this.ClientRectangle.Height;
 
                     using (LinearGradientBrush brush = new LinearGradientBrush(r, Color.White, Color.LightGray, LinearGradientMode.Vertical))
                     {
@@ -260,9 +260,9 @@ namespace GalraNo.Controls.MacControls
                         format.FormatFlags = StringFormatFlags.LineLimit;
 
                         // This text is drawn in the plain fore color whether or not an item is
-                        // selected, and with no focus highlight. A 120-wide clip gives a 100-wide
+                        // selected, and with no focus highlight. A 120-wide control gives a 100-wide
                         // text box.
-                        var textRectangle = e.ClipRectangle;
+                        var textRectangle = this.ClientRectangle;
                         textRectangle.X = TextIndent;
                         textRectangle.Y = 3;
                         textRectangle.Width -= _downyButtonWidth;
