@@ -174,6 +174,7 @@ namespace GalraNo.Controls
 
                                 // A close glyph is drawn only on the selected tab, and only when
                                 // none of the cases below rule it out.
+                                _xIconRect = Rectangle.Empty;
                                 bool bRenderCloseButton = true;
 
                                 //the case with 1 page opened and we use not closable new page tab
@@ -270,6 +271,7 @@ namespace GalraNo.Controls
 
         protected override void WndProc( ref Message m )
         {
+            bool bDispatched = false;
             try
             {
                 // The old hover flags are kept so only the glyph whose hover state flipped is
@@ -310,10 +312,13 @@ namespace GalraNo.Controls
 
                 // The base procedure runs last, so the hover flags are already current for any
                 // paint or mouse handler that follows.
+                bDispatched = true;
                 base.WndProc( ref m );
             }
             catch ( Exception )
             {
+                if ( bDispatched )
+                    throw;
                 base.WndProc( ref m );
             }
         }
