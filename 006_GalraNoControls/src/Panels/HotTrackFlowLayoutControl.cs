@@ -127,6 +127,28 @@ namespace GalraNo.Controls.Panels
 			// Every message, handled here or not, still reaches the base control.
 			base.WndProc (ref m);
 		}
+
+		protected override void OnControlAdded(ControlEventArgs e)
+		{
+			base.OnControlAdded(e);
+			e.Control.MouseLeave += new EventHandler(ChildMouseLeave);
+		}
+
+		protected override void OnControlRemoved(ControlEventArgs e)
+		{
+			e.Control.MouseLeave -= new EventHandler(ChildMouseLeave);
+			base.OnControlRemoved(e);
+		}
+
+		private void ChildMouseLeave(object sender, EventArgs e)
+		{
+			Point pt = PointToClient(System.Windows.Forms.Cursor.Position);
+			if (_bMouseEntered && !ClientRectangle.Contains(pt))
+			{
+				_bMouseEntered = false;
+				HotTrackExit();
+			}
+		}
 		
 		/// <summary>
 		/// Saves each current value before replacing it. With only HotTrackBackColor set, both
@@ -225,13 +247,13 @@ namespace GalraNo.Controls.Panels
 		public Color ColorBegin
 		{
 			get	{ return _colorBegin; }
-			set { _colorBegin = value; }
+			set { _colorBegin = value; Invalidate(); }
 		}
 
 		public Color ColorEnd
 		{
 			get	{ return _colorEnd; }
-			set { _colorEnd = value; }
+			set { _colorEnd = value; Invalidate(); }
 		}
 
 		/// <summary> 
