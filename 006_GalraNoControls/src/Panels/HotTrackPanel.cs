@@ -249,11 +249,16 @@ namespace GalraNo.Controls.Panels
 
 		public void ForceHotTrackStart()
 		{
-			HotTrackEnter();
+			if (!_bMouseEntered)
+			{
+				HotTrackEnter();
+				_bMouseEntered = true;
+			}
 		}
 		
 		public void ForceHotTrackStop()
 		{
+			_bMouseEntered = false;
 			HotTrackExit();
 		}
 		
