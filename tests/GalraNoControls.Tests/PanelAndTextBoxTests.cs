@@ -93,5 +93,18 @@ namespace GalraNo.Controls.Tests
                 Assert.Equal(123.45m, box.DecimalValue);
             }
         }
+
+        [Fact]
+        public void MoneyTextBox_RaisesTextChangedWhenTheLastDigitIsDeleted()
+        {
+            using (var box = new TypingMoneyTextBox())
+            {
+                box.Text = "12345";
+                int raised = 0;
+                box.TextChanged += (s, e) => raised++;
+                box.Text = string.Empty;
+                Assert.Equal(1, raised);
+            }
+        }
     }
 }

@@ -129,6 +129,7 @@ namespace GalraNo.Controls.TextBox
                     this.msTextField = sMask;
                     this.Text = sMask;
                     this.mbChanging = false;
+                    base.OnTextChanged(e);
                     return;
                 }
 
@@ -140,6 +141,7 @@ namespace GalraNo.Controls.TextBox
                     this.SelectionStart = (int)iCaretEndPosition;
                     SystemSounds.Beep.Play();
                     this.mbChanging = false;
+                    base.OnTextChanged(e);
                     return;
                 }
          
@@ -206,7 +208,10 @@ namespace GalraNo.Controls.TextBox
 
                 this.mbChanging = false;
             }
-            catch { }
+            catch
+            {
+                this.mbChanging = false;
+            }
 
             base.OnTextChanged(e);
         }
