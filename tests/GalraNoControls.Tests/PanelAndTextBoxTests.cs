@@ -82,6 +82,16 @@ namespace GalraNo.Controls.Tests
         }
 
         [Fact]
+        public void NumericTextBox_IntValueDropsTheFractionOfDecimalText()
+        {
+            using (var box = new NumericTextBox { AllowDecimal = true, DecimalPlaces = 2 })
+            {
+                box.Text = "12.75";
+                Assert.Equal(12, box.IntValue);
+            }
+        }
+
+        [Fact]
         public void MoneyTextBox_RefusesLettersAndFillsDigitsIntoMask()
         {
             using (var box = new TypingMoneyTextBox())

@@ -66,9 +66,9 @@ namespace GalraNo.Controls.TextBox
         [Browsable(false)]
         public virtual int IntValue
         {
-            // Text that IsNumeric rejects, empty included, reads as 0; the other value getters
-            // follow the same rule.
-            get { return int.Parse(!IsNumeric(this.Text) ? "0" : this.Text); }
+            // Text that is not a decimal number in int range, empty included, reads as 0, and a
+            // fraction is dropped; the other value getters read 0 for text IsNumeric rejects.
+            get { decimal d; return decimal.TryParse(this.Text, out d) && d >= int.MinValue && d <= int.MaxValue ? (int)d : 0; }
         }
 
         [Browsable(false)]
@@ -231,6 +231,7 @@ namespace GalraNo.Controls.TextBox
                     string value = (string)data.GetData(typeof(string));
 
                     string tempText = value;
+                    int insertAt = this.SelectionStart;
 
                     // Only numeric characters are inserted.
                     // Reverse for loop, otherwise we clobber the passed string
@@ -240,7 +241,7 @@ namespace GalraNo.Controls.TextBox
                         {
                             // Each assignment raises TextChanged, so MoneyTextBox refills once per
                             // inserted character.
-                            Text = Text.Insert(this.SelectionStart, tempText[i].ToString());
+                            Text = Text.Insert(insertAt, tempText[i].ToString());
                         }
                     }
                     
