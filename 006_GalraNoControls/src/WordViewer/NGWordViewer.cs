@@ -232,6 +232,7 @@ namespace GalraNo.Controls.WordViewer
                 }
 
                 // Hookup exit process event
+                _process.EnableRaisingEvents = true;
                 _process.Exited += ProcessExited;
                 // Both handlers clear the stored process and window handle, so later calls see no
                 // viewer.
@@ -295,8 +296,6 @@ namespace GalraNo.Controls.WordViewer
                 }
                 this.InitializeControl(filename);
                 OnResize(this, EventArgs.Empty);
-                // Every load sends the print command straight away.
-                this.PrintDocument();
             }
             catch (Exception xException)
             {
@@ -418,7 +417,8 @@ namespace GalraNo.Controls.WordViewer
         {
             try
             {
-                // Focus events pass the focus on to the embedded window; any errors are ignored.
+                // Entering the control passes the focus on to the embedded window; any errors are
+                // ignored.
                 SelectApplication();
             }
             catch ( Exception xException )
@@ -449,8 +449,7 @@ namespace GalraNo.Controls.WordViewer
         {
             try
             {
-                // Leaving the control also brings the viewer to the front.
-                SelectApplication();
+                // Leaving the control leaves the focus where the user moved it.
             }
             catch ( Exception xException )
             {
