@@ -377,9 +377,9 @@ namespace GalraNo.AuditReportTool.DataAccess.MemorizedReport
             try
             {
                 using var dbClient = new DatabaseClient(InstanceMgr.ProcessInstance);
-                // The filter row gets its own new id that no mem_rpt row uses. The report joins in
-                // GetMemorizedReport will not return it.
-                string reportId = Guid.NewGuid().ToString();
+                // The filter row is stored under the report id it carries, so the report joins in
+                // GetMemorizedReport return it with that report.
+                string reportId = filter.ReportId.ToString();
                 List<SmartParam> smartParams = new();
                 string sql = "insert into mem_rpt_filter (mem_rpt_id,enterprise_ids,practice_ids,user_ids,person_ids,encounter_ids,action_ids,start_date,stop_date,result_limit) VALUES (@mem_rpt_id,@enterprise_ids,@practice_ids,@user_ids,@person_ids,@encounter_ids,@action_ids,@start_date,@stop_date,@result_limit)";
                 smartParams.Add(new SmartParam("@mem_rpt_id", reportId));
