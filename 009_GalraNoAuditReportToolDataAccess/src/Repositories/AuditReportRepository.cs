@@ -119,11 +119,12 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
             // A fresh Guid almost surely matches no row, so the probe measures lookup cost without
             // returning data.
             Guid randomEventId = Guid.NewGuid();
+            int? previousTimeout = m_ArContext.Database.GetCommandTimeout();
 
             try
             {
-                // Applies to every later command on this context, not just the probe, because the
-                // timeout stays set afterwards.
+                // Applies to the probe only; the earlier timeout is put back on the context
+                // afterwards.
                 m_ArContext.Database.SetCommandTimeout(10);
 
                 m_ArContext.EventAudits
@@ -133,15 +134,20 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
             catch (Exception)
             {
             }
+            finally
+            {
+                m_ArContext.Database.SetCommandTimeout(previousTimeout);
+            }
         }
 
         /// <summary>
-        /// Same probe against the data trail table, with the same lasting ten-second timeout on the
-        /// shared context.
+        /// Same probe against the data trail table, with the same ten-second timeout applied to the
+        /// probe only.
         /// </summary>
         public void CheckDataTrailPerformance()
         {
             Guid randomEventId = Guid.NewGuid();
+            int? previousTimeout = m_ArContext.Database.GetCommandTimeout();
 
             try
             { 
@@ -153,6 +159,10 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
             }
             catch (Exception)
             {
+            }
+            finally
+            {
+                m_ArContext.Database.SetCommandTimeout(previousTimeout);
             }
         }
 
