@@ -40,16 +40,21 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
                 throw new System.InvalidOperationException("Practice Association record could not be found.");
             }
 
-            // Remove theold practice association
-            m_Context.PracticeAssociationXrefs.Remove(practiceAssociation);
-            // The removal is saved before the add, so a new record with the same key does not
-            // conflict with the tracked old one. The two saves are separate, so if the second one
-            // fails the old association is already gone.
-            m_Context.SaveChanges();
-            
-            // Add the new practice association
-            m_Context.PracticeAssociationXrefs.Add(newPracticeAssociation);
-            m_Context.SaveChanges();
+            using (var transaction = m_Context.Database.BeginTransaction())
+            {
+                // Remove theold practice association
+                m_Context.PracticeAssociationXrefs.Remove(practiceAssociation);
+                // The removal is saved before the add, so a new record with the same key does not
+                // conflict with the tracked old one. The two saves share one transaction, so if the
+                // second one fails the removal is rolled back.
+                m_Context.SaveChanges();
+
+                // Add the new practice association
+                m_Context.PracticeAssociationXrefs.Add(newPracticeAssociation);
+                m_Context.SaveChanges();
+
+                transaction.Commit();
+            }
         }
         
         /// <summary>
