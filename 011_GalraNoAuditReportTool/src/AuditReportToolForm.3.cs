@@ -92,6 +92,7 @@ namespace GalraNo.AuditReportTool
             }
             catch (OperationCanceledException operationCanceledexception)
             {
+                Utilities.CloseWaitMessage();
                 MessageBox.Show("Export Report Canceled Succesfully...", "Cancel Export", MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                 Logger.Info(operationCanceledexception.Message, "Report Export Canceled Successfully.");
             }
@@ -405,7 +406,7 @@ namespace GalraNo.AuditReportTool
             }
             catch (Exception exception)
             {
-                ErrorHandler.HandleException(exception, "Exception occure while generating Exportreport.");
+                throw;
             }
         }
 

@@ -99,6 +99,37 @@ namespace GalraNoAuditReportTool.Tests
         }
 
         [Fact]
+        public void CsvExport_ThatFailsToWriteItsFiles_DoesNotReportTheDownloadCompleted()
+        {
+            Init();
+            Reports.Events = new List<AuditEvent> { new AuditEvent { Id = Guid.NewGuid(), CategoryId = AuditCategory.System, ActionId = AuditAction.PrintAuditReport, EventMessage = "first event" } };
+            string file = Path.Combine(Path.GetTempPath(), "art-" + Guid.NewGuid().ToString("N") + ".csv");
+            // A folder where the filter file is to be written makes the export fail.
+            Directory.CreateDirectory(file.Replace(".csv", "._Filters.csv"));
+            using (var form = new AuditReportToolForm("1.0"))
+            {
+                SearchAllActions(form);
+                Assert.True(PumpUntil(() => Field<object>(form, "_results") != null));
+                WhenOpen(f => f.Text.StartsWith("Save Advanced Audit Report to CSV"), f =>
+                {
+                    AllControls(f).OfType<ComboBox>().First(c => c.Text.StartsWith("AuditReport_CSV")).Text = file;
+                    ((Button)f.AcceptButton).PerformClick();
+                });
+                bool completedShown = false;
+                var closer = WhenOpen(f => f.GetType().Name.Contains("MessageBox"), f => { completedShown = true; f.Close(); });
+                var exportButton = Field<ToolStripButton>(form, "_csvExportTsButton");
+
+                exportButton.PerformClick();
+
+                Assert.True(PumpUntil(() => exportButton.Enabled, 15000));
+                closer.Stop();
+                Assert.False(completedShown);
+            }
+            File.Delete(file);
+            Directory.Delete(file.Replace(".csv", "._Filters.csv"));
+        }
+
+        [Fact]
         public void Grid_PaintsTheActionTypeOfASearchedEvent()
         {
             Init();
