@@ -287,8 +287,12 @@ namespace GalraNo.AuditReportTool
                 int endIndex = 0;
 
                 // The end of the selection is the next separator at or after the caret; if there
-                // is none this is -1 and the selection length computed below goes negative.
+                // is none nothing is selected.
                 int nextSeparatorIndex = textBoxString.IndexOf(";", position);
+                if (nextSeparatorIndex < 0)
+                {
+                    return;
+                }
 
                 // Walks the separators from the start until reaching the one at or past the caret;
                 // startIndex ends on the separator before the clicked record, e.g. for "a;b;c;"
@@ -618,10 +622,9 @@ namespace GalraNo.AuditReportTool
                             selectedString = selectedString.Remove(startIndex, 1).Trim();
                         }
                         RemoveFilterRecord(selectedString);
-                        // Replace removes every occurrence of the selected text, not only the
-                        // selected span, so a repeated record segment elsewhere in the box is
-                        // removed too.
-                        filterTextBox.Text = filterTextBox.Text.Replace(filterTextBox.SelectedText, "");
+                        // Only the selected span is removed, so a repeated record segment
+                        // elsewhere in the box is kept.
+                        filterTextBox.Text = filterTextBox.Text.Remove(filterTextBox.SelectionStart, filterTextBox.SelectionLength);
 
                         if (filterTextBox.Text.StartsWith(" "))
                         {

@@ -99,6 +99,26 @@ namespace GalraNoAuditReportTool.Tests
         }
 
         [Fact]
+        public void ClickInAFilterBox_AfterTheLastSeparator_DoesNotHang()
+        {
+            Init();
+            using (var form = new AuditReportToolForm("1.0"))
+            {
+                form.Show();
+                PumpUntil(() => form.Visible);
+                var box = Field<TextBox>(form, "txtEnterprises");
+                box.Text = "North; ";
+                box.SelectionStart = 6;
+                var select = typeof(AuditReportToolForm).GetMethod("SelectTextBoxText", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic);
+                var click = new System.Threading.Thread(() => select.Invoke(form, new object[] { box })) { IsBackground = true };
+
+                click.Start();
+
+                Assert.True(click.Join(5000));
+            }
+        }
+
+        [Fact]
         public void CsvExport_ThatFailsToWriteItsFiles_DoesNotReportTheDownloadCompleted()
         {
             Init();
