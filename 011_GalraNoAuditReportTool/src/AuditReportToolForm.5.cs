@@ -124,7 +124,7 @@ namespace GalraNo.AuditReportTool
 
                     // Encounters of the removed person are dropped so that no encounter outlives
                     // its patient in the filter.
-                    if (_selectedEncounters != null && _selectedEncounters.Length > 0)
+                    if (_selectedEncounters != null)
                     {
                         _selectedEncounters = _selectedEncounters.Where(m => m.PersonId != rremoveRecord.PersonId).ToArray();
                         UpdateFilterTextbox(_selectedEncounters, GetEncounterNumber, ref txtEncounters);
