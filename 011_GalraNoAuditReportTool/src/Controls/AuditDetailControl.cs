@@ -187,13 +187,13 @@ namespace GalraNo.AuditReportTool.Controls
                     dataTrails.ForEach(x =>
                     {
                         // Case-insensitive substring match on any of five fields, e.g. "addr"
-                        // keeps an entry whose Field is "Address". A null field throws, and the
-                        // catch returns the whole trail.
-                        if (x.Location.IndexOf(searchText, StringComparison.OrdinalIgnoreCase) >= 0 ||
-                              x.Field.IndexOf(searchText, StringComparison.OrdinalIgnoreCase) >= 0 ||
-                              x.OldValue.IndexOf(searchText, StringComparison.OrdinalIgnoreCase) >= 0 ||
-                              x.NewValue.IndexOf(searchText, StringComparison.OrdinalIgnoreCase) >= 0 ||
-                              x.Description.IndexOf(searchText, StringComparison.OrdinalIgnoreCase) >= 0
+                        // keeps an entry whose Field is "Address". A null field counts as no
+                        // match.
+                        if (x.Location?.IndexOf(searchText, StringComparison.OrdinalIgnoreCase) >= 0 ||
+                              x.Field?.IndexOf(searchText, StringComparison.OrdinalIgnoreCase) >= 0 ||
+                              x.OldValue?.IndexOf(searchText, StringComparison.OrdinalIgnoreCase) >= 0 ||
+                              x.NewValue?.IndexOf(searchText, StringComparison.OrdinalIgnoreCase) >= 0 ||
+                              x.Description?.IndexOf(searchText, StringComparison.OrdinalIgnoreCase) >= 0
                               )
                         {
                             filteredDataTrail.Add(x);
