@@ -696,10 +696,14 @@ namespace GalraNo.AuditReportTool.Controls
         }
 
         /// <summary>
-        /// Jumps straight to TotalPage without a range check.
+        /// Jumps straight to TotalPage when there is at least one page.
         /// </summary>
         private void btnLastPage_Click(object sender, EventArgs e)
         {
+            if (TotalPage < 1)
+            {
+                return;
+            }
             CurrentPageIndex = TotalPage;
             textBoxCurrentPage.Text = CurrentPageIndex.ToString();
             GetCurrentRecords(CurrentPageIndex);
