@@ -54,6 +54,7 @@ namespace GalraNo.AuditReportTool.Controls
         public short gbInvalidLoginDeactivate = 0;
         private bool mbMouseDown = false;
         private Point mptOrig;
+        private int practiceRequestId = 0;
 
         public string ReleaseVersion { get; set; }
         /// <summary>
@@ -276,10 +277,10 @@ namespace GalraNo.AuditReportTool.Controls
         /// </summary>
         private async Task<bool> ValidateLoginCredentials()
         {
-            // The entry is refused only when both user name and password are empty. Either one on
-            // its own passes this check.
+            // The entry is refused only when user name, password and PIN are all empty. Any one of
+            // them on its own passes this check.
             if ((this.txtUserName.TextLength <= 0 && this.txtPassword.TextLength <= 0) 
-                || this.txtPIN.TextLength < 0)
+                && this.txtPIN.TextLength <= 0)
             {
                 MessageBox.Show("Please enter username/password or PIN.");
                 return false;
@@ -409,8 +410,11 @@ namespace GalraNo.AuditReportTool.Controls
             if(!string.IsNullOrEmpty(enterpriseId))
             {
                 cmbPractice.Items.Clear();
+                int requestId = ++practiceRequestId;
                 // The service is given a bare Enterprise that carries only the id.
                 var practices = await AuditServiceHelper.Instance.GetPractices(new Enterprise[] { new Enterprise() { Id = enterpriseId } }, "", true);
+                if (requestId != practiceRequestId)
+                    return;
                 int practiceIndex = 0;
                 if (practices != null)
                 {
