@@ -169,6 +169,7 @@ namespace GalraNo.AuditReportTool.Controls
         /// </summary>
         private void SetSeletedtItem()
         {
+            _selectedItems = null;
             foreach (ListViewItem item in mReportDataGrid.SelectedItems)
             {
                 // Name holds the ReportId string set when the row was built. First throws if that
