@@ -104,6 +104,7 @@ namespace GalraNo.AuditReportTool.Controls
                             }
                             else if (temp.ReportId != MemorizedReport.ReportId)
                             {
+                                report.ReportId = MemorizedReport.ReportId;
                                 MemorizedReport = report;
                                 MessageBox.Show("This report name already exists.", "Save Memorized Report.", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                             }
