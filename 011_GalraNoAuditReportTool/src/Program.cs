@@ -35,7 +35,7 @@ namespace GalraNo.AuditReportTool
                     }
                     else if (arg.ToUpper().Contains(@"/URL="))
                     {
-                        ManualURL = arguments[idx].Replace(@"/URL=", "");
+                        ManualURL = arguments[idx].Remove(arguments[idx].IndexOf(@"/URL=", StringComparison.OrdinalIgnoreCase), 5);
                     }
                     else if (arg.ToUpper().Contains(@"/AUTOLOGIN"))
                     {
