@@ -74,6 +74,22 @@ namespace GalraNoAuditReportTool.Tests
             Assert.Contains("renamed", dataTrails[1]);
         }
 
+        [Theory]
+        [InlineData(ExportType.CSV, ".csv")]
+        public void Export_KeepsAMarkupValueWithEncodedQuotesAndLineBreaksInOneQuotedField(ExportType type, string extension)
+        {
+            var results = TwoEvents();
+            results.AuditEvents[0].EventMessage = "<b>Note</b> &quot;one&#10;two&quot;";
+            string file = Path.Combine(_folder, "report" + extension);
+
+            Generator().ExportReport(results, new List<AuditDataTrail>(), file, type);
+
+            var events = File.ReadAllLines(file);
+            Assert.Equal(3, events.Length);
+            Assert.Contains("<b>Note</b>  one two", events[1]);
+            Assert.Equal(2, events[1].Count(c => c == '"'));
+        }
+
         [Fact]
         public void HtmlExport_FillsEveryPlaceholderOfTheTemplate()
         {

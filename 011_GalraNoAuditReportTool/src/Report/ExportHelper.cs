@@ -80,11 +80,13 @@ namespace GalraNo.AuditReportTool.Report
                     // Only the platform newline sequence is flattened, and single and double
                     // quotes become spaces so the wrapping quotes added below stay balanced.
                     recordAsLine = recordAsLine.Replace(Environment.NewLine, " ").Replace("'", " ").Replace('"', ' ');
-                    // Only values that contain something shaped like a tag are decoded, collapsed
-                    // and wrapped in double quotes.
+                    // Only values that contain something shaped like a tag are decoded, collapsed,
+                    // cleared of the line breaks and quotes that decoding brings back, and wrapped
+                    // in double quotes.
                     if (regex.IsMatch(recordAsLine))
                     {
-                        recordAsLine = ConvertHtmlToSingleLine(recordAsLine);
+                        recordAsLine = ConvertHtmlToSingleLine(recordAsLine)
+                            .Replace('\r', ' ').Replace('\n', ' ').Replace('"', ' ');
                         recordAsLine = string.Format("\"{0}\"", recordAsLine);
                     }
 
