@@ -633,7 +633,7 @@ namespace GalraNo.AuditReportTool.Report
             autoFilter.Reference = string.Format("A{0}:{1}", startRow, endColumn);
 
 
-            for (uint i = 1; i <= totalColumns; i++)
+            for (uint i = 0; i < totalColumns; i++)
             {
                 autoFilter.Append(new FilterColumn
                 {
