@@ -16,6 +16,7 @@ namespace Microsoft.Office.Interop.Excel
     public enum XlColorIndex { xlColorIndexAutomatic = -4105 }
     public enum XlAutoFilterOperator { xlAnd = 1 }
     public enum XlSaveAsAccessMode { xlExclusive = 3 }
+    public enum XlFileFormat { xlExcel8 = 56 }
 
     public class Application
     {

@@ -64,7 +64,7 @@ namespace GalraNo.AuditReportTool.Report
                 _sReportFile = CreateReportFile(results);
                 using (var frm = new ReportPreviewForm(_sReportFile, true))
                 {
-                    frm.Size = Form.ActiveForm.Size;
+                    if (Form.ActiveForm != null) frm.Size = Form.ActiveForm.Size;
                     frm.ShowDialog();
                 }
                 // The field is cleared so that a later call does not reuse the path of this run's
@@ -560,6 +560,7 @@ namespace GalraNo.AuditReportTool.Report
                 System.Windows.Forms.Clipboard.SetDataObject(galranologoImageWS1, true);
 
                 // Run both data-writing operations concurrently.
+                var activeWindowLock = new object();
                 var worksheet1Task = Task.Run(async () =>
                 {
                     var pauseToken = pauseTokeSource.Token;
@@ -841,6 +842,8 @@ namespace GalraNo.AuditReportTool.Report
                     }
 
                     // Freeze, and ensure header is visible when scrolling!
+                    lock (activeWindowLock)
+                    {
                     worksheet1.Activate();
                     worksheet1.Application.ActiveWindow.SplitRow = 1; // < - your header
                     worksheet1.Application.ActiveWindow.FreezePanes = true;
@@ -854,6 +857,7 @@ namespace GalraNo.AuditReportTool.Report
                     // AutoFilter is set on the heading row, row 14, so each list column can be
                     // filtered.
                     headerRange.AutoFilter(1, Type.Missing, XlAutoFilterOperator.xlAnd, Type.Missing, true);
+                    }
 
 
                     // Autofit.
@@ -944,6 +948,8 @@ namespace GalraNo.AuditReportTool.Report
                     headerRange.BorderAround(DataGridLineStyle.Solid, XlBorderWeight.xlMedium, XlColorIndex.xlColorIndexAutomatic, System.Drawing.Color.Black);
 
                     // Freeze, and ensure header is visible when scrolling!
+                    lock (activeWindowLock)
+                    {
                     worksheet2.Activate();
                     worksheet2.Application.ActiveWindow.SplitRow = 1; // < - your header
                     worksheet2.Application.ActiveWindow.FreezePanes = true;
@@ -955,6 +961,7 @@ namespace GalraNo.AuditReportTool.Report
                     headerRange.Activate();
                     headerRange.Select();
                     headerRange.AutoFilter(1, Type.Missing, XlAutoFilterOperator.xlAnd, Type.Missing, true);
+                    }
 
                     // Autofit.
                     worksheet2.Columns.AutoFit();
@@ -1088,7 +1095,11 @@ namespace GalraNo.AuditReportTool.Report
                     // System.Object, System.Object, System.Object, System.Object,
                     // Microsoft.Office.Interop.Excel.XlSaveAsAccessMode, System.Object, System.Object,
                     // System.Object, System.Object, System.Object)
-                    workbook.SaveAs(saveFileDialog1.FileName, Type.Missing, Type.Missing, Type.Missing, Type.Missing,
+                    // A .xls name gets the 97-2003 format only from Excel 2007 and later (default
+                    // extension .xlsx); earlier Excel saves .xls by default and knows no such format.
+                    workbook.SaveAs(saveFileDialog1.FileName,
+                        saveFileDialog1.FileName.EndsWith(".xls", StringComparison.OrdinalIgnoreCase) && saveFileDialog1.DefaultExt.EndsWith("xlsx") ? (object)XlFileFormat.xlExcel8 : Type.Missing,
+                        Type.Missing, Type.Missing, Type.Missing,
                         Type.Missing, XlSaveAsAccessMode.xlExclusive, Type.Missing, Type.Missing, Type.Missing, Type.Missing, Type.Missing);
                     return true;
                 }
