@@ -35,7 +35,7 @@ namespace GalraNo.AuditReportTool.Service
 
         public void CreateDatabase(string dbName)
         {
-            if (!File.Exists("./" + dbName))
+            if (!File.Exists(dbName))
             {
                 SQLiteConnection.CreateFile(dbName);
             }
