@@ -78,7 +78,10 @@ namespace GalraNo.AuditReportTool.Service
             }
             finally
             {
-                ErrorMessage = "Authorized";
+                if (ErrorMessage == "Login Success")
+                {
+                    ErrorMessage = "Authorized";
+                }
             }
         }
 
