@@ -4,10 +4,10 @@ using System;
 namespace GalraNo.DomainModel
 {
     /// <summary>
-    /// The declared key event_id matches no mapped property; the mapped id is enterprise_event_id.
+    /// The declared key is the mapped id enterprise_event_id.
     /// </summary>
     [TableName("events")]
-    [PrimaryKey("event_id")]
+    [PrimaryKey("enterprise_event_id", AutoIncrement = false)]
     public class EntEvent : BaseAudit
     {
         /// <summary>
