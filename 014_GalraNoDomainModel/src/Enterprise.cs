@@ -6,7 +6,7 @@ namespace GalraNo.DomainModel
     /// Keyed by a string id; Account.EnterpriseId holds the same kind of value.
     /// </summary>
     [TableName("enterprise")]
-    [PrimaryKey("enterprise_id")]
+    [PrimaryKey("enterprise_id", AutoIncrement = false)]
     public class Enterprise : BaseAudit
     {
         [Column("enterprise_id")]
