@@ -8,7 +8,7 @@ namespace  GalraNo.DomainModel
     /// enterprise collides on insert.
     /// </summary>
     [TableName("enterprise_prefs")]
-    [PrimaryKey("enterprise_id")]
+    [PrimaryKey("enterprise_id", AutoIncrement = false)]
     public class EnterprisePreference
     {
         [Column("enterprise_id")]
