@@ -6,7 +6,7 @@ namespace GalraNo.DomainModel
     /// Keyed by the string code, not a Guid.
     /// </summary>
     [TableName("icd9cm_code_mstr")]
-    [PrimaryKey("icd9cm_code_id")]
+    [PrimaryKey("icd9cm_code_id", AutoIncrement = false)]
     public class IcdCode : BaseAudit
     {
         [Column("icd9cm_code_id")]
