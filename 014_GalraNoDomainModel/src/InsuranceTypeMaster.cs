@@ -3,11 +3,11 @@ using NPoco;
 namespace GalraNo.DomainModel
 {
     /// <summary>
-    /// The declared key insurance_id matches no mapped property; the code column maps to
+    /// The declared key is the code column, which maps to
     /// InsuranceId.
     /// </summary>
     [TableName("insurance_type")]
-    [PrimaryKey("insurance_id")]
+    [PrimaryKey("code", AutoIncrement = false)]
     public class InsuranceTypeMaster
     {
         [Column("code")]
