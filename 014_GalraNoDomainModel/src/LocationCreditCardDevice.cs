@@ -5,11 +5,10 @@ using PetaPoco.DataAnnotations;
 namespace GalraNo.DomainModel
 {
     /// <summary>
-    /// Composite key of four columns; the ngmerchant_id mapping differs from the merchant_id name
-    /// in the key.
+    /// Composite key of four columns; the key uses the ngmerchant_id column that MerchantId maps to.
     /// </summary>
     [TableName("location_cc_devices")]
-    [PrimaryKey("location_id,merchant_id,ngpay_id,practice_id")]
+    [PrimaryKey("location_id,ngmerchant_id,ngpay_id,practice_id")]
     public class LocationCreditCardDevice
     {
         [Column("location_id")]
