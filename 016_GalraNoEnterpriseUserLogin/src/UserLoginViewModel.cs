@@ -247,8 +247,18 @@ namespace GalraNo.Enterprise.UserLogin
             dispatcher.BeginInvoke(DispatcherPriority.DataBind, new Func<Task>(async () =>
             {
                 IsLoading = true;
-                await LoadData();
-                IsLoading = false;
+                try
+                {
+                    await LoadData();
+                }
+                catch (Exception ex)
+                {
+                    Exceptions.Add(new ErrorPanelItem(ex, "Login"));
+                }
+                finally
+                {
+                    IsLoading = false;
+                }
             }));
 
         }
@@ -306,7 +316,7 @@ namespace GalraNo.Enterprise.UserLogin
                 if (string.IsNullOrWhiteSpace(userId))
                 {
                     _loginAttempts++;
-                    var userIsActive = await ValidateLoginAttempts(_loginAttempts, 0, UserName, _invalidLoginRequestModel.InvalidLoginDeactivate =="Y");
+                    var userIsActive = await ValidateLoginAttempts(_loginAttempts, _invalidLoginRequestModel.InvalidLoginAttempts, UserName, _invalidLoginRequestModel.InvalidLoginDeactivate =="Y");
                     if (!userIsActive)
                         Exit();
                     return;
@@ -330,7 +340,7 @@ namespace GalraNo.Enterprise.UserLogin
             else if (!string.IsNullOrWhiteSpace(UserName) && !string.IsNullOrWhiteSpace(Password))
             {
                 validationCode =
-                    await _userAccessToken.VerifyUser(UserName, Password, PracticeSelectedItem.PracticeId);
+                    await _userAccessToken.VerifyUser(UserName, Password, PracticeSelectedItem?.PracticeId);
                 if (validationCode != Enums.UserValidationErrorCodes.ValidationSuccessful)
                 {
                     _loginAttempts++;
@@ -510,7 +520,7 @@ namespace GalraNo.Enterprise.UserLogin
         private async Task LoadDomains()
         {
             var doms = await _ldap.GetDomains();
-            Domains.AddRange(doms.Where(d => !string.IsNullOrWhiteSpace(d)));
+            Domains = Domains.Concat(doms.Where(d => !string.IsNullOrWhiteSpace(d))).ToList();
             DomainSelectedItem = Domains.FirstOrDefault();
         }
 
@@ -555,6 +565,10 @@ namespace GalraNo.Enterprise.UserLogin
                         EnterpriseSelectedItem = Enterprises.FirstOrDefault(x => x.EnterpriseName.Equals(lastEnterprise, StringComparison.InvariantCultureIgnoreCase));
                     }
                 }
+
+                var practs = await _userLoginDataAccess.Practices();
+                Practices = practs.Where(x => x.EnterpriseId == EnterpriseSelectedItem?.EnterpriseId).ToList();
+                PracticeSelectedItem = Practices.FirstOrDefault();
             }
             catch (Exception)
             {

@@ -32,12 +32,16 @@ namespace GalraNo.Enterprise.UserLogin.Tests
             db.Execute("CREATE TABLE user_mstr (user_id INTEGER, login_id TEXT, password TEXT, pin_id TEXT, privacy_level INTEGER, last_logon_date TEXT, delete_ind TEXT)");
             db.Execute("CREATE TABLE security_groups (group_id INTEGER, enterprise_id TEXT, practice_id TEXT)");
             db.Execute("CREATE TABLE user_group_xref (user_id INTEGER, group_id INTEGER)");
+            db.Execute("CREATE TABLE preference_list (preference_id INTEGER, user_id TEXT, preference_value TEXT)");
+            db.Execute("CREATE TABLE sys_info (cchit_ind TEXT, nbr_invalid_login INTEGER, deactivate_invalid_login_ind TEXT)");
             db.Execute("INSERT INTO enterprise VALUES ('00001', 'North Clinic', 'N')");
             db.Execute("INSERT INTO practice VALUES ('00001', '0001', 'Family Practice')");
             // The stored password is the SHA1 of the lower-cased login, "nghash" and the password.
             db.Execute("INSERT INTO user_mstr VALUES (7, 'JDoe', @0, NULL, 0, NULL, 'N')", new NgSha1().GetHash("jdoe" + "nghash" + "s3cret", HashType.ngSha1));
             db.Execute("INSERT INTO security_groups VALUES (3, '00001', '0001')");
             db.Execute("INSERT INTO user_group_xref VALUES (7, 3)");
+            db.Execute("INSERT INTO preference_list VALUES (1719, '-1', '1')");
+            db.Execute("INSERT INTO sys_info VALUES ('N', 0, 'N')");
 
             _api = new CountingApi(new SolaireApi(db));
             var dataAccess = new UserLogonDataAccess(_api);
@@ -73,6 +77,52 @@ namespace GalraNo.Enterprise.UserLogin.Tests
             Assert.False(Login("JDoe", "guess"));
             Assert.Equal("Invalid login attempt. Please try again.", _viewModel.Exceptions.Single().Exception.Message);
             Assert.Equal(1, typeof(UserLoginViewModel).GetField("_loginAttempts", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(_viewModel));
+        }
+
+        [Fact]
+        public async Task RememberedEnterpriseBringsItsOwnPractices()
+        {
+            var db = new Database(_connection, DatabaseType.SQLite);
+            db.Execute("INSERT INTO enterprise VALUES ('00002', 'South Clinic', 'N')");
+            db.Execute("INSERT INTO practice VALUES ('00002', '0002', 'Pediatrics')");
+            IniHelper.WriteString("LOGON", "Last_Enterprise", "South Clinic", IniHelper.GetNgConfigIniFileName());
+
+            await SetUp();
+
+            Assert.Equal("00002", _viewModel.EnterpriseSelectedItem.EnterpriseId);
+            Assert.Equal(new[] { "0002" }, _viewModel.Practices.Select(p => p.PracticeId));
+            Assert.Equal("0002", _viewModel.PracticeSelectedItem.PracticeId);
+        }
+
+        [Fact]
+        public async Task BypassDeactivatesAfterTheStoredNumberOfFailures()
+        {
+            var db = new Database(_connection, DatabaseType.SQLite);
+            db.Execute("ALTER TABLE user_mstr ADD COLUMN deact_invalid_login_user_ind TEXT");
+            db.Execute("INSERT INTO preference_list VALUES (189, '-1', '1')");
+            db.Execute("UPDATE sys_info SET nbr_invalid_login = 2, deactivate_invalid_login_ind = 'Y'");
+            await SetUp();
+            var exits = 0;
+            _events.GetEvent<ExitEvent>().Subscribe(() => exits++);
+            _viewModel.UserName = "JDoe";
+            _viewModel.Password = "guess";
+
+            var login = typeof(UserLoginViewModel).GetMethod("Login", BindingFlags.NonPublic | BindingFlags.Instance);
+            for (var attempt = 1; attempt <= 3; attempt++)
+            {
+                Assert.Equal(0, exits);
+                await (Task)login.Invoke(_viewModel, null);
+            }
+
+            Assert.Equal(1, exits);
+            Assert.Equal("Y", db.ExecuteScalar<string>("SELECT deact_invalid_login_user_ind FROM user_mstr WHERE user_id = 7"));
+        }
+
+        /// <summary>Runs the setup LoadData ends with (Active Directory allowed), database sign-in remembered.</summary>
+        private async Task SetUp()
+        {
+            IniHelper.WriteString("LOGON", "Last_Auth_Mode", "0", IniHelper.GetNgConfigIniFileName());
+            await (Task)typeof(UserLoginViewModel).GetMethod("SetUp", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(_viewModel, null);
         }
 
         /// <summary>True when LoginSuccessFulEvent comes, false when an error is shown.</summary>
