@@ -731,10 +731,11 @@ namespace GalraNo.iFX.Utilities.LogViewer.NGLogViewer
                         restoreGridState();
                     }
 
-                    // The walk is backwards, so selectedFiles[0] is loaded last. Only that call
-                    // binds the grid and sets the sort indicators; the earlier files only add
-                    // rows.
-                    grabFile(selectedFile, selectedFile == selectedFiles[0]);
+                    // The walk is backwards, so the front-most file not already open is loaded
+                    // last. Only that call binds the grid and sets the sort indicators; the
+                    // earlier files only add rows.
+                    grabFile(selectedFile, selectedFiles.Take(x).All(f => fileMetaDataList.Exists(s => string.Equals(s.fullFileName,
+                        f, StringComparison.CurrentCultureIgnoreCase))));
 
                     if (singleFileMode)
                     {
@@ -1791,7 +1792,7 @@ namespace GalraNo.iFX.Utilities.LogViewer.NGLogViewer
                                 // field.
                                 if (cellText.Contains(','))
                                 {
-                                    cellText = "\"" + cellText + "\"";
+                                    cellText = "\"" + cellText.Replace("\"", "\"\"") + "\"";
                                 }
                                 //add a space to differentiate from a comma, wiggity!
                                 if (colNum == 0) { cellText = " " + cellText; }

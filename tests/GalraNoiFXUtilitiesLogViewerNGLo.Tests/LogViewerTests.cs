@@ -91,6 +91,41 @@ namespace GalraNo.iFX.Utilities.LogViewer.Tests
         }
 
         [Fact]
+        public void CsvExport_KeepsAMessageWithCommasAndQuotesInOneField()
+        {
+            Directory.CreateDirectory(folder);
+            string path = Path.Combine(folder, "Service.log");
+            File.WriteAllText(path,
+                "<event><datetime>2024-03-05 14:07:09.250</datetime><level>Error</level><message>Report \"North, South\" failed</message></event>");
+            string csv = Path.Combine(folder, "Trace.csv");
+            using (var viewer = new LogViewerControl())
+            {
+                viewer.DisplayData(path);
+                // The Save dialog is answered with the export's path once it is open.
+                var answer = new System.Windows.Forms.Timer { Interval = 200 };
+                answer.Tick += (s, e) =>
+                {
+                    answer.Stop();
+                    Form dialog = Application.OpenForms.Cast<Form>().Last();
+                    try
+                    {
+                        dialog.Controls.OfType<ComboBox>().Single(c => c.DropDownStyle == ComboBoxStyle.DropDown).Text = csv;
+                        dialog.Controls.OfType<Button>().Single(b => b.Text == "Save").PerformClick();
+                    }
+                    catch (InvalidOperationException)
+                    {
+                        // No such dialog: cancel it rather than leave the test waiting.
+                        dialog.Close();
+                    }
+                };
+                answer.Start();
+                typeof(NGLogViewerBase).GetMethod("convertUG_To_CSV", BindingFlags.Instance | BindingFlags.NonPublic).Invoke(viewer, null);
+            }
+
+            Assert.Equal(new[] { "Date\\Time,Level,Message", " 2024-03-05 14:07:09.250,Error,\"Report \"\"North, South\"\" failed\"" }, File.ReadAllLines(csv));
+        }
+
+        [Fact]
         public void LevelFilter_HidesRowsAndExportWritesTheShownRows()
         {
             Directory.CreateDirectory(folder);
