@@ -8,7 +8,7 @@ namespace GalraNo.DomainModel
     /// carries no audit fields of its own.
     /// </summary>
     [TableName("accounts")]
-    [PrimaryKey("acct_id")]
+    [PrimaryKey("acct_id", AutoIncrement = false)]
     public class Account : BaseAudit
     {
         [Column("enterprise_id")]

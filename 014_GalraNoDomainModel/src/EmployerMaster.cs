@@ -7,7 +7,7 @@ namespace GalraNo.DomainModel
     /// Holds primary and secondary address and contact blocks in one row.
     /// </summary>
     [TableName("employer_mstr")]
-    [PrimaryKey("employer_id")]
+    [PrimaryKey("employer_id", AutoIncrement = false)]
     public class EmployerMaster : BaseAudit
     {
         [Column("employer_id")]

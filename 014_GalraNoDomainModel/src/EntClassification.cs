@@ -4,7 +4,7 @@ using System;
 namespace GalraNo.DomainModel
 {
     [TableName("enterprise_classifications")]
-    [PrimaryKey("enterprise_class_id")]
+    [PrimaryKey("enterprise_class_id", AutoIncrement = false)]
     public class EntClassification : BaseAudit
     {
         /// <summary>

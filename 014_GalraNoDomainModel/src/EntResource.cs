@@ -4,7 +4,7 @@ using NPoco;
 namespace GalraNo.DomainModel
 {
     [TableName("resources")]
-    [PrimaryKey("resource_id")]
+    [PrimaryKey("resource_id", AutoIncrement = false)]
     public class EntResource : BaseAudit
     {
         /// <summary>

@@ -4,7 +4,7 @@ using System;
 namespace GalraNo.DomainModel
 {
     [TableName("location_mstr")]
-    [PrimaryKey("location_id")]
+    [PrimaryKey("location_id", AutoIncrement = false)]
     public class EntServiceLocation : BaseAudit
     {
         /// <summary>

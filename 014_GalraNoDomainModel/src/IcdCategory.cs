@@ -7,7 +7,7 @@ namespace GalraNo.DomainModel
     /// Maps icd_category_mstr rows keyed by Guid.
     /// </summary>
     [TableName("icd_category_mstr")]
-    [PrimaryKey("icd_category_id")]
+    [PrimaryKey("icd_category_id", AutoIncrement = false)]
     public class IcdCategory : BaseAudit
     {
         [Column("icd_category_id")]

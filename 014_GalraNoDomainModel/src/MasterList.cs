@@ -9,7 +9,7 @@ namespace  GalraNo.DomainModel
     /// within one. The key is mstr_list_item_id alone, so the type is not part of it.
     /// </summary>
     [TableName("mstr_lists")]
-    [PrimaryKey("mstr_list_item_id")]
+    [PrimaryKey("mstr_list_item_id", AutoIncrement = false)]
     public class MasterList : BaseAudit
     {
         [Column("mstr_list_type")]

@@ -9,7 +9,7 @@ namespace  GalraNo.DomainModel
     /// repeat across practices.
     /// </summary>
     [TableName("patient_status_mstr")]
-    [PrimaryKey("patient_status_id")]
+    [PrimaryKey("patient_status_id", AutoIncrement = false)]
     public class PatientStatusMaster : BaseAudit
     {
         [Column("practice_id")]

@@ -10,7 +10,7 @@ namespace GalraNo.DomainModel
     /// unlike Person.
     /// </summary>
     [TableName("payer_mstr")]
-    [PrimaryKey("payer_id")]
+    [PrimaryKey("payer_id", AutoIncrement = false)]
     public class PayerMaster : BaseAudit
     {
         [Column("payer_id")]

@@ -6,7 +6,7 @@ namespace GalraNo.DomainModel
     /// The PayerType property holds the payer name column.
     /// </summary>
     [TableName("payer_name")]
-    [PrimaryKey("payer_id")]
+    [PrimaryKey("payer_id", AutoIncrement = false)]
     public class PayerTypeMaster
     {
         [Column("payer_id")]

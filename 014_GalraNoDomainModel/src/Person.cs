@@ -9,7 +9,7 @@ namespace GalraNo.DomainModel
     /// Guid alone must be unique.
     /// </summary>
     [TableName("person")]
-    [PrimaryKey("person_id")]
+    [PrimaryKey("person_id", AutoIncrement = false)]
     public class Person : BaseAudit
     {
         [Column("enterprise_id")]

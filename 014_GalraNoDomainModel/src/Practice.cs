@@ -9,7 +9,7 @@ namespace GalraNo.DomainModel
     /// updates by key use PracticeId, a string rather than a Guid.
     /// </summary>
     [TableName("practice")]
-    [PrimaryKey("practice_id")]
+    [PrimaryKey("practice_id", AutoIncrement = false)]
     public class Practice : BaseAudit
     {
         [Column("enterprise_id")]

@@ -6,7 +6,7 @@ namespace GalraNo.DomainModel
     /// One row per practice; the mfa indicator columns are mapped as ints, not as character flags.
     /// </summary>
     [TableName("practice_defaults")]
-    [PrimaryKey("practice_id")]
+    [PrimaryKey("practice_id", AutoIncrement = false)]
     public class PracticeDefaults
     {
         [Column("practice_id")]

@@ -8,7 +8,7 @@ namespace GalraNo.DomainModel
     /// practice table.
     /// </summary>
     [TableName("practice_ud")]
-    [PrimaryKey("practice_id")]
+    [PrimaryKey("practice_id", AutoIncrement = false)]
     public class PracticePreference
     {
         [Column("practice_id")]

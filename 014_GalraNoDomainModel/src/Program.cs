@@ -7,7 +7,7 @@ namespace GalraNo.DomainModel
     /// Maps program_mstr rows; DeleteIndicator marks rows as deleted rather than removing them.
     /// </summary>
     [TableName("program_mstr")]
-    [PrimaryKey("program_id")]
+    [PrimaryKey("program_id", AutoIncrement = false)]
     public class ProgramList: BaseAudit
     {
         [Column("program_id")]

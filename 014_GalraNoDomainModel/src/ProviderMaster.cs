@@ -9,7 +9,7 @@ namespace GalraNo.DomainModel
     /// ActiveStations.ProviderId hold the same kind of Guid.
     /// </summary>
     [TableName("provider_mastr")]
-    [PrimaryKey("provider_id")]
+    [PrimaryKey("provider_id", AutoIncrement = false)]
     public class ProviderMaster : BaseAudit
     {
         [Column("provider_id")]

@@ -7,7 +7,7 @@ namespace GalraNo.DomainModel
     /// One row per client; ClientData is kept as raw text with no parsing here.
     /// </summary>
     [TableName("sso_config")]
-    [PrimaryKey("client_id")]
+    [PrimaryKey("client_id", AutoIncrement = false)]
     public class SSOConfig
     {
         [Column("client_id")]

@@ -7,7 +7,7 @@ namespace GalraNo.DomainModel
     /// Maps service_item_mstr, keyed by a string service_item_id.
     /// </summary>
     [TableName("service_item_mstr")]
-    [PrimaryKey("service_item_id")]
+    [PrimaryKey("service_item_id", AutoIncrement = false)]
     public class ServiceItemMaster : BaseAudit
     {
         [Column("service_item_id")]

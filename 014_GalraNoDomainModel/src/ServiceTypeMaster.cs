@@ -3,10 +3,10 @@ using NPoco;
 namespace GalraNo.DomainModel
 {
     /// <summary>
-    /// The declared key server_id matches no mapped property; ServiceId maps to code.
+    /// The declared key is the code column, which ServiceId maps to.
     /// </summary>
     [TableName("service_type")]
-    [PrimaryKey("server_id")]
+    [PrimaryKey("code", AutoIncrement = false)]
     public class ServiceTypeMaster : BaseAudit
     {
         [Column("code")]

@@ -8,7 +8,7 @@ namespace GalraNo.DomainModel
     /// Maps sig_events, one row per signed event, keyed by a Guid.
     /// </summary>
     [TableName("sig_events")]
-    [PrimaryKey("sig_event_id")]
+    [PrimaryKey("sig_event_id", AutoIncrement = false)]
     public class SigEvent : BaseAudit
     {
         [Column("sig_event_id")]

@@ -7,7 +7,7 @@ namespace GalraNo.DomainModel
     /// Maps sig_events_mstr, keyed by the string sig_id that SigEvent.SigId refers to.
     /// </summary>
     [TableName("sig_events_mstr")]
-    [PrimaryKey("sig_id")]
+    [PrimaryKey("sig_id", AutoIncrement = false)]
     public class SigEventMaster : BaseAudit
     {
         [Column("sig_id")]

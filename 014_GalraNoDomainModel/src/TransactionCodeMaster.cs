@@ -6,7 +6,7 @@ namespace GalraNo.DomainModel
     /// Indicator columns are kept as strings, with no conversion to bool here.
     /// </summary>
     [TableName("tran_code_mstr")]
-    [PrimaryKey("tran_code_id")]
+    [PrimaryKey("tran_code_id", AutoIncrement = false)]
     public class TransactionCodeMaster : BaseAudit
     {
         [Column("tran_code_id")]
