@@ -76,6 +76,7 @@ namespace GalraNoAuditReportTool.Tests
 
         [Theory]
         [InlineData(ExportType.CSV, ".csv")]
+        [InlineData(ExportType.ASCII, ".txt")]
         public void Export_KeepsAMarkupValueWithEncodedQuotesAndLineBreaksInOneQuotedField(ExportType type, string extension)
         {
             var results = TwoEvents();

@@ -135,7 +135,8 @@ namespace GalraNo.AuditReportTool.Report
                     recordAsLine = recordAsLine.Replace(Environment.NewLine, " ").Replace("'", " ").Replace('"', ' ');
                     if (regex.IsMatch(recordAsLine))
                     {
-                        recordAsLine = ConvertHtmlToSingleLine(recordAsLine);
+                        recordAsLine = ConvertHtmlToSingleLine(recordAsLine)
+                            .Replace('\r', ' ').Replace('\n', ' ').Replace('"', ' ');
                         recordAsLine = string.Format("\"{0}\"", recordAsLine);
                     }
 
