@@ -173,9 +173,9 @@ namespace GalraNo.Controls.MacControls
                         format.LineAlignment = StringAlignment.Center;
                         format.FormatFlags = StringFormatFlags.LineLimit;
 
-                        // Example: a 120x21 clip gives a text box starting at y 3 that is 90 wide
+                        // Example: a 120x21 control gives a text box starting at y 3 that is 90 wide
                         // and 15 high.
-                        var textRectangle = pevent.ClipRectangle;
+                        var textRectangle = this.ClientRectangle;
                         textRectangle.X = TextIndent;
                         textRectangle.Y = 3;
                         textRectangle.Width -= _downyButtonWidth + 10;
