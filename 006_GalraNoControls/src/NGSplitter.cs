@@ -309,7 +309,7 @@ namespace GalraNo.Controls
                 {
                     using(Pen pen = new Pen(_gradientObj.NGBorderBeginColor, _gradientObj.NGBorderWidth))
                     {
-                        pevent.Graphics.DrawRectangle(pen,pevent.ClipRectangle);
+                        pevent.Graphics.DrawRectangle(pen, 0, 0, this.ClientSize.Width - 1, this.ClientSize.Height - 1);
                     }                
                 }
 
@@ -326,7 +326,7 @@ namespace GalraNo.Controls
                 {
                     using (Pen pen = new Pen(_gradientObj.NGBorderBeginColor, _gradientObj.NGBorderWidth))
                     {
-                        pevent.Graphics.DrawRectangle(pen, pevent.ClipRectangle);
+                        pevent.Graphics.DrawRectangle(pen, 0, 0, this.ClientSize.Width - 1, this.ClientSize.Height - 1);
                     }                
                 }
 
