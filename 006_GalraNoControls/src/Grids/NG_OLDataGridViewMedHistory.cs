@@ -894,8 +894,11 @@ namespace GalraNo.Controls.Grids
 
           if( this.controlArray.ContainsKey( e.RowIndex ) )
           {
-            // A row keeps only its latest control, so a stale entry is dropped before the new one
-            // is added.
+            // A row keeps only its latest control, so a stale entry is hidden and taken out of the
+            // grid before the new one is added.
+            Control oldControl = this.controlArray[ e.RowIndex ];
+            if( !oldControl.IsDisposed ) { oldControl.Visible = false; }
+            this.dataGridView1.Controls.Remove( oldControl );
             this.controlArray.Remove( e.RowIndex );
           }
           this.controlArray.Add( e.RowIndex, control );
