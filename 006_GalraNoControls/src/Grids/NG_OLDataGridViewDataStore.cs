@@ -130,11 +130,11 @@ namespace GalraNo.Controls.Grids
         {
             add
             {
-                _changed += new PropertyChangedEventHandler(value.Invoke);
+                _changed += value;
             }
             remove
             {
-                _changed -= new PropertyChangedEventHandler(value.Invoke);
+                _changed -= value;
             }
         }
 
