@@ -205,16 +205,18 @@ namespace GalraNo.Controls.Panels
 			}
 		}
 		
-		/// <summary>
-		/// Does not set _bMouseEntered.
-		/// </summary>
 		public void ForceHotTrackStart()
 		{
-			HotTrackEnter();
+			if (!_bMouseEntered)
+			{
+				HotTrackEnter();
+				_bMouseEntered = true;
+			}
 		}
 		
 		public void ForceHotTrackStop()
 		{
+			_bMouseEntered = false;
 			HotTrackExit();
 		}
 		
