@@ -335,7 +335,7 @@ namespace GalraNo.Controls
             }
             catch ( Exception )
             {
-                base.OnSelectedIndexChanged( e );
+                throw;
             }
         }
 
@@ -383,7 +383,7 @@ namespace GalraNo.Controls
             }
             catch ( Exception )
             {
-                base.OnMouseClick( e );
+                throw;
             }
         }
         #endregion
@@ -726,7 +726,7 @@ namespace GalraNo.Controls
             }
             catch ( Exception )
             {
-                base.OnMouseMove( e );
+                throw;
             }
         }
 
@@ -740,7 +740,7 @@ namespace GalraNo.Controls
             }
             catch ( Exception )
             {
-                base.OnMouseDown( e );
+                throw;
             }
         }
 
