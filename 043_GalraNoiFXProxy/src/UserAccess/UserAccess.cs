@@ -1,6 +1,6 @@
 namespace GalraNo.iFX.Proxy.UserAccess
 {
-    // 011 AuditReportToolForm.8.cs imports this namespace and uses no type of it.
+    // 011 AuditReportToolForm.MemorizedReportAndLayout.cs imports this namespace and uses no type of it.
     internal static class UserAccessNamespace
     {
     }

@@ -1,7 +1,7 @@
 namespace GalraNo.AuditReportTool.Controls.MemorizedReport
 {
     /// <summary>
-    /// Imported statically by AuditReportToolForm.8.cs; no member is called yet.
+    /// Imported statically by AuditReportToolForm.MemorizedReportAndLayout.cs; no member is called yet.
     /// </summary>
     public static class SaveMemorizedReportForm
     {
