@@ -31,8 +31,8 @@ namespace GalraNo.AuditReportTool
             {
                 // Records are matched by display name and only the first match is removed. If two
                 // records share a name, one of them stays selected.
-                var rremoveRecord = _selectedEnterprises.FirstOrDefault(m => m.Name == selectedFilterValue);
-                if (rremoveRecord != null)
+                var recordToRemove = _selectedEnterprises.FirstOrDefault(m => m.Name == selectedFilterValue);
+                if (recordToRemove != null)
                 {
                     returnValue = false;
                     // Push the selection before it changes, so undo restores the state that
@@ -41,10 +41,10 @@ namespace GalraNo.AuditReportTool
                     // Keep the old array. The next line swaps the field for a new array, and the
                     // user filter below still needs the enterprises that were selected before.
                     var _oldselectedEnterprisevalue = _selectedEnterprises;
-                    _selectedEnterprises = _selectedEnterprises.Where(m => m != rremoveRecord).ToArray();
+                    _selectedEnterprises = _selectedEnterprises.Where(m => m != recordToRemove).ToArray();
                     if (_selectedPractices != null && _selectedPractices.Length > 0)
                     {
-                        _selectedPractices = _selectedPractices.Where(m => m.EnterpriseId != rremoveRecord.Id).ToArray();
+                        _selectedPractices = _selectedPractices.Where(m => m.EnterpriseId != recordToRemove.Id).ToArray();
                         UpdateFilterTextbox(_selectedPractices, GetPracticeName, ref txtPractices);
                         RefreshBreadcrumb(txtPractices.Name);
                     }
@@ -76,13 +76,13 @@ namespace GalraNo.AuditReportTool
             }
             else if (filterTextBox.Name == txtPractices.Name)
             {
-                var rremoveRecord = _selectedPractices.FirstOrDefault(m => m.Name == selectedFilterValue);
-                if (rremoveRecord != null)
+                var recordToRemove = _selectedPractices.FirstOrDefault(m => m.Name == selectedFilterValue);
+                if (recordToRemove != null)
                 {
                     returnValue = false;
                     LoadFilterDataOnStack(_selectedPractices, ref _listUndotxtPractices, ref _UndotxtPractices, ref txtPracticesStackCount);
                     var _oldselectedPracticevalue = _selectedPractices;
-                    _selectedPractices = _selectedPractices.Where(m => m != rremoveRecord).ToArray();
+                    _selectedPractices = _selectedPractices.Where(m => m != recordToRemove).ToArray();
                     if (_selectedUsers != null && _selectedUsers.Length > 0)
                     {
                         // Keep users who belong to none of the previously selected practices.
@@ -102,31 +102,31 @@ namespace GalraNo.AuditReportTool
             {
                 // Users are matched by their formatted name, the same text shown in the filter
                 // box.
-                var rremoveRecord = _selectedUsers.FirstOrDefault(m => Utilities.FormatUserName(m) == selectedFilterValue);
-                if (rremoveRecord != null)
+                var recordToRemove = _selectedUsers.FirstOrDefault(m => Utilities.FormatUserName(m) == selectedFilterValue);
+                if (recordToRemove != null)
                 {
                     returnValue = false;
                     LoadFilterDataOnStack(_selectedUsers, ref _listUndotxtUsers, ref _UndotxtUsers, ref txtUsersStackCount);
-                    _selectedUsers = _selectedUsers.Where(m => m != rremoveRecord).ToArray();
+                    _selectedUsers = _selectedUsers.Where(m => m != recordToRemove).ToArray();
                 }
             }
             else if (filterTextBox.Name == txtPersons.Name)
             {
-                var rremoveRecord = _selectedPersons.FirstOrDefault(m => m.Name == selectedFilterValue);
-                if (rremoveRecord != null)
+                var recordToRemove = _selectedPersons.FirstOrDefault(m => m.Name == selectedFilterValue);
+                if (recordToRemove != null)
                 {
                     returnValue = false;
                     LoadFilterDataOnStack(_selectedPersons, ref _listUndotxtPersons, ref _UndotxtPersons, ref txtPersonsStackCount);
-                    _selectedPersons = _selectedPersons.Where(m => m != rremoveRecord).ToArray();
+                    _selectedPersons = _selectedPersons.Where(m => m != recordToRemove).ToArray();
                     // The null-conditional leaves the encounter selection null when none was ever
                     // made.
-                    _selectedEncounters = _selectedEncounters?.Where(m => m.PersonId != rremoveRecord.PersonId).ToArray();
+                    _selectedEncounters = _selectedEncounters?.Where(m => m.PersonId != recordToRemove.PersonId).ToArray();
 
                     // Encounters of the removed person are dropped so that no encounter outlives
                     // its patient in the filter.
                     if (_selectedEncounters != null)
                     {
-                        _selectedEncounters = _selectedEncounters.Where(m => m.PersonId != rremoveRecord.PersonId).ToArray();
+                        _selectedEncounters = _selectedEncounters.Where(m => m.PersonId != recordToRemove.PersonId).ToArray();
                         UpdateFilterTextbox(_selectedEncounters, GetEncounterNumber, ref txtEncounters);
                         RefreshBreadcrumb(txtEncounters.Name);
                     }
@@ -134,12 +134,12 @@ namespace GalraNo.AuditReportTool
             }
             else if (filterTextBox.Name == txtEncounters.Name)
             {
-                var rremoveRecord = _selectedEncounters.FirstOrDefault(m => m.EncounterNumber == selectedFilterValue);
-                if (rremoveRecord != null)
+                var recordToRemove = _selectedEncounters.FirstOrDefault(m => m.EncounterNumber == selectedFilterValue);
+                if (recordToRemove != null)
                 {
                     returnValue = false;
                     LoadFilterDataOnStack(_selectedEncounters, ref _listUndotxtEncounters, ref _UndotxtEncounters, ref txtEncountersStackCount);
-                    _selectedEncounters = _selectedEncounters.Where(m => m != rremoveRecord).ToArray();
+                    _selectedEncounters = _selectedEncounters.Where(m => m != recordToRemove).ToArray();
                 }
             }
             return returnValue;

@@ -21,7 +21,7 @@ namespace GalraNo.AuditReportTool
 	{
 		private void BtnDeleteMutliple_Click(object sender, EventArgs e)
 		{
-			string query2(PersonResult m)
+			string GetPersonName(PersonResult m)
 			{
 				return m.Name;
 			}
@@ -102,14 +102,14 @@ namespace GalraNo.AuditReportTool
 							// Users linked to none of the practices selected before this removal
 							// are kept, so a user outside every chosen practice is not dropped by
 							// cascading.
-							var nopPracticeSelectedUsers = (_selectedUsers ?? Enumerable.Empty<UserWithGroups>()).Where(m => !m.PracticeIds.Any(x => _cachedPractice.Any(y => y.Id == x))).ToList();
+							var noPracticeSelectedUsers = (_selectedUsers ?? Enumerable.Empty<UserWithGroups>()).Where(m => !m.PracticeIds.Any(x => _cachedPractice.Any(y => y.Id == x))).ToList();
 							// Users still linked to a remaining practice are also kept; together
 							// with the line above, only users tied solely to the removed practice
 							// drop out.
 							var practiceSelectedUsers = (_selectedUsers ?? Enumerable.Empty<UserWithGroups>()).Where(m => m.PracticeIds.Any(x => _selectedPractices.Any(y => y.Id == x))).ToList();
 
-							nopPracticeSelectedUsers.AddRange(practiceSelectedUsers);
-							_selectedUsers = nopPracticeSelectedUsers.ToArray();
+							noPracticeSelectedUsers.AddRange(practiceSelectedUsers);
+							_selectedUsers = noPracticeSelectedUsers.ToArray();
 						}
 					}
 
@@ -151,7 +151,7 @@ namespace GalraNo.AuditReportTool
 					// the visit list was changed as a side effect.
 					UpdateFilterTextbox(_selectedEncounters, GetEncounterNumberText, ref txtEncounters);
 					RefreshBreadcrumb(txtEncounters.Name);
-					UpdateFilterTextbox(_selectedPersons, query2, ref filterTextBox);
+					UpdateFilterTextbox(_selectedPersons, GetPersonName, ref filterTextBox);
 				}
 				else if (filterTextBox.Name == txtEncounters.Name)
 				{
@@ -267,16 +267,16 @@ namespace GalraNo.AuditReportTool
 						_selectedEncounters.ToList().ForEach(x => { SelectedEncounters.Append(string.Format("{0}:{1},", x.Id, x.EncounterNumber)); });
 						SelectedEncounters.Remove(SelectedEncounters.Length - 1, 1);
 					}
-					var repffdx = new ReportFiltersDTO { SelectedEnterpriseIds = SelectedEnterpriseIds.ToString(), SelectedPracticeIds = SelectedPracticeIds.ToString(), SelectedUserIds = SelectedUserIds.ToString(), SelectedPersonIds = SelectedPersonIds.ToString(), SelectedEncounterIds = SelectedEncounters.ToString() };
-					repffdx.SelectedActions = FilterActions != null && FilterActions.Count() > 0 ? string.Join(",", FilterActions) : string.Empty;
-					repffdx.FilterStartDate = this.dateTimePickerStartDate.Value;
-					repffdx.FilterStopDate = this.dateTimePickerStop.Value;
+					var reportFilters = new ReportFiltersDTO { SelectedEnterpriseIds = SelectedEnterpriseIds.ToString(), SelectedPracticeIds = SelectedPracticeIds.ToString(), SelectedUserIds = SelectedUserIds.ToString(), SelectedPersonIds = SelectedPersonIds.ToString(), SelectedEncounterIds = SelectedEncounters.ToString() };
+					reportFilters.SelectedActions = FilterActions != null && FilterActions.Count() > 0 ? string.Join(",", FilterActions) : string.Empty;
+					reportFilters.FilterStartDate = this.dateTimePickerStartDate.Value;
+					reportFilters.FilterStopDate = this.dateTimePickerStop.Value;
 					// An empty result limit box is saved as 1000.
-					repffdx.ResultLimit = string.IsNullOrEmpty(comboBoxResultLimit.Text) ? 1000 : Convert.ToInt32(comboBoxResultLimit.Text);
+					reportFilters.ResultLimit = string.IsNullOrEmpty(comboBoxResultLimit.Text) ? 1000 : Convert.ToInt32(comboBoxResultLimit.Text);
 					// A new report gets the all-zero Guid here; the id from the save call replaces
 					// it afterwards.
-					repffdx.ReportId = _selectedMemorizedReport == null ? new Guid() : _selectedMemorizedReport.ReportId;
-					var filterToSave = repffdx;
+					reportFilters.ReportId = _selectedMemorizedReport == null ? new Guid() : _selectedMemorizedReport.ReportId;
+					var filterToSave = reportFilters;
 					saveMemorizedReport.MemorizedReport.Filter = filterToSave;
 					saveMemorizedReport.MemorizedReport.PracticeId = AuditServiceHelper.loginDefaults.PracticeId;
 					saveMemorizedReport.MemorizedReport.Version = this.ProductVersion.ToString();
