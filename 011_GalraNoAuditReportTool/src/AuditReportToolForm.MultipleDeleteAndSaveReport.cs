@@ -276,8 +276,7 @@ namespace GalraNo.AuditReportTool
 					// A new report gets the all-zero Guid here; the id from the save call replaces
 					// it afterwards.
 					reportFilters.ReportId = _selectedMemorizedReport == null ? new Guid() : _selectedMemorizedReport.ReportId;
-					var filterToSave = reportFilters;
-					saveMemorizedReport.MemorizedReport.Filter = filterToSave;
+					saveMemorizedReport.MemorizedReport.Filter = reportFilters;
 					saveMemorizedReport.MemorizedReport.PracticeId = AuditServiceHelper.loginDefaults.PracticeId;
 					saveMemorizedReport.MemorizedReport.Version = this.ProductVersion.ToString();
 				}

@@ -97,9 +97,7 @@ namespace GalraNo.AuditReportTool
             {
                 // One list item is built per selected record; an empty selection gives an empty
                 // list.
-                var val = listFilterData.Select(query).ToArray();
-
-                lstvDeleteMultiple.Items.AddRange(val);
+                lstvDeleteMultiple.Items.AddRange(listFilterData.Select(query).ToArray());
                 lblDeleteMultiple.Text = $"{filterType} Filter Records";
             }
             catch (Exception exc)

@@ -448,8 +448,7 @@ namespace GalraNo.AuditReportTool.Report
 
             // The event table is inserted last, after all filter placeholders are replaced. Event
             // text is therefore never scanned for placeholders.
-            var sbb = new StringBuilder(ExportHelper.ToHtmlTable(reportList));
-            html.Replace("{@ReplaceTable}", sbb.ToString());
+            html.Replace("{@ReplaceTable}", ExportHelper.ToHtmlTable(reportList));
             // WriteAllText overwrites any existing file at this path.
             File.WriteAllText(FileName, html.ToString());
         }
