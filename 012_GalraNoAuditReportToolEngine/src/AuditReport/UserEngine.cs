@@ -496,7 +496,7 @@ namespace GalraNo.AuditReportTool.Engine.AuditReport
                         // Execute requires an operation item and all five low bits (31 =
                         // 1+2+4+8+16) set in the level. A level missing any one of them yields
                         // false.
-                        p.Execute = p.IsOperation && ((int)level & 31) == 31;
+                        p.Execute = p.IsOperation && ((int)level & (int)AccessLevel.All) == (int)AccessLevel.All;
                     }
 
                     sequence.Add(p);
