@@ -215,7 +215,7 @@ namespace GalraNo.AuditReportTool {
 
 			try {
 				this.releaseVersion = releaseVersion;
-				_useOpenXml = Utilities.IsFeatureFlagEnabled("EnabledOpenXML");
+				_useOpenXml = Utilities.IsFeatureFlagEnabled(Constants.EnabledOpenXMLFeatureFlagName);
 
 				this.InitializeComponent();
 

@@ -44,7 +44,7 @@ namespace GalraNo.AuditReportTool.Report
         public ReportGenerator()
         {
             // Check feature flag once at construction
-            _useOpenXml = Utilities.IsFeatureFlagEnabled("EnabledOpenXML");
+            _useOpenXml = Utilities.IsFeatureFlagEnabled(Constants.EnabledOpenXMLFeatureFlagName);
         }
 
         /// <summary>
