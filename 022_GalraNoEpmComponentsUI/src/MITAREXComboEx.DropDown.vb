@@ -50,8 +50,8 @@ Partial Public Class MITAREXComboEx
     End Sub
 
     Private Sub mcbo_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles mcbo.KeyDown
-        ' 46 is Keys.Delete. Marking it handled keeps Delete from clearing or editing the combo.
-        If e.KeyValue = 46 Then
+        ' Marking Delete handled keeps it from clearing or editing the combo.
+        If e.KeyValue = Keys.Delete Then
             e.Handled = True
         End If
         If Not MultiSelect Then
@@ -175,9 +175,8 @@ Partial Public Class MITAREXComboEx
             mbKeyDownForMouseMove = True
             With mcbo
                 If Not .ActiveRow Is Nothing Then miCboKeyDownIndex = .ActiveRow.Index
-                ' 48–57 are the digit keys. Digits and letters are swallowed so typing cannot
-                ' search or edit the text.
-                If (e.KeyCode >= 48 And e.KeyCode <= 57) Or ((e.KeyCode >= Keys.A And e.KeyCode <= Keys.Z)) Then
+                ' Digits and letters are swallowed so typing cannot search or edit the text.
+                If (e.KeyCode >= Keys.D0 And e.KeyCode <= Keys.D9) Or ((e.KeyCode >= Keys.A And e.KeyCode <= Keys.Z)) Then
                     e.Handled = True
                 End If
             End With

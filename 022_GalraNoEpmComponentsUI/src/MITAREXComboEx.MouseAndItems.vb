@@ -126,9 +126,8 @@ Partial Public Class MITAREXComboEx
                                 HitControlV = False
                                 Exit Sub
                             End If
-                            ' Key codes 48 to 57 are the digit keys and 65 to 90 are the letter
-                            ' keys. Any other key does not search.
-                            If (e.KeyCode >= 48 And e.KeyCode <= 57) Or (e.KeyCode >= 65 And e.KeyCode <= 90) Then
+                            ' Only the digit and letter keys search.
+                            If (e.KeyCode >= Keys.D0 And e.KeyCode <= Keys.D9) Or (e.KeyCode >= Keys.A And e.KeyCode <= Keys.Z) Then
                                 ' Searches forward from the row after miCboKeyDownIndex. The first
                                 ' row whose text starts with the key, ignoring case, becomes
                                 ' active. Rows with empty text never match.

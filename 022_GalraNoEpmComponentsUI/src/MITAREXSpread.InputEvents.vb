@@ -229,7 +229,7 @@ Partial Public Class MITAREXSpread
             ' Only the first matching flag is applied, checked in the order left, top, right,
             ' bottom, then outline. For example, LEFT Or TOP draws only the left side, and a value
             ' of 0 clears the border.
-            If bordertype = 0 Then
+            If bordertype = BorderTypes.BORDER_TYPE_NONE Then
                 oneCell.Border = New FarPoint.Win.EmptyBorder
             ElseIf (bordertype And BorderTypes.BORDER_TYPE_LEFT) = BorderTypes.BORDER_TYPE_LEFT Then
                 oneCell.Border = New FarPoint.Win.LineBorder(clr, 1, True, False, False, False)

@@ -476,13 +476,13 @@ Partial Public Class MITAREXSpread
         ' Modifier keys are combined as bit flags: Shift=1, Ctrl=2, Alt=4. For example, Ctrl+Shift
         ' gives 3 and Ctrl+Alt+Shift gives 7.
         If e.Shift Then
-            ClickArgs.Shift = ClickArgs.Shift Or 1
+            ClickArgs.Shift = ClickArgs.Shift Or SpreadShiftFlags.ShiftKey
         End If
         If e.Alt Then
-            ClickArgs.Shift = ClickArgs.Shift Or 4
+            ClickArgs.Shift = ClickArgs.Shift Or SpreadShiftFlags.AltKey
         End If
         If e.Control Then
-            ClickArgs.Shift = ClickArgs.Shift Or 2
+            ClickArgs.Shift = ClickArgs.Shift Or SpreadShiftFlags.ControlKey
         End If
         RaiseEvent KeyUpEvent(Me, ClickArgs)
     End Sub
