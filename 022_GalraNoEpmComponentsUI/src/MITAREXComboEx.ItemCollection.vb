@@ -405,7 +405,7 @@ Partial Public Class MITAREXComboEx
                 ' KeyNotFoundException. The comparison is case-sensitive, and an item whose Key is
                 ' Nothing makes Equals throw NullReferenceException.
                 For i = 0 To mhtItems.Count - 1
-                    Dim aItem As NGComboExItem = CType(mhtItems.Item(i), NGComboExItem)
+                    Dim aItem As NGComboExItem = mhtItems.Item(i)
 
                     If (aItem.Key.Equals(sKey)) Then
                         Return aItem

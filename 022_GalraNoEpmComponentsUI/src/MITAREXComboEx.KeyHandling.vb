@@ -73,7 +73,7 @@ Partial Public Class MITAREXComboEx
         If ListIndex = 0 And Me.Text.ToLower.Equals("<none>") Then
             mcbo.Text = String.Empty
             mbProcessing = True
-            mcbo.ActiveRow = CType(mcbo.Rows.Item(0), Infragistics.Win.UltraWinGrid.UltraGridRow)
+            mcbo.ActiveRow = mcbo.Rows.Item(0)
             mbProcessing = False
             mcbo.Text = String.Empty
         Else

@@ -63,7 +63,7 @@ Partial Public Class MITAREXComboEx
 		InitializeComponent()
 
 		moCreationFilter = New NGCreationFilter(Me)
-		mcbo.CreationFilter = CType(moCreationFilter, Infragistics.Win.IUIElementCreationFilter)
+		mcbo.CreationFilter = moCreationFilter
 		AsCombo.DisplayStyle = EmbeddableElementDisplayStyle.VisualStudio2005
 
 		AsCombo.DisplayLayout.Bands(0).Columns.ClearUnbound()

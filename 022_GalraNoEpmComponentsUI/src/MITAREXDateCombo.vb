@@ -539,7 +539,7 @@ Public Class MITAREXDateCombo
                 mbCalFlag = True
                 mouseDetector = New TALBETRAMouseClick
 
-                mfrmPanel = New TALBETRAMonthDropDownTypeTwo(CType(mtxtDate, Control))
+                mfrmPanel = New TALBETRAMonthDropDownTypeTwo(mtxtDate)
                 mfrmPanel.Calendar.MinDate = mMinDate
                 mfrmPanel.Calendar.MaxDate = mMaxDate
                 ' This is the panel's bottom-right corner in parent-form client coordinates, and
@@ -598,7 +598,7 @@ Public Class MITAREXDateCombo
                 AddHandler mouseDetector.MouseLButtonClick, AddressOf MouseDetector_MouseLeftButtonClick
             End If
         Else
-            mfrmGrid = New TALBETRAMonthDropDown(CType(mtxtDate, Control))
+            mfrmGrid = New TALBETRAMonthDropDown(mtxtDate)
             mfrmGrid.Calendar.MinDate = mMinDate
             mfrmGrid.Calendar.MaxDate = mMaxDate
             mfrmGrid.Show()

@@ -39,7 +39,7 @@ Public Class MITAREXMaskedLongBoxEx
     End Property
 
     Public Sub ResetFmtDecDigits()
-        FmtDecDigits = CType(2, Int32)
+        FmtDecDigits = 2
     End Sub
 
     <Description("Maximum number of whole number digits to the left of the decimal place."), DefaultValue(15)>
@@ -79,7 +79,7 @@ Public Class MITAREXMaskedLongBoxEx
     End Property
 
     Public Sub ResetMaxValue()
-        MaxValue = CType(1.67E+308, Double)
+        MaxValue = 1.67E+308
     End Sub
 #End Region
 
@@ -94,7 +94,7 @@ Public Class MITAREXMaskedLongBoxEx
     End Property
 
     Public Sub ResetMinValue()
-        MinValue = CType(-1.67E+308, Double)
+        MinValue = -1.67E+308
     End Sub
 #End Region
 
