@@ -185,12 +185,10 @@ Partial Public Class MITAREXComboEx
 
     Private Sub mcbo_RowSelected(ByVal sender As Object, ByVal e As Infragistics.Win.UltraWinGrid.RowSelectedEventArgs) Handles mcbo.RowSelected
         Dim lTwipIndex As Integer
-        Dim iIndex As Integer
         If mbLoading Then Exit Sub
 
         If Not e.Row Is Nothing Then
             lTwipIndex = e.Row.Cells("Key").Value
-            iIndex = e.Row.Index
             ' Sorted lists record the row position. Unsorted lists record the Key column,
             ' preferring the pop-up grid's active row over the selected combo row.
             If Sorted Then
@@ -315,7 +313,6 @@ Partial Public Class MITAREXComboEx
     End Sub
     Private Sub DoDropDown()
         Dim pho As System.Windows.Forms.Control
-        Dim lMDTwipIdex As Integer
         Dim loc As System.Drawing.Point
         Dim iCnt As Integer
         Dim rw As Infragistics.Win.UltraWinGrid.UltraGridRow
@@ -348,7 +345,6 @@ Partial Public Class MITAREXComboEx
         Else
             mgrid.DisplayLayout.Scrollbars = Infragistics.Win.UltraWinGrid.Scrollbars.None
         End If
-        lMDTwipIdex = mgrid.Height
         If iCnt > 0 Then
             ' Height is the first row's height times the count, plus 3 under 10 rows. Example: 20
             ' px rows, 4 rows gives 83.
@@ -404,7 +400,6 @@ Partial Public Class MITAREXComboEx
     End Sub
     Private Sub DoDropDownTypeTwo()
         Dim pho As System.Windows.Forms.Control
-        Dim lMDTwipIdex As Integer
         Dim loc As System.Drawing.Point
         Dim iCnt As Integer
         Dim rw As Infragistics.Win.UltraWinGrid.UltraGridRow
@@ -453,7 +448,6 @@ Partial Public Class MITAREXComboEx
             End If
         End If
 
-        lMDTwipIdex = mgrid.Height
         If iCnt > 0 Then
             mgrid.Height = mgrid.Rows(0).Height * iCnt
             If (iCnt < 10) Then

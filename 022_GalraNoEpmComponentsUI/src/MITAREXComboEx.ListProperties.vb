@@ -28,7 +28,6 @@ Partial Public Class MITAREXComboEx
   Public Function GetRowByKey(ByVal skey As String, _
                               Optional ByVal dispLayout As UltraGridLayout = Nothing) As UltraGridRow
 
-    Dim rw As UltraGridRow
     Dim band As UltraGridBand
     Dim rwEnum As IEnumerable
 
@@ -51,14 +50,11 @@ Partial Public Class MITAREXComboEx
 
       For Each ugrid As UltraGridRow In rwEnum
         If CStr(ugrid.Cells("Key").Value) = skey Then
-          rw = ugrid
-          Return rw
+          Return ugrid
         End If
       Next
-      rw = Nothing
     Next
-    rw = Nothing
-    Return rw
+    Return Nothing
   End Function
 
   Public Sub AddItem(ByVal sText As String, Optional ByVal iPos As Integer = -1)
