@@ -275,7 +275,7 @@ Public Class MITAREXDateCombo
             ' "03/05/2024" and also moves the hidden calendar selection. Other text stays as
             ' typed.
             If Date.TryParse(Value, tmpDateVal) Then
-                'Bug 123145  getting the value as "_/26/20__" for date mask format  for some invalid string
+                'getting the value as "_/26/20__" for date mask format  for some invalid string
                 'set the raw data only if the value is a valid date
                 mrawData = tmpDateVal.ToString(DATE_FORMAT)
                 Me.mtxtDate.Text = mrawData

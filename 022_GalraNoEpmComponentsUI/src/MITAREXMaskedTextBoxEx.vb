@@ -32,7 +32,7 @@ Public Class MITAREXMaskedTextBoxEx
     Private msCharacterTable As String = String.Empty
     Private mbDisplayOnly As Boolean = False
     Private mbFocusSelect As Boolean = False
-    Private miMaxCharacters As Int32 = MAX_CHARS ' E2E-12310 & E2E-12274 & SP-1540 
+    Private miMaxCharacters As Int32 = MAX_CHARS
     Private mbUseUnderline As Boolean = False
     Private mbForceProcess As Boolean = False
     Private miMaxLength As Int32 = 0
@@ -159,7 +159,6 @@ Public Class MITAREXMaskedTextBoxEx
             Return miMaxLength
         End Get
         Set(ByVal value As Int32)
-            ' E2E-12310 & E2E-12274 & SP-1540
             ' To set the maximum length of the textbox to the provided value. 
             ' A value of zero or less falls back to the default maximum.
             miMaxLength = value
@@ -225,7 +224,7 @@ Public Class MITAREXMaskedTextBoxEx
         End Set
     End Property
 
-    'RTM-20101 - Field obtains the corrected behavior from Canvas. When selecting a row it gets highlighted as with any row in Canvas. When selecting Add row, the row get highlighted in Pink color.
+    'Field obtains the corrected behavior from Canvas. When selecting a row it gets highlighted as with any row in Canvas. When selecting Add row, the row get highlighted in Pink color.
     Public Shadows Property BackColor() As Color
         Get
             Return MyBase.BackColor
@@ -419,13 +418,12 @@ Public Class MITAREXMaskedTextBoxEx
         If mbFocusSelect Then
             Me.SelectAll()
         End If
-        'EOS-167
     End Sub
 
     '' SMR-7. Re-attaching PifGenRefinementExe_4_7_1 branch to SOM_3_2_0 branch.
     '' RSP - 1322 : 20131_SMR8_0 Method param changed to generic name
     Private Sub MITAREXMaskedTextBoxEx_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
-        ' SP-6441: Carriage Return not triggering Lookup NGCMult
+        ' Carriage Return not triggering Lookup NGCMult
         mkeyLastDown = e.KeyCode
         ' KeyPress reads this flag so that Backspace and Ctrl+C still get through when the text is
         ' at its limit.
@@ -447,7 +445,7 @@ Public Class MITAREXMaskedTextBoxEx
             ' The character code is cast to Keys, so handlers get a character code rather than a
             ' key code. For example, 'A' (65) arrives as Keys.A and 'a' (97) as Keys.NumPad1.
             Dim e2 As New System.Windows.Forms.KeyEventArgs(CType(Asc(e.KeyChar), Keys))
-            ' SP-2668. Field, when clicking on 3 row, get the 4th got triggered
+            ' Field, when clicking on 3 row, get the 4th got triggered
             ' Fix for text copied to clipboard or item on field in a row and cannot perform series fill or drag down on subsequent rows. 
             RaiseEvent KeyPressEvent(sender, e2)
             ' A KeyPressEvent handler that sets Handled cancels the key.
@@ -456,10 +454,6 @@ Public Class MITAREXMaskedTextBoxEx
     End Sub
 
     Private Sub MITAREXMaskedTextBoxEx_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Me.MouseDown
-        'EOS-167
-        'SP-1102
-        'SP-4145
-        'SP-4928
         Me.Focus()
     End Sub
 
@@ -470,7 +464,6 @@ Public Class MITAREXMaskedTextBoxEx
     Private Sub TextBox_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.TextChanged
         If mbProcessing = False Then
             mbProcessing = True
-            ' E2E-12310 & E2E-12274 & SP-1540
             If Me.Mask.Length <= 0 AndAlso Me.Text.Length > miMaxCharacters Then
                 mbProcessing = True
                 Me.Text = Me.Text.Substring(0, miMaxCharacters)
@@ -497,7 +490,7 @@ Public Class MITAREXMaskedTextBoxEx
                     CType(sender, MITAREXMaskedTextBoxEx).SelectionStart = iSelectPosition
             End Select
 
-            'RTM-400 - Automatic capitalization of the first character of each word in the Text property value which isn't in the appropriate case, and an error occurs if the Text property is null.
+            'Automatic capitalization of the first character of each word in the Text property value which isn't in the appropriate case, and an error occurs if the Text property is null.
             If (CapitalizeFirsCharacterofWords And (Text.Length > 0)) Then
                 Dim selectionIndex As Integer = Me.SelectionStart
                 ' Splitting on single spaces keeps empty entries for repeated spaces, so "a  b"

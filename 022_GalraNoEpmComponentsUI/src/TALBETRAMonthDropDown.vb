@@ -42,7 +42,7 @@ Public Class TALBETRAMonthDropDown
         Me.StartPosition = Windows.Forms.FormStartPosition.Manual
         Me.ShowInTaskbar = False
         Me.FormBorderStyle = Windows.Forms.FormBorderStyle.None
-        'Br#5490 - AccAttr - Top of the month dropdown should not be on the control for AccAttr            
+        'AccAttr - Top of the month dropdown should not be on the control for AccAttr            
         If owner.Parent IsNot Nothing Then
             If owner.Parent.FindForm().Name = "Account" Then
                 ' On a form named "Account" the pop-up opens above the field, the field height
