@@ -237,9 +237,6 @@ Partial Public Class NGCUserAccessToken
     ''' Purpose  : Get exe file name by product name
     ''' Remarks  : 
     ''' </Summary>
-    ''' <history>
-    ''' CM.GALRANO-5521: used for external applications launch
-    ''' </history>
     '========================================================================================
     Public Function GetApplicationExeByProductName(productName As String) As String Implements IUserAccessToken.GetApplicationExeByProductName
         Dim sSql = [String].Empty
@@ -328,7 +325,7 @@ Partial Public Class NGCUserAccessToken
         Return GsmOpenSessionManager2VBW(smAddressWeird(0), ConnectionType, flags, digitalSignatureKeyWeird(0), smHandle)
     End Function
 
-    ''' CM.GALRANO-4357 - Not used SSO during login
+    ''' Not used SSO during login
     Public Function GsmStartSession(ByRef smHandle As Integer, ByRef AuthServType As String, ByRef AuthServName As String, ByRef language As String, ByRef logoffUrl As String, ByRef logoffTargetFrame As String, ByRef timeout As Integer, ByRef sUserID As String, ByRef sessionId As String, ByRef sessionKey As String) As Integer
         ' The buffers start as 256 null characters so the native side has room to write, and
         ' each result is read up to the first null.
@@ -395,7 +392,7 @@ Partial Public Class NGCUserAccessToken
     End Function
 
 
-    ''' CM.GALRANO-4357 - End SSO session
+    ''' End SSO session
     Public Function GsmEndSessionW(ByRef smHandle As Integer, ByRef sessionId As String) As Integer
         Dim sessionIdBytes As Byte() = System.Text.Encoding.Unicode.GetBytes(sessionId & vbNullChar)
         Dim sessionIdWeird As Integer
@@ -410,7 +407,7 @@ Partial Public Class NGCUserAccessToken
         Return GsmGetSessionStateRtn
     End Function
 
-    ' CM.GALRANO-4357 Not used SSO during login
+    ' Not used SSO during login
     Public Function GsmNotifySessionW(ByRef smHandle As Integer, ByRef sessionId As String) As Integer
         Dim sessionIdBytes As Byte() = System.Text.Encoding.Unicode.GetBytes(sessionId & vbNullChar)
         Dim gsmNotifySessionCtrl As Integer
@@ -496,7 +493,6 @@ Partial Public Class NGCUserAccessToken
         Return gsmCallbackControl
     End Function
 
-    ' EP-5448
     Public Function GSMGetChildWorkflowState() As String
 
         ' The mapping is read with the parent session fields mlSessionHandleParent and

@@ -149,7 +149,6 @@ Implements IUserAccessToken
                 msEnterpriseName = frm.Enterprises(msEnterpriseID).EnterpriseName
                 msPracticeName = frm.Practices(msPracticeID).PracticeName
                 frm.Visible = False
-                'TFS#9779 Blocking issue when  frmChangePassword called again after sucessful attempt of changing password
                 'retrieve more user info 
                 If Not GetUserInfo() Then
                     ' Early returns skip the audit context set below. The Finally block still
@@ -328,7 +327,6 @@ Implements IUserAccessToken
                 msEnterpriseName = frm.Enterprises(msEnterpriseID).EnterpriseName
                 msPracticeName = frm.Practices(msPracticeID).PracticeName
                 frm.Visible = False
-                'TFS#9779 Blocking issue when  frmChangePassword called again after sucessful attempt of changing password
                 'retrieve more user info 
                 If Not GetUserInfo() Then
                     Return False
@@ -418,7 +416,6 @@ Implements IUserAccessToken
                 ' The INI is written before user info and password checks. It is therefore written
                 ' even when a later check makes this method return False.
                 WriteLoginInfoToINI()
-                'TFS#9779 Blocking issue when  frmChangePassword called again after sucessful attempt of changing password
                 'retrieve more user info 
                 If Not GetUserInfo() Then
                     Return False

@@ -119,7 +119,7 @@ Friend Class frmEnterprisePractice
 
     End Sub
 
-    'JEI-153 Updated for Multi-Firm
+    'Updated for Multi-Firm
     Private Sub cmdOK_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdOK.Click
         Dim sPracticeID As String = String.Empty
         Dim sPracticeName As String = String.Empty
@@ -181,12 +181,12 @@ Friend Class frmEnterprisePractice
 
     End Sub
 
-    'JEI-153 Moved here to update combo box or enterprise changes
+    'Moved here to update combo box or enterprise changes
     Private Sub cboEnterprise_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cboEnterprise.SelectedIndexChanged
         FillPracticeInfo()
     End Sub
 
-    'JEI-153 Updated to fill the enterprise combo box with all values
+    'Updated to fill the enterprise combo box with all values
     Private Sub FillEnterpriseInfo()
 
         Dim iCounter As Short
@@ -260,7 +260,7 @@ Friend Class frmEnterprisePractice
 
     End Sub
 
-    'JEI-153 Updated to fill based on the text of the entprise drop down box
+    'Updated to fill based on the text of the entprise drop down box
     Private Sub FillPracticeInfo()
 
         Dim iCounter As Short
