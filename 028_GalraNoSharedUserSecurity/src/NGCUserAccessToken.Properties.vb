@@ -34,7 +34,7 @@ Partial Public Class NGCUserAccessToken
     Dim msDayPwdExpires As String = String.Empty
     '**************
 
-    Dim maobjUserGroups(1000) As NGCUserSec_SecurityGroup
+    Dim maobjUserGroups(MAX_USER_GROUP_MEMBERSHIP) As NGCUserSec_SecurityGroup
 
 
     Dim msPasswordMode As String = String.Empty
