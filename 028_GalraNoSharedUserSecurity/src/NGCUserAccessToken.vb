@@ -174,14 +174,14 @@ Partial Public Class NGCUserAccessToken
     ''' example, &amp;H1BA0012 is not-found and &amp;H1BA0005 is timeout. Each code has a matching
     ''' text in the _MSG constants below, so a new code needs both.
     ''' </summary>
-    Private Const GSM_SOCK_ERROR As Integer = CType(&H1BA0007, Integer)
-    Private Const GSM_ALLOC_ERROR As Integer = CType(&H1BA0001, Integer)
-    Private Const GSM_LOCK_ERROR As Integer = CType(&H1BA0002, Integer)
-    Private Const GSM_SOCK_INVALID_ADDRESS As Integer = CType(&H1BA0008, Integer)
-    Private Const GSM_INVALID_SESSIONHANDLE As Integer = CType(&H1BA0019, Integer)
-    Private Const GSM_NOT_FOUND As Integer = CType(&H1BA0012, Integer)
-    Private Const GSM_TIMEOUT As Integer = CType(&H1BA0005, Integer)
-    Private Const GSM_CRYPTO_ERROR As Integer = CType(&H1BA0021, Integer)
+    Private Const GSM_SOCK_ERROR As Integer = &H1BA0007
+    Private Const GSM_ALLOC_ERROR As Integer = &H1BA0001
+    Private Const GSM_LOCK_ERROR As Integer = &H1BA0002
+    Private Const GSM_SOCK_INVALID_ADDRESS As Integer = &H1BA0008
+    Private Const GSM_INVALID_SESSIONHANDLE As Integer = &H1BA0019
+    Private Const GSM_NOT_FOUND As Integer = &H1BA0012
+    Private Const GSM_TIMEOUT As Integer = &H1BA0005
+    Private Const GSM_CRYPTO_ERROR As Integer = &H1BA0021
     Private Const GSM_SOCK_ERROR_MSG As String = "socket error"
     Private Const GSM_ALLOC_ERROR_MSG As String = "cannot obtain memory"
     Private Const GSM_LOCK_ERROR_MSG As String = "could not obtain a resource lock"
