@@ -395,9 +395,7 @@ Partial Public Class NGCUserAccessToken
     ''' End SSO session
     Public Function GsmEndSessionW(ByRef smHandle As Integer, ByRef sessionId As String) As Integer
         Dim sessionIdBytes As Byte() = System.Text.Encoding.Unicode.GetBytes(sessionId & vbNullChar)
-        Dim sessionIdWeird As Integer
-        sessionIdWeird = GsmEndSessionVBW(smHandle, sessionIdBytes(0))
-        Return sessionIdWeird
+        Return GsmEndSessionVBW(smHandle, sessionIdBytes(0))
     End Function
 
     Public Function GsmGetSessionStateW(smHandle As Integer, sessionId As String, ByRef ActivityInterval As Integer, ByRef timeout As Integer) As Integer
