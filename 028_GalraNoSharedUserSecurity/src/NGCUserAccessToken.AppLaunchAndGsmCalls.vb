@@ -320,9 +320,9 @@ Partial Public Class NGCUserAccessToken
     End Function
 
     Public Function GsmOpenSessionManager2W(smAddress As String, ByVal ConnectionType As [Byte], flags As Integer, digitalSignatureKey As String, ByRef smHandle As Integer) As Integer
-        Dim smAddressWeird As Byte() = System.Text.Encoding.Unicode.GetBytes(smAddress & vbNullChar)
-        Dim digitalSignatureKeyWeird As Byte() = System.Text.Encoding.Unicode.GetBytes(digitalSignatureKey & vbNullChar)
-        Return GsmOpenSessionManager2VBW(smAddressWeird(0), ConnectionType, flags, digitalSignatureKeyWeird(0), smHandle)
+        Dim smAddressBytes As Byte() = System.Text.Encoding.Unicode.GetBytes(smAddress & vbNullChar)
+        Dim digitalSignatureKeyBytes As Byte() = System.Text.Encoding.Unicode.GetBytes(digitalSignatureKey & vbNullChar)
+        Return GsmOpenSessionManager2VBW(smAddressBytes(0), ConnectionType, flags, digitalSignatureKeyBytes(0), smHandle)
     End Function
 
     ''' Not used SSO during login
@@ -364,12 +364,12 @@ Partial Public Class NGCUserAccessToken
 
     Public Function GsmStartSessionW(ByRef smHandle As Integer, ByRef AuthServType As String, ByRef AuthServName As String, ByRef language As String, ByRef logoffUrl As String, ByRef logoffTargetFrame As String, ByRef timeout As Integer, ByRef sUserID As String, ByRef sessionId As String, ByRef sessionKey As String) As Integer
 
-        Dim authServTypeWeird As Byte() = System.Text.Encoding.Unicode.GetBytes(AuthServType & vbNullChar)
-        Dim AuthServNameWeird As Byte() = System.Text.Encoding.Unicode.GetBytes(AuthServName & vbNullChar)
-        Dim languageWeird As Byte() = System.Text.Encoding.Unicode.GetBytes(language & vbNullChar)
-        Dim sUserIDWeird As Byte() = System.Text.Encoding.Unicode.GetBytes(sUserID & vbNullChar)
-        Dim logoffUrlWeird As Byte() = System.Text.Encoding.Unicode.GetBytes(logoffUrl & vbNullChar)
-        Dim logoffTargetFrameWeird As Byte() = System.Text.Encoding.Unicode.GetBytes(logoffTargetFrame & vbNullChar)
+        Dim authServTypeBytes As Byte() = System.Text.Encoding.Unicode.GetBytes(AuthServType & vbNullChar)
+        Dim authServNameBytes As Byte() = System.Text.Encoding.Unicode.GetBytes(AuthServName & vbNullChar)
+        Dim languageBytes As Byte() = System.Text.Encoding.Unicode.GetBytes(language & vbNullChar)
+        Dim sUserIDBytes As Byte() = System.Text.Encoding.Unicode.GetBytes(sUserID & vbNullChar)
+        Dim logoffUrlBytes As Byte() = System.Text.Encoding.Unicode.GetBytes(logoffUrl & vbNullChar)
+        Dim logoffTargetFrameBytes As Byte() = System.Text.Encoding.Unicode.GetBytes(logoffTargetFrame & vbNullChar)
         ' New Byte(1024) gives 1025 bytes, because the bound is the last index. Decoded as
         ' UTF-16 that is 512 characters plus one for the odd byte, then cut to
         ' GSM_MAX_INPUT_STRING.
@@ -380,7 +380,7 @@ Partial Public Class NGCUserAccessToken
         Dim sesssionKey As String
 
         Dim Rtn As Integer
-        Rtn = GsmStartSessionVBW(smHandle, authServTypeWeird(0), AuthServNameWeird(0), languageWeird(0), logoffUrlWeird(0), logoffTargetFrameWeird(0), timeout, sUserIDWeird(0), sessionIDBuffer(0), sessionKeyBuffer(0))
+        Rtn = GsmStartSessionVBW(smHandle, authServTypeBytes(0), authServNameBytes(0), languageBytes(0), logoffUrlBytes(0), logoffTargetFrameBytes(0), timeout, sUserIDBytes(0), sessionIDBuffer(0), sessionKeyBuffer(0))
         If Rtn = 0 Then
             sessionIdText = Left(System.Text.Encoding.Unicode.GetString(sessionIDBuffer), GSM_MAX_INPUT_STRING)
             sesssionKey = Left(System.Text.Encoding.Unicode.GetString(sessionKeyBuffer), GSM_MAX_INPUT_STRING)
@@ -450,7 +450,7 @@ Partial Public Class NGCUserAccessToken
 
 
     Public Function GsmGetSessionW(ByRef smHandle As Integer, ByRef sessionId As String, ByRef AuthServType As String, ByRef AuthServName As String, ByRef language As String, ByRef logoffUrl As String, ByRef logoffTargetFrame As String, ByRef timeout As Integer, ByRef sUserID As String, ByRef sessionKey As String) As Integer
-        Dim sessionIDWeird As Byte() = System.Text.Encoding.Unicode.GetBytes(sessionId & vbNullChar)
+        Dim sessionIdBytes As Byte() = System.Text.Encoding.Unicode.GetBytes(sessionId & vbNullChar)
         Dim sAuthServType As Byte() = New Byte(1024) {}
         Dim sAuthServName As Byte() = New Byte(1024) {}
         Dim sLanguage As Byte() = New Byte(1024) {}
@@ -459,11 +459,11 @@ Partial Public Class NGCUserAccessToken
         Dim sUserName As Byte() = New Byte(1024) {}
         Dim sKey As Byte() = New Byte(1024) {}
         Dim Retval As Integer
-        Retval = GsmGetSessionVBW(smHandle, sessionIDWeird(0), sAuthServType(0), sAuthServName(0), sLanguage(0), sLogOffUrl(0), sLogOffTargetFrame(0), timeout, sUserName(0), sKey(0))
+        Retval = GsmGetSessionVBW(smHandle, sessionIdBytes(0), sAuthServType(0), sAuthServName(0), sLanguage(0), sLogOffUrl(0), sLogOffTargetFrame(0), timeout, sUserName(0), sKey(0))
         If Retval = 0 Then
             ' sessionId is decoded from the bytes this method sent. It comes back as the
             ' caller's text up to its first null, cut to GSM_MAX_INPUT_STRING.
-            sessionId = Left(System.Text.Encoding.Unicode.GetString(sessionIDWeird), GSM_MAX_INPUT_STRING)
+            sessionId = Left(System.Text.Encoding.Unicode.GetString(sessionIdBytes), GSM_MAX_INPUT_STRING)
             sessionId = Left(sessionId, InStr(sessionId, vbNullChar) - 1)
             sessionKey = Left(System.Text.Encoding.Unicode.GetString(sKey), GSM_MAX_INPUT_STRING)
             sessionKey = Left(sessionKey, InStr(sessionKey, vbNullChar) - 1)
@@ -523,10 +523,10 @@ Partial Public Class NGCUserAccessToken
 
     Public Function GsmGetUserMappingW(ByRef smHandle As Integer, ByRef sessionId As String, ByRef mapName As String, ByRef sUserID As String) As Integer
         Dim sUserName As Byte() = New Byte(1024) {}
-        Dim sessionIDWeird As Byte() = System.Text.Encoding.Unicode.GetBytes(sessionId & vbNullChar)
-        Dim mapNameWeird As Byte() = System.Text.Encoding.Unicode.GetBytes(mapName & vbNullChar)
+        Dim sessionIdBytes As Byte() = System.Text.Encoding.Unicode.GetBytes(sessionId & vbNullChar)
+        Dim mapNameBytes As Byte() = System.Text.Encoding.Unicode.GetBytes(mapName & vbNullChar)
         Dim Retval As Integer
-        Retval = GsmGetUserMappingVBW(smHandle, sessionIDWeird(0), mapNameWeird(0), sUserName(0))
+        Retval = GsmGetUserMappingVBW(smHandle, sessionIdBytes(0), mapNameBytes(0), sUserName(0))
         If Retval = 0 Then
             sUserID = Left(System.Text.Encoding.Unicode.GetString(sUserName), GSM_MAX_INPUT_STRING)
             sUserID = Left(sUserID, InStr(sUserID, vbNullChar) - 1)
@@ -546,9 +546,9 @@ Partial Public Class NGCUserAccessToken
 
     ' Import Session Key from SessionMgr. Does not verify.
     Public Function GsmImportKeyW(cmHandle As Integer, sessionKey As String) As Integer
-        Dim sessionKeyWeird As Byte() = System.Text.Encoding.Unicode.GetBytes(sessionKey & vbNullChar)
+        Dim sessionKeyBytes As Byte() = System.Text.Encoding.Unicode.GetBytes(sessionKey & vbNullChar)
         Dim GsmImportKeyCtrl As Integer
-        GsmImportKeyCtrl = GsmImportKeyVBW(cmHandle, sessionKeyWeird(0))
+        GsmImportKeyCtrl = GsmImportKeyVBW(cmHandle, sessionKeyBytes(0))
         Return GsmImportKeyCtrl
     End Function
 
@@ -700,13 +700,13 @@ Partial Public Class NGCUserAccessToken
     ''' </summary>
     Public Function GsmCreateHashW(ByRef cmHandle As Integer, ByRef clearText As String, ByRef hash As String) As Integer
         Dim ret As Integer
-        Dim sHashWeird As Byte() = New Byte(1024) {}
+        Dim hashBuffer As Byte() = New Byte(1024) {}
         Dim iBufferSize As Integer = GSM_MAX_INPUT_STRING
 
-        Dim EMRTestingTool As Byte() = System.Text.Encoding.Unicode.GetBytes(clearText & vbNullChar)
-        ret = GsmCreateHashVBW(cmHandle, EMRTestingTool(0), sHashWeird(0), iBufferSize)
+        Dim clearTextBytes As Byte() = System.Text.Encoding.Unicode.GetBytes(clearText & vbNullChar)
+        ret = GsmCreateHashVBW(cmHandle, clearTextBytes(0), hashBuffer(0), iBufferSize)
         If ret = 0 Then
-            hash = Left(System.Text.Encoding.Unicode.GetString(sHashWeird), GSM_MAX_INPUT_STRING)
+            hash = Left(System.Text.Encoding.Unicode.GetString(hashBuffer), GSM_MAX_INPUT_STRING)
             hash = Left(hash, InStr(hash, vbNullChar) - 1)
         End If
         Return ret
