@@ -116,8 +116,8 @@ Partial Public Class NGCUserAccessToken
     Private msChildStatePrefix As String = String.Empty
     Private msUserIDExternalSystem As String = String.Empty
 
-    Private mbSSOUrl As String = String.Empty
-    Private mbSSOErrorLog As String = "GatewaySSOErrorLog.txt"
+    Private msSSOUrl As String = String.Empty
+    Private msSSOErrorLog As String = "GatewaySSOErrorLog.txt"
 
     Public Sub New()
         mlPrivacyLevel = 0
@@ -977,19 +977,19 @@ Partial Public Class NGCUserAccessToken
 
     Public Property SSOUrl() As String
         Get
-            If String.IsNullOrEmpty(mbSSOUrl) Then
+            If String.IsNullOrEmpty(msSSOUrl) Then
                 Dim sql As String = String.Empty
                 Dim oSmartParams As New List(Of GalraNo.Data.SmartParam)
                 sql = "select url from ext_system_setup where description='GalraNo Gateway SSO - AMA'"
 
                 Using loDbClient = UserSecurityDBClient.GetDatabaseClient()
-                    mbSSOUrl = loDbClient.ExecuteSmartValue(sql, oSmartParams.ToArray).GetString()
+                    msSSOUrl = loDbClient.ExecuteSmartValue(sql, oSmartParams.ToArray).GetString()
                 End Using
             End If
-            Return mbSSOUrl
+            Return msSSOUrl
         End Get
         Set(ByVal value As String)
-            mbSSOUrl = value
+            msSSOUrl = value
         End Set
     End Property
 
@@ -1009,13 +1009,13 @@ Partial Public Class NGCUserAccessToken
         If ex IsNot Nothing Then
             errorMsg = errorMsg + vbCrLf + "Exception: " + ex.Message
         End If
-        WriteToLogFile(mbSSOErrorLog, errorMsg)
+        WriteToLogFile(msSSOErrorLog, errorMsg)
     End Sub
 
 
     Private Sub SSOLog(ByVal logMsg As String)
         logMsg = "AMA SSO Token Login Log: " & logMsg
-        WriteToLogFile(mbSSOErrorLog, logMsg)
+        WriteToLogFile(msSSOErrorLog, logMsg)
     End Sub
     Private Sub StartupSSOLog()
         SSOLog("Full command-line received: " & System.Environment.CommandLine)
