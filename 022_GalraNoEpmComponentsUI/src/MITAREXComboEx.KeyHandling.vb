@@ -490,7 +490,7 @@ Partial Public Class MITAREXComboEx
     End Property
 
 
-    Private Sub mgrd_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles mgrid.KeyUp
+    Private Sub mgrid_KeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles mgrid.KeyUp
         Dim i As Integer
         Dim start As Integer = 0
         With mgrid

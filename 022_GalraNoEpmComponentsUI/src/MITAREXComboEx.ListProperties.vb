@@ -48,9 +48,9 @@ Partial Public Class MITAREXComboEx
     For Each band In dispLayout.Bands
       rwEnum = band.GetRowEnumerator(rowType)
 
-      For Each ugrid As UltraGridRow In rwEnum
-        If CStr(ugrid.Cells("Key").Value) = skey Then
-          Return ugrid
+      For Each row As UltraGridRow In rwEnum
+        If CStr(row.Cells("Key").Value) = skey Then
+          Return row
         End If
       Next
     Next

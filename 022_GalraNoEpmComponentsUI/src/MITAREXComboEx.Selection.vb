@@ -233,7 +233,7 @@ Partial Public Class MITAREXComboEx
         Dim cell As UltraGridCell
         Dim row As UltraGridRow
         Dim activeRow As UltraGridRow
-        Dim parentRow As UltraGridRow
+        Dim childRow As UltraGridRow
 
         ' Re-entrancy guard: assigning cell values below raises grid events that call back into
         ' this routine.
@@ -323,20 +323,20 @@ Partial Public Class MITAREXComboEx
                     If row.ChildBands Is Nothing Then
                         Continue For
                     End If
-                    For Each parentRow In row.ChildBands(0).Rows
+                    For Each childRow In row.ChildBands(0).Rows
                         If Me.CheckList Then
-                            If CType(parentRow.Cells("CheckBox").Value, Boolean) Then
+                            If CType(childRow.Cells("CheckBox").Value, Boolean) Then
                                 If Me.mbAddSelected Then
                                     If Len(sCboText) > 0 Then
                                         sCboText &= Me.msSeparator
                                     End If
-                                    sCboText &= parentRow.Cells("Text").Text
+                                    sCboText &= childRow.Cells("Text").Text
                                 End If
                             End If
 
                         End If
                     Next
-                    parentRow = Nothing
+                    childRow = Nothing
 
                 Next
                 row = Nothing
@@ -382,7 +382,7 @@ Partial Public Class MITAREXComboEx
 
         Dim cell As UltraGridCell = Nothing
         Dim activeRow As UltraGridRow = Nothing
-        Dim parentRow As UltraGridRow = Nothing
+        Dim childRow As UltraGridRow = Nothing
         Dim row As UltraGridRow = Nothing
 
         Dim sCheckText As String = String.Empty
@@ -528,9 +528,9 @@ Partial Public Class MITAREXComboEx
                     If mgrid.ActiveRow.ChildBands IsNot Nothing Then
 
                         'Loop through all child bands
-                        For Each parentRow In mgrid.ActiveRow.ChildBands(0).Rows
+                        For Each childRow In mgrid.ActiveRow.ChildBands(0).Rows
 
-                            If Me.CheckList AndAlso CType(parentRow.Cells("CheckBox").Value, Boolean) Then
+                            If Me.CheckList AndAlso CType(childRow.Cells("CheckBox").Value, Boolean) Then
                                 'If row in child band is checked
                                 If Me.mbAddSelected Then
                                     'if add selected text to combo is true
@@ -538,27 +538,27 @@ Partial Public Class MITAREXComboEx
 
                                     'Test for duplicates in "tmp"
                                     For i = 1 To tmp.Count
-                                        If Trim(tmp(i).ToString) = Trim(parentRow.Cells("Text").Text) Then
+                                        If Trim(tmp(i).ToString) = Trim(childRow.Cells("Text").Text) Then
                                             bPreventDuplicates = True
                                         End If
                                     Next
 
                                     'if selected data is not duplicate in "tmp", add selection to tmp
                                     If Not bPreventDuplicates Then
-                                        tmp.Add(parentRow.Cells("Text").Text, tmp.Count)
+                                        tmp.Add(childRow.Cells("Text").Text, tmp.Count)
                                     End If
 
                                 End If
 
                                 'select row
-                                SelectCboRow(parentRow, True)
+                                SelectCboRow(childRow, True)
                                 bPreventDuplicates = False
 
-                            ElseIf Not CType(parentRow.Cells("CheckBox").Value, Boolean) Then
+                            ElseIf Not CType(childRow.Cells("CheckBox").Value, Boolean) Then
                                 'if row is not checked, remove from "tmp"
 
                                 For i = 1 To tmp.Count
-                                    If Trim(tmp(i).ToString) = Trim(parentRow.Cells("Text").Text) Then
+                                    If Trim(tmp(i).ToString) = Trim(childRow.Cells("Text").Text) Then
                                         tmp.Remove(i)
                                         Exit For
                                     End If
@@ -567,7 +567,7 @@ Partial Public Class MITAREXComboEx
                             End If
                         Next
 
-                        If Not parentRow Is Nothing Then
+                        If Not childRow Is Nothing Then
                             For i = 1 To tmp.Count
                                 If tmp.Count > 1 And i < tmp.Count Then
                                     mcbo.Text += tmp.Item(i).ToString + ";"
@@ -577,7 +577,7 @@ Partial Public Class MITAREXComboEx
                             Next
                         End If
 
-                        parentRow = Nothing
+                        childRow = Nothing
                     ElseIf Not bAddedCheckText Then
 
                         For i = 1 To tmp.Count
