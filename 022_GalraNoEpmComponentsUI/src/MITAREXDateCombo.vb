@@ -620,13 +620,13 @@ Public Class MITAREXDateCombo
 
                     ''for panel
                     Dim pointForm1 As Point = Me.ParentForm.PointToClient(mtxtDate.PointToScreen(New Point(0, 0)))
-                    Dim refactorRectangle As Rectangle = New Rectangle(pointForm1.X, pointForm1.Y, mtxtDate.Width, mtxtDate.Height)
+                    Dim dateBoxRect As Rectangle = New Rectangle(pointForm1.X, pointForm1.Y, mtxtDate.Width, mtxtDate.Height)
 
                     'sets the relations between points and panel
-                    Dim refactorRectangle2 As Rectangle = New Rectangle(mfrmPanel.Left, mfrmPanel.Top, mfrmPanel.Width, mfrmPanel.Height)
+                    Dim panelRect As Rectangle = New Rectangle(mfrmPanel.Left, mfrmPanel.Top, mfrmPanel.Width, mfrmPanel.Height)
 
                     ''validates if the point is not inside controls
-                    If (Not refactorRectangle.Contains(pointInFromControls) AndAlso Not refactorRectangle2.Contains(pointInFromControls)) Then
+                    If (Not dateBoxRect.Contains(pointInFromControls) AndAlso Not panelRect.Contains(pointInFromControls)) Then
                         mfrmPanel.Calendar.Dispose()
                         mfrmPanel.Dispose()
                         If Not mouseDetector Is Nothing Then

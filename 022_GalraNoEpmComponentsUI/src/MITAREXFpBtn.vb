@@ -251,8 +251,8 @@ Partial Public Class MITAREXFpBtn
                     sf.Alignment = StringAlignment.Near
                     ' Shows the character after & as underlined, matching the access key.
                     sf.HotkeyPrefix = Drawing.Text.HotkeyPrefix.Show
-                    Dim dummy As Integer = x * 2 + imageSrc.Width
-                    Dim rect As New RectangleF(dummy, t, Me.Width - dummy, Me.Font.Height)
+                    Dim textLeft As Integer = x * 2 + imageSrc.Width
+                    Dim rect As New RectangleF(textLeft, t, Me.Width - textLeft, Me.Font.Height)
                     pe.Graphics.DrawString(msText, Me.Font, Brushes.Black, rect, sf)
                 End If
             End If
