@@ -29,7 +29,7 @@ Partial Public Class MITAREXComboEx
     Private msSeparator As String = ";"
     Private mbShowtoolTip As Boolean = False
 	Private mbHitControlV As Boolean = False
-	Private sExcludeOptOut As Boolean = False
+	Private mbExcludeOptOut As Boolean = False
 	Private mbNoEvent As Boolean = False
 	Private mbEnabled As Boolean = True
 	Private mbBulkUpdate As Boolean = False
@@ -189,10 +189,10 @@ Partial Public Class MITAREXComboEx
 
     Public Property ExcludeOptOut() As Boolean
         Get
-            Return sExcludeOptOut
+            Return mbExcludeOptOut
         End Get
         Set(ByVal Value As Boolean)
-            sExcludeOptOut = Value
+            mbExcludeOptOut = Value
         End Set
     End Property
 
