@@ -16,8 +16,8 @@ namespace GalraNo.DomainModel
         public static Expression<Func<T, bool>> SimpleComparison<T>(string propertyName, object value, string operation = "=")
         {
             var type = typeof(T);
-            var property = Expression.Parameter(type, "p");
-            var propertyReference = Expression.Property(property, propertyName);
+            var parameter = Expression.Parameter(type, "p");
+            var propertyReference = Expression.Property(parameter, propertyName);
             // The value is embedded as a constant, so each call yields a new expression with the
             // value fixed inside it.
             var constant = Expression.Constant(value);
@@ -28,17 +28,17 @@ namespace GalraNo.DomainModel
                 // equality.
                 default:
                 case "=":
-                    return Expression.Lambda<Func<T, bool>>(Expression.Equal(propertyReference, constant), property);
+                    return Expression.Lambda<Func<T, bool>>(Expression.Equal(propertyReference, constant), parameter);
                 case "<":
-                    return Expression.Lambda<Func<T, bool>>(Expression.LessThan(propertyReference, constant), property);
+                    return Expression.Lambda<Func<T, bool>>(Expression.LessThan(propertyReference, constant), parameter);
                 case ">":
-                    return Expression.Lambda<Func<T, bool>>(Expression.GreaterThan(propertyReference, constant), property);
+                    return Expression.Lambda<Func<T, bool>>(Expression.GreaterThan(propertyReference, constant), parameter);
                 case "<=":
-                    return Expression.Lambda<Func<T, bool>>(Expression.LessThanOrEqual(propertyReference, constant), property);
+                    return Expression.Lambda<Func<T, bool>>(Expression.LessThanOrEqual(propertyReference, constant), parameter);
                 case ">=":
-                    return Expression.Lambda<Func<T, bool>>(Expression.GreaterThanOrEqual(propertyReference, constant), property);
+                    return Expression.Lambda<Func<T, bool>>(Expression.GreaterThanOrEqual(propertyReference, constant), parameter);
                 case "!=":
-                    return Expression.Lambda<Func<T, bool>>(Expression.NotEqual(propertyReference, constant), property);
+                    return Expression.Lambda<Func<T, bool>>(Expression.NotEqual(propertyReference, constant), parameter);
             }
         }        
     }
