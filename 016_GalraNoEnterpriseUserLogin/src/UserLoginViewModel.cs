@@ -478,15 +478,15 @@ namespace GalraNo.Enterprise.UserLogin
                 if (string.IsNullOrWhiteSpace(setAuthenticationValue))
                     setAuthenticationValue = "-1";
 
-                int.TryParse(setAuthenticationValue, out var setAuthenticationModeSum);
+                int.TryParse(setAuthenticationValue, out var savedModeNumber);
 
-                if (setAuthenticationModeSum == (int)AuthenticationMode.WindowsIntegrated)
+                if (savedModeNumber == (int)AuthenticationMode.WindowsIntegrated)
                 {
                     AuthenticationMode = AuthenticationMode.WindowsIntegrated;
                     IsDomainVisible = true;
                 }
                 else
-                if (setAuthenticationModeSum is (int)AuthenticationMode.ActiveDirectory && _allowAdAuth)
+                if (savedModeNumber is (int)AuthenticationMode.ActiveDirectory && _allowAdAuth)
                 {
                     AuthenticationMode = AuthenticationMode.ActiveDirectory;
                     IsDomainVisible = true;
@@ -494,7 +494,7 @@ namespace GalraNo.Enterprise.UserLogin
                     await LoadDomains();
                 }
                 else
-                if (setAuthenticationModeSum is (int)AuthenticationMode.GalraNoClientDb)
+                if (savedModeNumber is (int)AuthenticationMode.GalraNoClientDb)
                 {
                     AuthenticationMode = AuthenticationMode.GalraNoClientDb;
                     AuthenticationSelectedItem = "GalraNo Database";
