@@ -21,10 +21,10 @@ namespace GalraNo.Enterprise.UserLoginDataAccess
         Task<bool> GetCchitIndicator();
         Task<InvalidLoginRequestModel> GetInvalidLoginRequests();
         /// <summary>
-        /// Despite the parameter name, the lookup is by login id and returns the user id.
+        /// The lookup is by login id and returns the user id.
         /// </summary>
-        Task<string> GetUserFromLoginId(string userId, string password);
-        Task<string> GetUser(string userId);
+        Task<string> GetUserFromLoginId(string loginId, string password);
+        Task<string> GetUser(string loginId);
         Task UpdateInactiveInvalidUser(string userId);
 
         /// <summary>

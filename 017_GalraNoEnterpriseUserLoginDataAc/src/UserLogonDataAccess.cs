@@ -74,11 +74,11 @@ namespace GalraNo.Enterprise.UserLoginDataAccess
                 "SELECT nbr_invalid_login, deactivate_invalid_login_ind FROM sys_info", (object[]) null);
         }
 
-        public async Task<string> GetUserFromLoginId(string userId, string password)
+        public async Task<string> GetUserFromLoginId(string loginId, string password)
         {
             var optionsBy = new object[]
             {
-                userId,
+                loginId,
                 password
             };
 
@@ -88,11 +88,11 @@ namespace GalraNo.Enterprise.UserLoginDataAccess
                 "SELECT user_id FROM user_mstr WHERE login_id = @0 AND password = @1", optionsBy);
         }
 
-        public async Task<string> GetUser(string userId)
+        public async Task<string> GetUser(string loginId)
         {
             var optionsBy = new object[]
             {
-                userId
+                loginId
             };
 
             return await _solaireApi.Load.FirstOrDefaultAsync<string>(
