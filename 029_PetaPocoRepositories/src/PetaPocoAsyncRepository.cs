@@ -36,8 +36,7 @@ namespace PetaPoco.Repositories
                 asyncDatabase.OnExecutedCommandAction = executingCommandAction;
 
                 // Only SqlException is caught; other exceptions pass through without being logged.
-                var retVal = await executeCode(asyncDatabase);
-                return retVal;
+                return await executeCode(asyncDatabase);
             }
             catch (SqlException ex)
             {
