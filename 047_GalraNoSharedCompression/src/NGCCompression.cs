@@ -93,7 +93,7 @@ namespace GalraNo.Shared.Compression
     }
 
     /// <summary>
-    /// Named by 021's OdbcDatabaseApi.6.vb in an import alias (CC); no member of it is called, so
+    /// Named by 021's OdbcDatabaseApi.CodeListArray.vb in an import alias (CC); no member of it is called, so
     /// it holds none.
     /// </summary>
     public static class GZipWrapper
