@@ -293,7 +293,7 @@ Partial Public Class OdbcDatabase
     '// DBUpdateListbox.
     Private ReadOnly Property mmSpecialInsertListbox() As Short
         Get
-            Return 10000
+            Return SPECIAL_INSERT_LISTBOX
         End Get
     End Property
 
@@ -317,7 +317,7 @@ Partial Public Class OdbcDatabase
 
     Public ReadOnly Property ngErrorSP() As Short Implements IDatabase.ngErrorSP
         Get
-            Return 30000
+            Return ngSPError
         End Get
     End Property
 
@@ -329,13 +329,13 @@ Partial Public Class OdbcDatabase
 
     Public ReadOnly Property mmErrorDupeKey() As Short Implements IDatabase.mmErrorDupeKey
         Get
-            Return 9
+            Return ERROR_DUPKEY
         End Get     '// business logic error code, not database specific
     End Property
 
     Public ReadOnly Property mmErrorTimestamp() As Short Implements IDatabase.mmErrorTimestamp
         Get
-            Return -1500
+            Return ERROR_TIMESTAMP
         End Get
     End Property
 
@@ -343,13 +343,13 @@ Partial Public Class OdbcDatabase
     Public ReadOnly Property mmErrorDeadlock() As Short Implements IDatabase.mmErrorDeadlock
         Get
             ' 1205 is the SQL Server error number for a transaction chosen as deadlock victim.
-            Return 1205
+            Return ERROR_DEADLOCK
         End Get     '// database specific
     End Property
 
     Public ReadOnly Property mmDBSysSkipMaxLen() As Short Implements IDatabase.mmDBSysSkipMaxLen
         Get
-            Return 10
+            Return DBSYS_SKIP_MAX_LEN
         End Get
     End Property
 

@@ -70,7 +70,7 @@ Partial Public Class OdbcDatabaseApi
 	Private ReadOnly Property mmSpecialInsertListbox() As Short
 		Get
 			'This determines if the list box insert code is enabled
-			mmSpecialInsertListbox = 10000
+			mmSpecialInsertListbox = SPECIAL_INSERT_LISTBOX
 		End Get
 	End Property
 
@@ -88,7 +88,7 @@ Partial Public Class OdbcDatabaseApi
 
 	Public ReadOnly Property mmUseSQL() As Short Implements IDatabase.mmUseSQL
 		Get
-			mmUseSQL = 2
+			mmUseSQL = USE_SQL
 		End Get
 	End Property
 
@@ -98,7 +98,7 @@ Partial Public Class OdbcDatabaseApi
 	Public ReadOnly Property ngErrorSP() As Short Implements IDatabase.ngErrorSP
 		'SPs now raise a real SQL error
 		Get
-			ngErrorSP = 30000
+			ngErrorSP = ngSPError
 		End Get
 	End Property
 
@@ -113,13 +113,13 @@ Partial Public Class OdbcDatabaseApi
 	''' </summary>
 	Public ReadOnly Property mmErrorDupeKey() As Short Implements IDatabase.mmErrorDupeKey
 		Get
-			mmErrorDupeKey = 9
+			mmErrorDupeKey = ERROR_DUPKEY
 		End Get
 	End Property
 
 	Public ReadOnly Property mmErrorTimestamp() As Short Implements IDatabase.mmErrorTimestamp
 		Get
-			mmErrorTimestamp = -1500
+			mmErrorTimestamp = ERROR_TIMESTAMP
 		End Get
 	End Property
 
@@ -128,13 +128,13 @@ Partial Public Class OdbcDatabaseApi
 	''' </summary>
 	Public ReadOnly Property mmErrorDeadlock() As Short Implements IDatabase.mmErrorDeadlock
 		Get
-			mmErrorDeadlock = 1205
+			mmErrorDeadlock = ERROR_DEADLOCK
 		End Get
 	End Property
 
 	Public ReadOnly Property mmDBSysSkipMaxLen() As Short Implements IDatabase.mmDBSysSkipMaxLen
 		Get
-			mmDBSysSkipMaxLen = 10
+			mmDBSysSkipMaxLen = DBSYS_SKIP_MAX_LEN
 		End Get
 	End Property
 
