@@ -29,7 +29,7 @@ Partial Public Class OdbcDatabaseApi
         sTrans = Nothing
         ' The count query keeps only table and WHERE. DISTINCT, GenSQL 2, HAVING and UNION
         ' cannot be counted that way, so they return -1.
-        If (UCase(Trim(cTrans.Trans)) <> "SELECT DISTINCT") And (cTrans.GenSQL <> 2) Then
+        If (UCase(Trim(cTrans.Trans)) <> "SELECT DISTINCT") And (cTrans.GenSQL <> USE_SQL) Then
             If InStr(UCase(cTrans.OrderBy), " HAVING ") > 0 Then
                 iReturnValue = -1
             ElseIf InStr(UCase(cTrans.Where), " UNION ") > 0 Then

@@ -53,7 +53,7 @@ Partial Public Class OdbcDatabaseApi
         Dim iFetch As Short
         Dim colRows As New List(Of String())
 
-        If cTrans.GenSQL <> 2 Then
+        If cTrans.GenSQL <> USE_SQL Then
             sSQL = BuildLoadSQL(cTrans)
             cTrans.Sql = sSQL
             If cTrans.GenSQL <> 0 Then Return -1

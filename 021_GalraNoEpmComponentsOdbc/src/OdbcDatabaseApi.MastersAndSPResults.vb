@@ -625,7 +625,7 @@ DBStartTrans_Cleanup:
                ' GenSQL = 2. Otherwise rows come from sTable using the po_columns list. Neither
                ' case adds a session filter, and GenSQL and Sql are not restored afterwards.
                If cSP(1).Procedure.Item("po_SQLSelect").ParmValue <> String.Empty Then
-                  .GenSQL = 2
+                  .GenSQL = USE_SQL
                   .Sql = cSP(1).Procedure.Item("po_SQLSelect").ParmValue
                Else
                   .Trans = "Select"
