@@ -331,7 +331,7 @@ NonRemoteProcess:
 						End If
 						If UCase(Left(cTrans.Trans, 3)) = "SP_" Then
 							sSql = cTrans.Trans
-						ElseIf DatabaseKind = 99 Then 
+						ElseIf DatabaseKind = ngAccess Then 
 							sSql = cTrans.Trans & " " & cTrans.Columns & "," & sParsedName & "modify_timestamp" & " from " & cTrans.Table & " " & cTrans.Where & " " & cTrans.OrderBy
 						Else 
 							sSql = cTrans.Trans & " " & cTrans.Columns & "," & sParsedName & "row_timestamp" & " from " & cTrans.Table & " " & cTrans.Where & " " & cTrans.OrderBy

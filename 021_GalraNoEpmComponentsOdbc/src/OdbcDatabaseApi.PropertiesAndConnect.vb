@@ -508,8 +508,8 @@ Partial Public Class OdbcDatabaseApi
 
 		Select Case msDBMSName
 			Case "ACCESS"
-				' Access has no DBMSList member; 99 is the value DBDescribeError also tests for.
-				_dbms = CType(99, DBMSList)
+				' Access is kept as ngAccess (99), not DBMSList.ngAccess (2); DBDescribeError tests the same value.
+				_dbms = CType(ngAccess, DBMSList)
 			Case "MICROSOFT SQL SERVER"
 				_dbms = DBMSList.ngSqlServer
 				lResult = Attempt(SQLGetInfo(macConstants(meConnectionID).Hdbc, SQL_DATABASE_NAME, gsBuff.Value, Len(gsBuff.Value), hDef), "DBConnect SQLGetInfo", 0)
@@ -660,7 +660,7 @@ Partial Public Class OdbcDatabaseApi
 					Case Else
 						DBDescribeError = lNative
 				End Select
-			Case CType(99, DBMSList) 'Access
+			Case CType(ngAccess, DBMSList) 'Access
 				DBDescribeError = lNative
 			Case Else 'SQL Server
 				' 2601 and -196 map to the duplicate-key code 9. 1205 maps to mmErrorDeadlock,
