@@ -13,7 +13,6 @@ Imports VB6Helper
 
 Partial Public Class OdbcDatabase
 
-  ' I-11442 7.5.2019
 #Region " *** NO COMPRESSION MODULE-LEVEL DATA *** "
 
 #End Region
@@ -76,7 +75,6 @@ Partial Public Class OdbcDatabase
             OpenConnection()
             mDbCommand.CommandText = sSQL
             If mDbCommand.CommandType = System.Data.CommandType.Text Then
-              'MM-196
               mDbCommand.Prepare()
             End If
             mDbReader = mDbCommand.ExecuteReader
@@ -365,7 +363,6 @@ Partial Public Class OdbcDatabase
 
           ' Get the results from this query.  Should only be 1 row.
           If mDbCommand.CommandType = System.Data.CommandType.Text Then
-            'MM-189 & MM-488
             mDbCommand.Prepare()
           End If
           mDbReader = mDbCommand.ExecuteReader
@@ -452,7 +449,7 @@ Partial Public Class OdbcDatabase
         Case "24TIME"
           sReturnVal = Mid(sDateResult, 12, 2) & ":" & Mid(sDateResult, 15, 2)
         Case "TIME"
-          'PRODUCT-932 time coming back formatted incorrectly
+          'time coming back formatted incorrectly
           sReturnVal = DBFormat(sDateResult, TransTypeFormat.mmFormatDateTimeTime, True)
         Case "TIMETZ"
           If TimeZoneDbHelper.TimeZonesEnabled Then

@@ -77,7 +77,6 @@ Partial Public Class OdbcDatabase
             'don't need transtimestamp here, keeps filling the log with errors when doing the class editors (assign dropdowns)
 
             If Not moParent.AppLoading Then
-               'December 3, 2008 three other jira issues (!DB-111, DB-117 and DB-118) linked with ! DB-70 can be resolved. 
                'As per client, those masters are not in use and don't have timestamp column. Without timestamp column, new code will cohere those masters to reload on every call and then timestamp table column will hit exponentially and slowly.
 
                'system would come to function RefreshMasterLists when sTableType is ML_NOW which is called at the successful retval of function UpdateTimeStamp.

@@ -46,7 +46,7 @@ Partial Public Class OdbcDatabase
 
     Private mobjLock As Object = New Object()
 
-    ' Constants for Crypto functions - XTR-41
+    ' Constants for Crypto functions
     Private Const mmAssignedKeys As Short = 100
     Private masAssignedKeys(mmAssignedKeys) As String
     Private miLastKeyPosition As Short

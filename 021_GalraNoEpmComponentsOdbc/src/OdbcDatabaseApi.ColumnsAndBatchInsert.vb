@@ -365,12 +365,12 @@ Partial Public Class OdbcDatabaseApi
 		'Build the proper string
 		sListBoxVals = sColumn & " IN ("
 		
-		'HTD #69834 - use ucase and call typename on oCtrl
+		'use ucase and call typename on oCtrl
 		Select Case UCase(TypeName(oCtrl))
 			Case "SSCOMBOBOXEX", "AXSSCOMBOBOXEX", "NGEPMCCOMBOEX"
 				'Loop that constructs the sListBoxVals variable from all entries in the codes that exist inMultiselect
                 For iIndex = 0 To oCtrl.ListItems.Count - 1
-					'HTD #69834 - check for zero entries from the beginning in multi select - do not process it.
+					'check for zero entries from the beginning in multi select - do not process it.
                     If oCtrl.ListItems.Item(iIndex).Text <> "All" Then
                         If oCtrl.ListItems.Item(iIndex).Selected Then
                             '61870 - do not return if the column value is "SELF" even if ListBox item has "Selected" True

@@ -60,7 +60,6 @@ Partial Public Class OdbcDatabaseApi
 		'''' PROCESS.
 		' THIS IS ODBC VERSION.
 
-		'''' START DMS CHANGE - HLP-2364
 
 		' SQLServer and Sybase allow single quotes around datapart name
 
@@ -74,7 +73,6 @@ Partial Public Class OdbcDatabaseApi
 		' unquoted.
 		sResult = "datediff(" & sDatePart & "," & sStartDate & "," & sEndDate & ")"
 
-		'''' END DMS CHANGE - HLP-2364
 
 ProcExit:
 
@@ -135,7 +133,6 @@ ProcError:
 			sResult = "dateadd(" & sDatePart & "," & CStr(iNum) & "," & sDate & ")"
 		End If
 
-		'''' END DMS CHANGE - HLP-3197
 
 ProcExit:
 
@@ -195,7 +192,6 @@ ProcError:
 
 		End If
 
-		'''' END DMS CHANGE - HLP-3197
 
 ProcExit:
 
@@ -433,7 +429,6 @@ ProcExit:
 		'''' PROCESS.
 		' THIS IS ODBC VERSION.
 
-		'''' START DMS CHANGE - HLP-2364
 		Dim sDateFunction As String
 
 		If _dbms = DBMSList.ngOracle Then
@@ -458,7 +453,6 @@ ProcExit:
 			sResult = "DATEPART(" & sDatePart & "," & sDate & ")"
 
 		End If
-		'''' END DMS CHANGE - HLP-2364
 
 ProcExit:
 
@@ -592,7 +586,6 @@ ProcError:
 
 		'''' PROCESS.
 
-		'''' START WAL-100
 
 		sRowTimestamp = DBGetCodeFileDesc( _
 			"mf_" & sImageTable & ",row_timestamp," & sKeyColName, _
@@ -621,7 +614,6 @@ ProcError:
 		' The key is the id followed by the row timestamp, so a changed row_timestamp produces a
 		' new key and earlier cached copies are not matched.
 		sResult = sImageId & sVal
-		'''' END WAL-100
 		On Error GoTo 0
 
 ProcExit:
