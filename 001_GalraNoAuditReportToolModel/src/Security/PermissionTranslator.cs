@@ -115,14 +115,14 @@ namespace GalraNo.AuditReportTool.Model.Security
                     {
                         // System positions start at sequence 1; for example, position 413 gives
                         // 413 / 250 + 1 = 2.
-                        return position / 250 + 1;
+                        return position / PermissionConstants.TOKEN_STRING_SIZE + 1;
                     }
                 case PermissionCategory.Document:
                 case PermissionCategory.Template:
                     {
                         // Document and Template positions share the sequences starting at 5;
                         // position 300 gives 6.
-                        return position / 250 + 5;
+                        return position / PermissionConstants.TOKEN_STRING_SIZE + 5;
                     }
 
                 default:
@@ -135,7 +135,7 @@ namespace GalraNo.AuditReportTool.Model.Security
         private int GetIndex(int position)
         {
             // The character index within a token; for example, position 413 gives 163.
-            return position % 250;
+            return position % PermissionConstants.TOKEN_STRING_SIZE;
         }
 
         public AccessLevel TranslateTokens(int position, IEnumerable<string> securityTokens)
@@ -148,7 +148,7 @@ namespace GalraNo.AuditReportTool.Model.Security
         {
             // Each character minus 64 is a flag value: '@' is 0 and 'A' is 1. The flags from all
             // tokens are OR-ed together. Each token must be longer than index.
-            return tokens.Select(st => st[index]).Aggregate(AccessLevel.None, (current, token) => current | (AccessLevel)(token - 64));
+            return tokens.Select(st => st[index]).Aggregate(AccessLevel.None, (current, token) => current | (AccessLevel)(token - PermissionConstants.NO_PERMISSION_TOKEN));
         }
     }
 }
