@@ -49,7 +49,7 @@ namespace GalraNo.AuditReportTool.Model.Helpers
             {
                 object value = propertyInfo.GetValue(data);
                 Type rawType = GetRawType(propertyInfo.PropertyType);
-                object defaultValue = GetDefaultValue(rawType) ?? ((object)string.Empty);
+                object defaultValue = GetDefaultValue(rawType) ?? string.Empty;
                 if ((m_ValidTrailTypes.Contains(rawType) || (rawType.BaseType != null && rawType.BaseType.Name == "Enum")) && value != null && (value.ToString() != defaultValue.ToString() || !omitIfNoValue.Contains(GetRawType(rawType))))
                 {
                     list.Add(new DataTrail(string.Empty, propertyInfo.Name, string.Empty, value.ToString(), string.Empty));
