@@ -262,10 +262,10 @@ namespace GalraNo.AuditReportTool.DataAccess.MemorizedReport
                         report.ModifiedDate = Convert.ToDateTime(dataRow["modify_timestamp"]);
                         // A NULL last-run user becomes 0, not null, so callers see 0 both for
                         // "never run" and for a zero user id.
-                        report.LastRunBy = dataRow["last_run_by_user_id"].Equals(DBNull.Value) ? 0 : (int?)Convert.ToInt32(dataRow["last_run_by_user_id"]);
+                        report.LastRunBy = dataRow["last_run_by_user_id"].Equals(DBNull.Value) ? 0 : Convert.ToInt32(dataRow["last_run_by_user_id"]);
                         // A NULL last-run timestamp becomes default(DateTime), not null, in the
                         // same way as the user id above.
-                        report.LastRunOn = dataRow["last_run_by_timestamp"].Equals(DBNull.Value) ? default(DateTime) : (DateTime?)Convert.ToDateTime(dataRow["last_run_by_timestamp"]);
+                        report.LastRunOn = dataRow["last_run_by_timestamp"].Equals(DBNull.Value) ? default(DateTime) : Convert.ToDateTime(dataRow["last_run_by_timestamp"]);
                         report.Filter = filter;
                         result.Add(report);
                     }
