@@ -30,8 +30,7 @@ namespace GalraNo.Shared.Core.Email
         {
             if (!Collection.ContainsKey(type))
             {
-                IEmailService mailKitEmailService = new MailKitEmailService();
-                return mailKitEmailService;
+                return new MailKitEmailService();
             }
 
             return Collection[type];
