@@ -14,8 +14,7 @@ namespace GalraNo.AuditReportTool.Model.Helpers
         public static string GetJsonPropertyValue(string jsonString, string property)
         {
             var jsonObject = JObject.Parse(jsonString);
-            string value = jsonObject[property].Value<string>();
-            return value;
+            return jsonObject[property].Value<string>();
         }
     }
 }
