@@ -73,8 +73,6 @@ namespace GalraNo.DataAccess.EPM.MISC
             // -1 means no person id or the portal is not configured. 0 from GetEnrollmentStatus
             // means no undeleted enrollment row. Callers need to tell these apart.
             int iEnrollmentStatus = -1;
-            string strSQL = string.Empty;
-            List<SmartParam> oParams = new List<SmartParam>();
             try
             {
                 if (string.IsNullOrWhiteSpace(person_id))
@@ -146,8 +144,6 @@ namespace GalraNo.DataAccess.EPM.MISC
         {
             string serverLastLoginDatetime = string.Empty;
             string localLastLoginDatetime = string.Empty;
-            string strSQL = string.Empty;
-            List<SmartParam> oParams = new List<SmartParam>();
             try
             {
                 // This returns an empty string without a query when the id is blank or whitespace.
