@@ -368,8 +368,7 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
         }
 
         /// <summary>
-        /// Takes no parameters, so one cache entry serves every enterprise and practice. The local
-        /// names mention system settings, but the commands come from the Epm SQL.
+        /// Takes no parameters, so one cache entry serves every enterprise and practice.
         /// </summary>
         private List<Option> GetEpmUserOptions()
         {
@@ -382,13 +381,13 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
             // A fixed key with no id suffix: this data is global to the system.
             const string key = "EpmUserOptions";
 
-            var systemSettingsCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, null);
-            var systemSettingsInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, null);
+            var epmUserOptionCommand = m_DataDeltaProvider.BuildCommand(optionSql.Query, null);
+            var epmUserInvalidateCommand = m_DataDeltaProvider.BuildCommand(optionSql.InvalidateQuery, null);
             m_DataDeltaProvider.RegisterCacheableData(new CacheableData
             {
                 Key = key,
-                CreateLoadDataCommand = systemSettingsCommand,
-                CreateCacheInvalidateCommand = systemSettingsInvalidateCommand,
+                CreateLoadDataCommand = epmUserOptionCommand,
+                CreateCacheInvalidateCommand = epmUserInvalidateCommand,
                 Converter = new OptionSqlReaderConverter(),
                 ReturnType = typeof(Option),
             });
