@@ -48,18 +48,15 @@ namespace GalraNo.AuditReportTool.DataAccess.Extensions
             return query.Where(m => orderIds.Contains(m.order_num));
         }
 
-        /// <summary>
-        /// Despite the parameter name, the values are compared against enterprise_id.
-        /// </summary>
-        public static IQueryable<TSource> WithEnterpriseIds<TSource>(this IQueryable<TSource> query, string[] practiceIds) where TSource : class, IEnterprise
+        public static IQueryable<TSource> WithEnterpriseIds<TSource>(this IQueryable<TSource> query, string[] enterpriseIds) where TSource : class, IEnterprise
         {
-            if(practiceIds == null)
+            if(enterpriseIds == null)
             {
                 // A null list becomes empty, so the query yields no rows instead of failing on
                 // null.
-                practiceIds = new string[0];
+                enterpriseIds = new string[0];
             }
-            return query.Where(a => practiceIds.Any(id => id == a.enterprise_id));
+            return query.Where(a => enterpriseIds.Any(id => id == a.enterprise_id));
         }
     }
 }
