@@ -25,8 +25,8 @@ namespace GalraNo.AuditReportTool.DataAccess.Repositories
 			return
 				(from psh in m_Context.PaqSignoffHistories
 					join pme in m_Context.ProviderMasterEntries on psh.provider_id equals pme.provider_id into
-						pshGrouping
-					from pme in pshGrouping.DefaultIfEmpty()
+						pmeGrouping
+					from pme in pmeGrouping.DefaultIfEmpty()
 					select new PaqSignoffHistoryDto()
 					{
 						unique_id = psh.unique_id,
