@@ -20,24 +20,24 @@ namespace GalraNo.AuditReportTool.Model.Converters
 
             while (reader.Read())
             {
-                LoginDefaultsDto newMemo;
+                LoginDefaultsDto loginDefaults;
 
                 if (reader["item_value"] == DBNull.Value)
                 {
-                    newMemo = new LoginDefaultsDto();
+                    loginDefaults = new LoginDefaultsDto();
                 }
                 else
                 {
-                    newMemo = JsonConvert.DeserializeObject<LoginDefaultsDto>(reader["item_value"].ToString());
+                    loginDefaults = JsonConvert.DeserializeObject<LoginDefaultsDto>(reader["item_value"].ToString());
                 }
                 // Direct casts throw if any of these columns is DBNull or of another type.
-                newMemo.user_id = (int)reader["user_id"];
-                newMemo.created_by = (int)reader["created_by"];
-                newMemo.create_timestamp = (DateTime)reader["create_timestamp"];
-                newMemo.modified_by = (int)reader["modified_by"];
-                newMemo.modify_timestamp = (DateTime)reader["modify_timestamp"];
+                loginDefaults.user_id = (int)reader["user_id"];
+                loginDefaults.created_by = (int)reader["created_by"];
+                loginDefaults.create_timestamp = (DateTime)reader["create_timestamp"];
+                loginDefaults.modified_by = (int)reader["modified_by"];
+                loginDefaults.modify_timestamp = (DateTime)reader["modify_timestamp"];
 
-                objects.Add(newMemo);
+                objects.Add(loginDefaults);
             }
 
             return objects;
