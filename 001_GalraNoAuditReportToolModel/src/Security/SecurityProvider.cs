@@ -13,9 +13,9 @@ namespace GalraNo.AuditReportTool.Model.Security
     {
         private readonly Context.IRequestContext m_RequestContext;
 
-        public SecurityProvider(Context.IRequestContext requextContext)
+        public SecurityProvider(Context.IRequestContext requestContext)
         {
-            m_RequestContext = requextContext;
+            m_RequestContext = requestContext;
         }
 
         public void AuthorizeUserAccess(SecurityLevels.Permission component, AccessLevel accessLevel, string exceptionMessage)
