@@ -152,7 +152,6 @@ Partial Public Class MITAREXApp
         With matCache(17)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
-            'TFS3262
             If mcMisc.PracticeID <> Nothing Then
                 ' The practice and user conditions sit in the left join, so a schedulable location
                 ' with no preference row for the user still appears. Its ulp columns come back
@@ -160,7 +159,6 @@ Partial Public Class MITAREXApp
                 .sTable = "location_mstr l left join user_location_preferences ulp on ulp.practice_id = '" & mcMisc.PracticeID & "' and ulp.location_id = l.location_id and ulp.user_id = " & mcMisc.User & "AND (ulp.delete_ind IS NULL OR ulp.delete_ind <> 'Y') " &
                             "join practice_location_xref lpx on lpx.practice_id = '" & mcMisc.PracticeID & "' AND lpx.location_id = l.location_id "
                 .sWhere = "where l.location_schedulable_ind='Y' and (l.delete_ind IS NULL OR l.delete_ind <> 'Y') "
-                'END TFS3262
             Else
                 ' sTable is not assigned in this branch and keeps its previous value. The clause
                 ' must fit whatever table list the entry already holds.
@@ -502,7 +500,7 @@ Partial Public Class MITAREXApp
                         End If
                     Next lRow
 
-                Case CacheMode.mmCacheModeTranCodeMstr6  'TFS3262
+                Case CacheMode.mmCacheModeTranCodeMstr6
                     iValueColumns = 5
                     ReDim asCacheData(iValueColumns, lRows)
 
@@ -536,7 +534,6 @@ Partial Public Class MITAREXApp
                                 asCacheData(4, lCurrentRow) = matCache(12).asRaw(8, lRow)
                             End If
                         End If
-                        'END TFS3262
                     Next lRow
             End Select
         End If

@@ -277,7 +277,6 @@ Public Enum PreferenceKeyID
     mmStmtLateFeePercVal = 1331
     mmStmtShowVisitInd = 1332
 
-    'Changes as part of Epm-713
     mmStmtExcludeLastPaymentInd = 1333
     mmEDIAddrUpdate = 1334
     mmStmtShowPracticePhoneInd = 1335
@@ -319,33 +318,21 @@ Public Enum PreferenceKeyID
     'start EPM-4.10
     mmStmtMaxAmt = 1371
     'end EPM-4.10
-    'start EPM-5230
     mmStmtSuppressSSNInd = 1372
     mmIsHeaderOnFirstPageOnly = 1373
     mmIsFooterOnLastPageOnly = 1374
-    'End EPM-5230
 
-    'Start EPM-5887
     mmStmtDunningAgingType = 1375
-    'End EPM-5887
 
-    'start EPM-7014
     mmDisableBarCodeInd = 1376
-    'end EPM-7014
 
-    'start EPM-7014
     mmStmtFontSize = 1377
-    'end EPM-7014
 
-    'start EPM-7014
     mmStmtIncludeBadDebt = 1378
     mmStmtIncludeLineItems = 1379
-    'end EPM-7014
 
-    'Start EPM-7130
     mmAPCStmtEDIUploadInd = 1380
     mmEDIAppointmentReminders = 1381
-    'End EPM-7130
 
 
     mmUDVisit1 = 1401
@@ -869,9 +856,7 @@ Public Enum PreferenceKeyID
     mmReportPracticeTitleDefault = 1984
     'end EPM-4.10
 
-    '>>> Start EPP-6336
     mmBehavioralHealthBillingDefaultLibraryID = 1985
-    '<<< End EPP-6336
 
     'start EPM-4.10
     mmNonCoordinatedSIMLibraryID = 1986
@@ -896,56 +881,38 @@ Public Enum PreferenceKeyID
     mmDisaplyPOP = 1994
 
 
-    '>>> Start EPP-1336
     mmETPartialCredit = 1995
-    '<<< End EPP-1336
     'end EPM-4.10
 
-    '>> Start EPP-1337
     mmPatProcActLockedEncInd = 1996
-    '<< End EPP-1337
 
-    '>>> Start EPP-1372
     mmBillEncDiagsInd = 1997
-    '<<< End EPP-1372
 
-    '>>> Start EPP-1379
     mmForceExistPayerInd = 1998
 
     mmChartHeadofHouseholdInd = 1999
-    '<<< End EPP-1379
 
-    '>>> Start EPP-1361
     mmDiscSourceBalInd = 2000
-    '<<< End EPP-1361
 
-    '>>> Start EPP-2802
     mmDefNoteEditor = 2001
-    '<<< End EPP-2802
 
-    '>>> Start EPP-3110
     mmSessionSettingInd = 2002
 
     mmToolbarCaptionsInd = 2003
-    '>>> Start EPP-3022
     mmVisitDisplayType = 2004
-    '<<< End EPP-3022
 
     mmToolbarToolTipsInd = 2005
 
     mmToolbarBackground = 2006
 
 
-    '>>> Start EPP-5795
     mmAlertsUMShowContinuousInd = 2007
-    '<<< End EPP-5795
 
     '>>> Start EPM-4.10
-    mmFeeTicketPreviewInd = 2008  '<--Start EPP-6140
+    mmFeeTicketPreviewInd = 2008
     mmFeeTicketOptionsInd = 2009
     '<<< End EPM-4.10
 
-    '<--End EPP-6140, Start EPP-9584
     mmApptLookupLimit = 2010
 
     mmAcctLookupLimit = 2011
@@ -970,24 +937,16 @@ Public Enum PreferenceKeyID
     mmMapiLookupInd = 2018
 
     mmWorklogLookupLimit = 2019
-    '<--End EPP-9584
 
-    '<--Start EPP-9682
     mmAdvisorLogonInd = 2020
 
     mmAdvisorChangePracticeInd = 2021
-    '<--End EPP-9682
-    '<--Start EPP-7441
     mmTaskForecolor = 2022
     mmTasksSortCol = 2023
     mmTasksSortOrder = 2024
-    '<-- End EPP-7441
 
-    '<-- Start EPP-9994
     mmMailDefaultOutlookInd = 2025
-    '<-- End EPP-9994
 
-    '<-- Start EPP-9513
     mmICSQuickIndexID = 2026
 
     mmICSUseBarcode = 2027
@@ -997,7 +956,6 @@ Public Enum PreferenceKeyID
     mmTasksRefeshWorklogInd = 2029
 
     mmFormsV2PrefGrp = 2030
-    '<-- End EPP-9513
 
     mmWaitLookupLimit = 2031
 
@@ -1197,12 +1155,10 @@ Public Enum PreferenceKeyID
     mmReqNumOfPmtToBalanceSubBatch = 2160
     mmDisplayPatNotificPref = 2161
     mmDefaultPatNotificPref = 2162
-    'start EPM-7902
     mmChartReqAltphone = 2163
     mmChartReqCellphone = 2164
     mmChartReqEmail = 2165
     mmChartReqSecHmphone = 2166
-    'end EPM-7902
     mmchgAddtlProviderInd = 2167
     mmPreventBadDebt = 2168
     mmCOBAllowedAmtInd = 2169
@@ -1244,25 +1200,19 @@ Public Enum PreferenceKeyID
 
     mmMaxRecordsToDisplay = 2200
     '<--End EPM-4.25
-    '<--Start EPM-6127
     mmVisitOrderingInd = 2201
 
     mmDisplayChargeOrderingProvider = 2202
-    '<--End EPM-6127
-    '<--Start EPM-6356
     mmChartCurrentGenderRequired = 2203
 
     mmDefBirthSexToCurrentGender = 2204
-    '<--End EPM-6356
     '<--Start EPM-4.30
     mmERADupeChkInd = 2205
     '<--Start EPM-4.31
     mmPatPayUnappPostInd = 2206
     '<--Start EPM-4.35
     mmPatPayEncPostInd = 2207
-    '>>> Start EPP-6336
     mmInstitutionalBillingLibraryId = 2208
-    '<<< End EPP-6336
     mmIFBP = 2209
     mmIfbpUser = 2210
     mmIfbpKioskLoc = 2211
@@ -1270,9 +1220,7 @@ Public Enum PreferenceKeyID
     mmCCBHCBillingInd = 2212
     '<--End EPM-4.40
 
-    '>>> Start EPP-1311
     mmHistoryDMCorrectionPay = 2213
-    '<<< End EPP-1311
 
     mmRequirePatNotificPref = 2214
 
@@ -1309,7 +1257,6 @@ Public Enum PreferenceKeyID
 
 
     '<--End EPM-4.40
-    'Start EPP-2672
     mmWLMgrDisplayFinClass = 7001
     ''' <summary>
     ''' Worklist keys run 7001 to 7091 with no gaps.
@@ -1411,9 +1358,7 @@ Public Enum PreferenceKeyID
     mmwklgNonRealTimeEncCharges = 7089
     mmwklgNonRealTimePracticeID = 7090
     mmwklgNonRealTimePracticeName = 7091
-    'End EPP-2672
 
-    '<--Start EPP-3807
     '---- Scheduling and Check-In Preferences----
     mmASUpdateMinutes = 3001
     mmASStartTab = 3002
@@ -1461,18 +1406,16 @@ Public Enum PreferenceKeyID
     mmASDisplayWorkflowStatusColorInd = 3036
     mmASDisplayEventColorInd = 3037
 
-    'EPP-9260
     mmASRefreshApptLookupInd = 3038
     mmASDisplaySexIconInd = 3039
-    'EPP-3807
 
-    'Start EPP-7432-'check-In Options'
+    'check-In Options
     mmASCheckInApptKept = 5001
     mmASCheckInCreateVisit = 5002
     mmASCheckInPrintFeeTicket = 5003
     mmASCheckInPrintFormLabel = 5004
 
-    'Start EPP-8183-'Check-OutOptions'
+    'Check-OutOptions
     mmASCheckOutApptKept = 5005
     ''' <summary>
     ''' Each of the first four check-out keys is 4 above the check-in key of the same name, so
@@ -1483,7 +1426,6 @@ Public Enum PreferenceKeyID
     mmASCheckOutPrintFormLabel = 5008
     mmASCheckOutNewTransaction = 5009
 
-    'Start EPM-5354
     mmApptDateInd = 6001
     mmApptTimeInd = 6002
     mmApptEventDescInd = 6003
@@ -1578,14 +1520,11 @@ Public Enum PreferenceKeyID
     mmUDSIHSEligibilityStatus = 6081
     mmUDSTribalClassification = 6082
     mmUDSDecendancy = 6083
-    mmWorkflowStatusInd = 6084  '<--end EPM-5354
-    'Start EPM-5879
+    mmWorkflowStatusInd = 6084
     mmEligRefCopayInd = 6085
 
-    'Start Epm-6036 and Epm-2543
     mmPatPortalEnrollStatus = 6086
 
-    '<--Start EPP-2828
     mmApplyTaxByLineInd = 8001
     mmChgTaxRateInd = 8002
     mmChgTaxRateLibraryID = 8003
@@ -1595,5 +1534,4 @@ Public Enum PreferenceKeyID
     mmSumTaxByLine = 8007
     mmRollUpTax = 8008
     mmTxtRollUpTax = 8009
-    '<--End EPP-2828
 End Enum
