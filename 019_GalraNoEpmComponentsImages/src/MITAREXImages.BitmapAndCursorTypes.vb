@@ -43,7 +43,7 @@ Partial Public Class MITAREXImages
         Allergy
         Drug
         Diag
-        Immun '1855540
+        Immun
         ListWoman
         WorldTiny
         Tag
@@ -52,14 +52,14 @@ Partial Public Class MITAREXImages
         VisitTiny
         Leaf
         ListAlert
-        ListHide16 '1586757
+        ListHide16
         LogonSplashA
-        ListCoManaged '1990802
+        ListCoManaged
         ListHistory
         ListDollar
         ListUnapplied
         ListWaitList '543
-        ListAppt '1624921
+        ListAppt
         Up
         Down
         Unchecked
@@ -69,8 +69,8 @@ Partial Public Class MITAREXImages
         WindowBMP
         FileGIF
         FileJPG
-        FileWord '1488791
-        FileWordTemplate '1488791
+        FileWord
+        FileWordTemplate
         FileWMF
         FileLEAD
         FileText
@@ -83,11 +83,11 @@ Partial Public Class MITAREXImages
         ListChain
         ListPriorityTitle
         InsCards
-        ListEmpty '1866758
+        ListEmpty
         PatNotes
         DisclaimerCheckedHiRes
         PatName
-        ListHighPriority ' 895443
+        ListHighPriority
         FactoryList
         Claim = 156
         Alarm
@@ -115,7 +115,7 @@ Partial Public Class MITAREXImages
 		LogonCancelUpHigh = 176
 		LogonSignonHigh = 177
 		LogonSignonDownHigh = 178
-		LogonSignonUpHigh = 179 '17753 Rename image since HIGH and LOW res images are same for some buttons.
+		LogonSignonUpHigh = 179 'Rename image since HIGH and LOW res images are same for some buttons.
 		LogonSplashB = 180
 		LogonCancel = 181
 		LogonCancelDown = 182
@@ -139,7 +139,7 @@ Partial Public Class MITAREXImages
         SirenB
         SirenA
         AboutInfoUpB
-        ListInactive '2257006
+        ListInactive
         WoodA = 201
         WoodB = 202
         AccountB = 203
@@ -162,7 +162,6 @@ Partial Public Class MITAREXImages
 
         'TaskBackground256 and TaskBackground are moved from 216,217 to 390,392 respectively to accommodate the changes
 
-		'#17668 Changing numbers
 		TaskBackground256 = 390
 		TaskBackground = 392
 		''' <summary>
@@ -177,7 +176,6 @@ Partial Public Class MITAREXImages
 		ViewBarActive = 224
 		[Event] = 225
 
-        '#We10489
 		AboutWebHilightB = 226
 
         VitalHeight = 227
@@ -194,14 +192,13 @@ Partial Public Class MITAREXImages
 		AboutInfoDownA = 238
 		MailOpenFolder = 239
 
-		'#13879
 		'239 was a duplicate.
 		PlanetTiny = 240
 		ListDataField = 241
 
 		ListFeeTicket = 242
 		ListSystem = 243
-		ListData = 245 '1586784
+		ListData = 245
 
 		WhoWhenCloseRegA = 246
 		WhoWhenCloseRegB = 247
@@ -256,7 +253,7 @@ Partial Public Class MITAREXImages
 		DisclaimerMainLoRes = 283
 		LogonLDAPWithoutEntPrac = 284
 		DisclaimerMainHiRes = 284
-		NewLogonCircleTitleDasboardImportExport = 285 '#22972
+		NewLogonCircleTitleDasboardImportExport = 285
 		DisclaimerOKRegHiRes = 286
 		DisclaimerOKPushLoRes = 287
 		DisclaimerOKPushHiRes = 288
@@ -269,7 +266,7 @@ Partial Public Class MITAREXImages
 		DisclaimerCancelFlyLoRes = 295
 		DisclaimerCancelFlyHiRes = 296
 
-		Splash = 328 'GALRANO-36502 EPM Crash investigation
+		Splash = 328 'EPM Crash investigation
 		SplashLowRes = 329
 
 		ListInternetMail = 330
@@ -321,7 +318,7 @@ Partial Public Class MITAREXImages
 		LogonGalraNoLoRes = 364  'New Logon Press New Button - GalraNo Logo
 		LogonGalraNoHiRes = 366  'New Logon Press New Button - GalraNo Logo
 
-		'#12154 <-- Updated images affected (Changes to UC layout) Bug Created (12330)
+		'Updated images affected (Changes to UC layout)
 		LogonButton0RegLoRes = 367
 		LogonButton0RegHiRes = 368
 		LogonButton0PushLoRes = 369
@@ -421,7 +418,6 @@ Partial Public Class MITAREXImages
 
         CategoryImages = 450
 
-		'#16103
 		SirenSmall = 451   'Place holder
 		EnterpriseChart = 453  'Place holder
 		ListEntChart = 454  'Place holder
@@ -440,13 +436,12 @@ Partial Public Class MITAREXImages
 		NewLogonButton0RegHiRes = 467
 		NewLogonButtonBackRegHiRes = 468
 		NewLogonButtonEraseRegHiRes = 469
-        'Show "WITH PIN" <<<<<requirement:568
+        'Show "WITH PIN"
 		NewLogonEmrHiResWithPIN = 470
 		ListERAEOB = 471
 
-		'10433
-		ApptBinder = 472   'Place holder - Temp Image for Task 10431 - APPT BINDER
-        PatientBalance = 473   'Place holder - Temp Image for Task 10432 - Patient Balance
+		ApptBinder = 472   'Place holder - Temp Image - APPT BINDER
+        PatientBalance = 473   'Place holder - Temp Image - Patient Balance
         NewLogonEpmHiResWithPIN = 474
 		NewLogonButtonCancelFlyHiResWithPIN = 475
 		NewLogonButtonOKFlyHiResWithPIN = 476
@@ -466,7 +461,7 @@ Partial Public Class MITAREXImages
 		NewLogonEpmHiResWithoutPIN = 490
 		NewLogonEmrHiResWithoutPIN = 491
         'Added for Changes to Logon Screen for Moving OCX to EXE
-        IntrfcGroup = 492                                   '#20022 New Interface Group Image for Logon Combo Box drop down
+        IntrfcGroup = 492                                   'New Interface Group Image for Logon Combo Box drop down
         DashboardButton = 666
 		NotePadWithTitle = 667
         NotePadNoTitle = 668
@@ -476,7 +471,6 @@ Partial Public Class MITAREXImages
         NewLogonICSHiResWithoutPIN = 672
         NewLogonGalraNoWithoutPIN = 673
         NewLogonCircleTitleICS = 674
-        'DI-25903
         AppLauncherCloseReg = 675
         AppLauncherCloseFly = 676
         AboutDash = 677
@@ -485,7 +479,6 @@ Partial Public Class MITAREXImages
         NewLoginOptik = 680
         NewLoginRptSrv = 681
         NewLoginSysAdmin = 682
-        'GALRANO-30301
         NewLoginTempEdit = 683
         NewLoginTempImpExp = 684
         NewLogonCircleTitleDasboard = 685  'High res no PIN
@@ -496,7 +489,6 @@ Partial Public Class MITAREXImages
 		ChargeEntryDiscountsBanner = 689
 		ChargeEntryPendingApprovalBanner = 690
 
-        'GALRANO-31078
         NewLogonTitleEDR = 691
         AnesConAuditProcessOverride = 692
         TransparentCheck = 693
@@ -505,7 +497,6 @@ Partial Public Class MITAREXImages
         EncounterBadDebtZeroBalanceSmall = 696
         Warning = 697
         Warningsmall = 698
-        'GALRANO-34331
         Info = 700
 		'Added for Patient Data Integration Console
 		NewLoginPatientSync = 701

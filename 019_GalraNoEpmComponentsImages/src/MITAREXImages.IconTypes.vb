@@ -601,9 +601,9 @@ Partial Public Class MITAREXImages
 
         RetailPriceFormula = 819
         MFLabelProducts = 820
-        PatientInsEncounter = 821 '// PHSB_76488
-        PatientInsEncounterEnabled = 822 '// PHSB_76488
-        PatientInsEncounterDisabled = 823 '// PHSB_76488
+        PatientInsEncounter = 821
+        PatientInsEncounterEnabled = 822
+        PatientInsEncounterDisabled = 823
         CaseContact = 825
 
         RiskAdjustedDiagnosis = 826
@@ -618,7 +618,6 @@ Partial Public Class MITAREXImages
         BudgetStmtMessages = 844
         BudgetStmtLibrary = 845
 
-        'POD 7025 BEGIN
         BtnSave = 849
         BtnPrint = 850
         BtnRefresh = 851
@@ -662,7 +661,6 @@ Partial Public Class MITAREXImages
         BtnSQL = 889
         BtnStoredProcedure = 890
         BtnStatements = 891
-        'POD 7025 END
 
         BtnICSSelect = 892
         BtnICSArrow = 893
@@ -690,8 +688,8 @@ Partial Public Class MITAREXImages
         BtnEncStatus = 914
         BtnPendingCharges = 915
         BtnPSA = 916
-        Cogs = 917 'POD 7025
-        ApptDetail = 918 'Epm 20838
+        Cogs = 917
+        ApptDetail = 918
         BtnLetterType = 930
         BtnTaskStatus = 931
         BtnClaimMedia = 932
@@ -701,7 +699,7 @@ Partial Public Class MITAREXImages
         ''' BankCheck (934) is declared after DashboardSecure (935). As elsewhere in this enum,
         ''' declaration order carries no meaning.
         ''' </summary>
-        BankCheck = 934 'MMG-2170
+        BankCheck = 934
 
         ICSDITSTransfer16 = 937
         ICSDITSTransfer32 = 938
@@ -715,7 +713,7 @@ Partial Public Class MITAREXImages
         MultiGroupLocationDisabled = 964
         WebCamera = 965
 
-        ApptCancel = 966 'Epm-20852 below images are used in Charge/discount for appointments are used with color
+        ApptCancel = 966 'below images are used in Charge/discount for appointments are used with color
         ApptConfirm = 967
         ICSBarcode = 968
         ICSRedFolder = 970
@@ -749,7 +747,7 @@ Partial Public Class MITAREXImages
         PricingRegion = 995
         PerformingEntity = 996
 
-        'Labs Order 129046 BEGIN
+        'Labs Order BEGIN
         DiscountEnabled = 997
         DiscountDisabled = 998
         RecurringRentalEnabled = 999
@@ -757,13 +755,13 @@ Partial Public Class MITAREXImages
         CMNEnabled = 1001
         CMNDisabled = 1002
         SpecimenCharges = 1003
-        NDC = 1004 ' PRB0044997
-        NDCsmallDisabled = 1005 ' PRB0044997
-        NDCsmallEnabled = 1006 ' PRB0044997
-        EncounterRecalc = 1007 ' PRB0045099
-        LBNonCoordinated = 1008 ' PRB0044492
-        LBBHBilling = 1009 ' PRB0045160
-        'Labs Order 129046 END
+        NDC = 1004
+        NDCsmallDisabled = 1005
+        NDCsmallEnabled = 1006
+        EncounterRecalc = 1007
+        LBNonCoordinated = 1008
+        LBBHBilling = 1009
+        'Labs Order END
 
         EntWorklogIcon = 1019
         SmallEntWorklogIcon = 1020
@@ -772,7 +770,7 @@ Partial Public Class MITAREXImages
         Talk = 1023
         Voice = 1024
 
-        LBCSC = 1026 ' PRB0046134
+        LBCSC = 1026
 
         ApptPatientNotEnrolledStsIcon = 1027
         ApptPatientPendingStsIcon = 1028
@@ -960,20 +958,16 @@ Partial Public Class MITAREXImages
         BrowserIcon = 1039
         ViaTrackIcon = 1040
         BBPForEpmToolbar = 1044
-        '(End EPM 25210
-        ' BEGIN EPM_26906
         NextPenIcon = 1045
         NextPenPrintIcon = 1046
-        ' END EPM_26906
-        ' XPI EPM_28668 - RTS Manager Icon: RTSMANAGER.ICO for Insight Xpress only (2-11-2014)
+        ' RTS Manager Icon: RTSMANAGER.ICO for Insight Xpress only (2-11-2014)
         RTSManagerIcon = 1047
-        ' XPI EPM_28668 END
         RaceCatMapping = 1048
         EthnicityCatMapping = 1049
         TestResults = 1050
         TestResultsPopup = 1051
         RequiredTabSmall = 1052
-        InstitutionalBillingIcon = 1053 'EPM-31732
+        InstitutionalBillingIcon = 1053
         ''' <summary>
         ''' Diagnosis5 through Diagnosis12 run from 1054 to 1061, while Diagnosis1 through
         ''' Diagnosis4 are 452 to 455. Counting forward from Diagnosis1 reaches only Diagnosis4:
@@ -1004,9 +998,9 @@ Partial Public Class MITAREXImages
         PatientEnrollCompletedIcon = 1076
         PatientDeactivatedIcon = 1077
         EPCForEpmToolbar = 1078
-        PatientAccountDeletedIcon = 1079 'EPM_38758 
-        PatientDeclinedDeferredIcon = 1080 'EPM_38758 
-        WaystarIcon = 1081 ' EPM-39456
+        PatientAccountDeletedIcon = 1079
+        PatientDeclinedDeferredIcon = 1080
+        WaystarIcon = 1081
         Xls_Icon = 1082 ' next free number: the image is not in the tree
     End Enum
 
