@@ -169,7 +169,7 @@ Exit_Function:
 
                     End With
                 ElseIf TypeOf ctrl Is MITAREXComboEx Then
-                    'BT-1406 - fix general look of comboboxes
+                    'fix general look of comboboxes
                     With CType(ctrl, MITAREXComboEx)
 
                         .BackColor = SystemColors.Window
@@ -307,7 +307,7 @@ ctrlDone:
                         ctrl.Enabled = False
                         ctrl.ForeColor = System.Drawing.Color.Black
                 End Select
-                'BT-333 -- Don't continue to recurse controls
+                'Don't continue to recurse controls
                 If TypeOf ctrl Is UI.TALBETRAHelp Then
                 ElseIf TypeOf ctrl Is UI.MITAREXComboEx Then
                 Else

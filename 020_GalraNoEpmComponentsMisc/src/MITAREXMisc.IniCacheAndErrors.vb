@@ -366,7 +366,7 @@ Partial Public Class MITAREXMisc
         ' Number and description come from the global Err rather than oErr, so Err must still hold
         ' the error when this is called. Help context, help file and source come from oErr.
         mlErrorNumber = Err.Number
-        'Bug 8956 Concatinated the store of the error parameters
+        'Concatinated the store of the error parameters
         msErrorSource = oErr.Source & " [from " & sCaller & "." & sRoutine & "]"
 
         Dim sMessage As String = String.Empty
@@ -418,7 +418,7 @@ Partial Public Class MITAREXMisc
         ShowMessageBox(sbDetailError.ToString, MsgBoxStyle.Critical, "")
     End Sub
 
-    'TFS#3221 Raise Exception from Provider Dll
+    'Raise Exception from Provider Dll
     Public Sub MMErrorMsgAndReRaise(ex As Exception)
         ' The error is always shown and logged; it is rethrown only in silent mode. Throw ex
         ' restarts the stack trace here, but the logged ex.ToString() still holds the original
@@ -441,7 +441,7 @@ Partial Public Class MITAREXMisc
         '                 sCaller  -  Descriptive string for calling DLL object name
         '                 sRoutine  -  Routine or Function name within the calling DLL
         'Wrapper Outputs:   None
-        Dim sMessage As String    'IT Issue Number 1910
+        Dim sMessage As String
 
         'Store the current ERR data in a public location
         msErrorDescription = sErrDescription

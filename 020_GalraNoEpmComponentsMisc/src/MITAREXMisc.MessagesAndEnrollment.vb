@@ -10,7 +10,6 @@ Partial Public Class MITAREXMisc
 
 #Region "Local Variables"
 
-    'Task #122913
 
 #End Region
 
@@ -419,7 +418,6 @@ Partial Public Class MITAREXMisc
         Return oMISC.GetPPEnrollmentStatus(msPersonID)
 
     End Function
-    'Task #122913
     Function GetUniversalPreference(ByVal uniPref As UniversalPreferenceKeyID) As Boolean
         Try
             ' Built once with the parameterless constructor, unlike the other data access objects
@@ -443,7 +441,6 @@ Partial Public Class MITAREXMisc
             MMErrorMsg(Err, TypeName(Me), "GetUniversalPreference")
         End Try
     End Function
-    'Task #139843
     Public Sub ClearUniversalPreference()
         ' Forces the next BenefitInfo request to read the database.
         nbUniPrefBenefitInfo = Nothing
