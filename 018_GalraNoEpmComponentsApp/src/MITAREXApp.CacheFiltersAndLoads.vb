@@ -26,72 +26,72 @@ Partial Public Class MITAREXApp
 
         ' Entries 1 to 9, 19, 22, 23, 24 and 26 share this practice-only filter. ResetCache resets
         ' exactly this group under mmCacheIDPracMstrPrefs.
-        With matCache(1)
+        With matCache(CacheIndex.PRACTICE_MSTR)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
         End With
-        With matCache(2)
+        With matCache(CacheIndex.PRACTICE_MSTR_AS)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
         End With
-        With matCache(23)
+        With matCache(CacheIndex.PRACTICE_MSTR_AS2)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
         End With
-        With matCache(3)
+        With matCache(CacheIndex.PRACTICE_MSTR_ENTERPRISE)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
         End With
-        With matCache(4)
+        With matCache(CacheIndex.PRACTICE_FORMSTMT)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
         End With
-        With matCache(5)
+        With matCache(CacheIndex.PRACTICE_UD)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
         End With
-        With matCache(6)
+        With matCache(CacheIndex.PRACTICE_ALERTS)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
         End With
-        With matCache(7)
+        With matCache(CacheIndex.PRACTICE_TASKS)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
         End With
-        With matCache(8)
+        With matCache(CacheIndex.PRACTICE_DEFAULTS)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
         End With
-        With matCache(9)
+        With matCache(CacheIndex.PRACTICE_MISC)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
         End With
-        With matCache(19)
+        With matCache(CacheIndex.PRACTICE_MISC2)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
         End With
-        With matCache(22)
+        With matCache(CacheIndex.PRACTICE_MISC5)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
         End With
-        With matCache(26)
+        With matCache(CacheIndex.PRACTICE_MISC6)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
         End With
-        With matCache(24)
+        With matCache(CacheIndex.PRACTICE_TAX)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "'"
@@ -99,37 +99,37 @@ Partial Public Class MITAREXApp
 
         ' Entries 10, 27 and 21 filter on user only. ResetCache resets 27 separately from 10 and
         ' 21.
-        With matCache(10)
+        With matCache(CacheIndex.USER_PREF)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             .sWhere = "Where user_id = '" & mcMisc.User & "'"
         End With
-        With matCache(27)
+        With matCache(CacheIndex.USER_BASEPREF)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             .sWhere = "Where user_id = '" & mcMisc.User & "'"
         End With
-        With matCache(21)
+        With matCache(CacheIndex.WATCHLIST_DISPLAYPREF)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             .sWhere = "Where user_id = '" & mcMisc.User & "'"
         End With
-        With matCache(15)
+        With matCache(CacheIndex.ENTERPRISE_MSTR)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             .sWhere = "where enterprise_id = '" & mcMisc.EnterpriseID & "'"
         End With
-        With matCache(11)
+        With matCache(CacheIndex.APPOINTMENT_SCHEDULER)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "' and user_id = '" & mcMisc.User & "'"
         End With
-        With matCache(20)
+        With matCache(CacheIndex.APPOINTMENT_SCHEDULER_TOOLTIP)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             .sWhere = "Where practice_id = '" & mcMisc.PracticeID & "' and user_id = '" & mcMisc.User & "'"
         End With
-        With matCache(13)
+        With matCache(CacheIndex.ATTENDING_PROVIDERS)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             ' The clause names provider_practice_mstr and provider_mstr in full, so the table list
@@ -137,19 +137,19 @@ Partial Public Class MITAREXApp
             ' text and are reset together.
             .sWhere = "where practice_id = '" & mcMisc.PracticeID & "' and attending_ind = 'Y' and provider_practice_mstr.provider_id = provider_mstr.provider_id and (provider_practice_mstr.delete_ind IS NULL OR provider_practice_mstr.delete_ind <> 'Y') And (provider_mstr.delete_ind IS NULL OR provider_mstr.delete_ind <> 'Y') "
         End With
-        With matCache(18)
+        With matCache(CacheIndex.ATTENDING_PROVIDERS_ALL)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             .sWhere = "where practice_id = '" & mcMisc.PracticeID & "' and attending_ind = 'Y' and provider_practice_mstr.provider_id = provider_mstr.provider_id and (provider_practice_mstr.delete_ind IS NULL OR provider_practice_mstr.delete_ind <> 'Y') And (provider_mstr.delete_ind IS NULL OR provider_mstr.delete_ind <> 'Y') "
         End With
-        With matCache(14)
+        With matCache(CacheIndex.LOCATIONS)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             ' Uses the aliases l and lpx, so the table list for this entry must define them under
             ' those names.
             .sWhere = "where l.location_id = lpx.location_id  and lpx.practice_id = '" & mcMisc.PracticeID & "' and (l.delete_ind IS NULL OR l.delete_ind <> 'Y') "
         End With
-        With matCache(17)
+        With matCache(CacheIndex.SCHEDULING_LOCATIONS)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             If mcMisc.PracticeID <> Nothing Then
@@ -194,7 +194,7 @@ Partial Public Class MITAREXApp
             End If
         End With
         'set PreferredLocations cache
-        With matCache(16)
+        With matCache(CacheIndex.USER_LOCATIONS)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             ' Unlike entries 17 and 25, this filter quotes user_id and places every preference
@@ -204,7 +204,7 @@ Partial Public Class MITAREXApp
                         "(ulp.practice_id = '" & mcMisc.PracticeID & "' and ulp.user_id = '" & mcMisc.User & "' and ulp.location_id = l.location_id ) AND (ulp.delete_ind IS NULL OR ulp.delete_ind <> 'Y')"
 
         End With
-        With matCache(25)
+        With matCache(CacheIndex.PREFERRED_SCHEDULING_LOCATIONS)
             .sLastTimestamp = mmInitTimestamp
             .lLastTimer = 0
             If mcMisc.PracticeID <> Nothing Then
@@ -244,74 +244,74 @@ Partial Public Class MITAREXApp
 
         Select Case eCacheID
             Case PrefCacheID.mmCacheIDPracMstrPrefs
-                matCache(1).sLastTimestamp = mmInitTimestamp
-                matCache(1).lLastTimer = 0
-                matCache(2).sLastTimestamp = mmInitTimestamp
-                matCache(2).lLastTimer = 0
-                matCache(23).sLastTimestamp = mmInitTimestamp
-                matCache(23).lLastTimer = 0
-                matCache(3).sLastTimestamp = mmInitTimestamp
-                matCache(3).lLastTimer = 0
-                matCache(4).sLastTimestamp = mmInitTimestamp
-                matCache(4).lLastTimer = 0
-                matCache(5).sLastTimestamp = mmInitTimestamp
-                matCache(5).lLastTimer = 0
-                matCache(6).sLastTimestamp = mmInitTimestamp
-                matCache(6).lLastTimer = 0
-                matCache(7).sLastTimestamp = mmInitTimestamp
-                matCache(7).lLastTimer = 0
-                matCache(8).sLastTimestamp = mmInitTimestamp
-                matCache(8).lLastTimer = 0
-                matCache(9).sLastTimestamp = mmInitTimestamp
-                matCache(9).lLastTimer = 0
-                matCache(19).sLastTimestamp = mmInitTimestamp
-                matCache(19).lLastTimer = 0
-                matCache(22).sLastTimestamp = mmInitTimestamp
-                matCache(22).lLastTimer = 0
-                matCache(26).sLastTimestamp = mmInitTimestamp
-                matCache(26).lLastTimer = 0
-                matCache(24).sLastTimestamp = mmInitTimestamp
-                matCache(24).lLastTimer = 0
+                matCache(CacheIndex.PRACTICE_MSTR).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.PRACTICE_MSTR).lLastTimer = 0
+                matCache(CacheIndex.PRACTICE_MSTR_AS).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.PRACTICE_MSTR_AS).lLastTimer = 0
+                matCache(CacheIndex.PRACTICE_MSTR_AS2).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.PRACTICE_MSTR_AS2).lLastTimer = 0
+                matCache(CacheIndex.PRACTICE_MSTR_ENTERPRISE).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.PRACTICE_MSTR_ENTERPRISE).lLastTimer = 0
+                matCache(CacheIndex.PRACTICE_FORMSTMT).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.PRACTICE_FORMSTMT).lLastTimer = 0
+                matCache(CacheIndex.PRACTICE_UD).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.PRACTICE_UD).lLastTimer = 0
+                matCache(CacheIndex.PRACTICE_ALERTS).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.PRACTICE_ALERTS).lLastTimer = 0
+                matCache(CacheIndex.PRACTICE_TASKS).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.PRACTICE_TASKS).lLastTimer = 0
+                matCache(CacheIndex.PRACTICE_DEFAULTS).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.PRACTICE_DEFAULTS).lLastTimer = 0
+                matCache(CacheIndex.PRACTICE_MISC).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.PRACTICE_MISC).lLastTimer = 0
+                matCache(CacheIndex.PRACTICE_MISC2).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.PRACTICE_MISC2).lLastTimer = 0
+                matCache(CacheIndex.PRACTICE_MISC5).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.PRACTICE_MISC5).lLastTimer = 0
+                matCache(CacheIndex.PRACTICE_MISC6).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.PRACTICE_MISC6).lLastTimer = 0
+                matCache(CacheIndex.PRACTICE_TAX).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.PRACTICE_TAX).lLastTimer = 0
             ' Entry 27 is not reset here; it has its own id, mmCacheIDUserBasePrefs.
             Case PrefCacheID.mmCacheIDUserPrefs
-                matCache(10).sLastTimestamp = mmInitTimestamp
-                matCache(10).lLastTimer = 0
-                matCache(21).sLastTimestamp = mmInitTimestamp
-                matCache(21).lLastTimer = 0
+                matCache(CacheIndex.USER_PREF).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.USER_PREF).lLastTimer = 0
+                matCache(CacheIndex.WATCHLIST_DISPLAYPREF).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.WATCHLIST_DISPLAYPREF).lLastTimer = 0
             Case PrefCacheID.mmCacheIDUserBasePrefs
-                matCache(27).sLastTimestamp = mmInitTimestamp
-                matCache(27).lLastTimer = 0
+                matCache(CacheIndex.USER_BASEPREF).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.USER_BASEPREF).lLastTimer = 0
             Case PrefCacheID.mmCacheIDASPrefs
-                matCache(11).sLastTimestamp = mmInitTimestamp
-                matCache(11).lLastTimer = 0
+                matCache(CacheIndex.APPOINTMENT_SCHEDULER).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.APPOINTMENT_SCHEDULER).lLastTimer = 0
             Case PrefCacheID.mmCacheIDASTooltipPrefs
-                matCache(20).sLastTimestamp = mmInitTimestamp
-                matCache(20).lLastTimer = 0
+                matCache(CacheIndex.APPOINTMENT_SCHEDULER_TOOLTIP).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.APPOINTMENT_SCHEDULER_TOOLTIP).lLastTimer = 0
             Case PrefCacheID.mmCacheIDTranCodeMstr
-                matCache(12).sLastTimestamp = mmInitTimestamp
-                matCache(12).lLastTimer = 0
+                matCache(CacheIndex.TRAN_CODE_MSTR).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.TRAN_CODE_MSTR).lLastTimer = 0
             ' Entries 13 and 18 share one filter and feed the two modes of LoadRenderingProviders,
             ' so both are reset together.
             Case PrefCacheID.mmCacheIDAttendingProviders
-                matCache(13).sLastTimestamp = mmInitTimestamp
-                matCache(13).lLastTimer = 0
-                matCache(18).sLastTimestamp = mmInitTimestamp
-                matCache(18).lLastTimer = 0
+                matCache(CacheIndex.ATTENDING_PROVIDERS).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.ATTENDING_PROVIDERS).lLastTimer = 0
+                matCache(CacheIndex.ATTENDING_PROVIDERS_ALL).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.ATTENDING_PROVIDERS_ALL).lLastTimer = 0
             Case PrefCacheID.mmCacheIDLocations
-                matCache(14).sLastTimestamp = mmInitTimestamp
-                matCache(14).lLastTimer = 0
+                matCache(CacheIndex.LOCATIONS).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.LOCATIONS).lLastTimer = 0
             Case PrefCacheID.mmCacheIDSchedulingLocations
-                matCache(17).sLastTimestamp = mmInitTimestamp
-                matCache(17).lLastTimer = 0
+                matCache(CacheIndex.SCHEDULING_LOCATIONS).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.SCHEDULING_LOCATIONS).lLastTimer = 0
             Case PrefCacheID.mmCacheIDPreferredLocations
-                matCache(16).sLastTimestamp = mmInitTimestamp
-                matCache(16).lLastTimer = 0
+                matCache(CacheIndex.USER_LOCATIONS).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.USER_LOCATIONS).lLastTimer = 0
             Case PrefCacheID.mmCacheIDPreferredSchedulingLocations
-                matCache(25).sLastTimestamp = mmInitTimestamp
-                matCache(25).lLastTimer = 0
+                matCache(CacheIndex.PREFERRED_SCHEDULING_LOCATIONS).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.PREFERRED_SCHEDULING_LOCATIONS).lLastTimer = 0
             Case PrefCacheID.mmCacheIDEnterprise
-                matCache(15).sLastTimestamp = mmInitTimestamp
-                matCache(15).lLastTimer = 0
+                matCache(CacheIndex.ENTERPRISE_MSTR).sLastTimestamp = mmInitTimestamp
+                matCache(CacheIndex.ENTERPRISE_MSTR).lLastTimer = 0
 
         End Select
 
@@ -345,7 +345,7 @@ Partial Public Class MITAREXApp
         Dim lCurrentRow As Short
         Dim iValueColumns As Short
 
-        lRows = matCache(12).iLastRows
+        lRows = matCache(CacheIndex.TRAN_CODE_MSTR).iLastRows
         lCurrentRow = 0
         If lRows > 0 Then
 
@@ -364,8 +364,8 @@ Partial Public Class MITAREXApp
                     For lRow = 1 To lRows
                         lCurrentRow = lCurrentRow + 1
 
-                        asCacheData(1, lCurrentRow) = matCache(12).asRaw(1, lRow)
-                        asCacheData(2, lCurrentRow) = matCache(12).asRaw(4, lRow)
+                        asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(1, lRow)
+                        asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(4, lRow)
                     Next lRow
 
                 Case CacheMode.mmCacheModeTranCodeMstr1
@@ -380,29 +380,29 @@ Partial Public Class MITAREXApp
                         ' column 12 are also excluded.
                         If sParm3 = "P" Then
                             ' All modes except 0 drop rows whose raw column 7 is "Y".
-                            If matCache(12).asRaw(2, lRow) = sParm1 And matCache(12).asRaw(3, lRow) = sParm2 And matCache(12).asRaw(7, lRow) <> "Y" And matCache(12).asRaw(12, lRow) <> "Y" Then
+                            If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(2, lRow) = sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(3, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(7, lRow) <> "Y" And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(12, lRow) <> "Y" Then
                                 lCurrentRow = lCurrentRow + 1
 
-                                asCacheData(1, lCurrentRow) = matCache(12).asRaw(1, lRow)
-                                asCacheData(2, lCurrentRow) = matCache(12).asRaw(4, lRow)
+                                asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(1, lRow)
+                                asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(4, lRow)
                             End If
                         Else
                             ' sParm1 must not be Nothing here, because Length is read. A
                             ' two-character value is a pair of alternatives: "AB" matches rows
                             ' whose raw column 2 is "A" or "B".
                             If sParm1.Length = 2 Then
-                                If (matCache(12).asRaw(2, lRow) = sParm1.Substring(0, 1) Or matCache(12).asRaw(2, lRow) = sParm1.Substring(1, 1)) And matCache(12).asRaw(3, lRow) = sParm2 And matCache(12).asRaw(7, lRow) <> "Y" Then
+                                If (matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(2, lRow) = sParm1.Substring(0, 1) Or matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(2, lRow) = sParm1.Substring(1, 1)) And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(3, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(7, lRow) <> "Y" Then
                                     lCurrentRow = lCurrentRow + 1
 
-                                    asCacheData(1, lCurrentRow) = matCache(12).asRaw(1, lRow)
-                                    asCacheData(2, lCurrentRow) = matCache(12).asRaw(4, lRow)
+                                    asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(1, lRow)
+                                    asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(4, lRow)
                                 End If
                             Else
-                                If matCache(12).asRaw(2, lRow) = sParm1 And matCache(12).asRaw(3, lRow) = sParm2 And matCache(12).asRaw(7, lRow) <> "Y" Then
+                                If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(2, lRow) = sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(3, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(7, lRow) <> "Y" Then
                                     lCurrentRow = lCurrentRow + 1
 
-                                    asCacheData(1, lCurrentRow) = matCache(12).asRaw(1, lRow)
-                                    asCacheData(2, lCurrentRow) = matCache(12).asRaw(4, lRow)
+                                    asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(1, lRow)
+                                    asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(4, lRow)
                                 End If
 
                             End If
@@ -419,17 +419,17 @@ Partial Public Class MITAREXApp
 
                     For lRow = 1 To lRows
                         ' Mode 2 keeps rows whose raw columns 2 and 3 equal sParm1 and sParm2.
-                        If matCache(12).asRaw(2, lRow) = sParm1 And matCache(12).asRaw(3, lRow) = sParm2 And matCache(12).asRaw(7, lRow) <> "Y" Then
+                        If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(2, lRow) = sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(3, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(7, lRow) <> "Y" Then
                             lCurrentRow = lCurrentRow + 1
 
-                            asCacheData(1, lCurrentRow) = matCache(12).asRaw(1, lRow)
-                            asCacheData(2, lCurrentRow) = matCache(12).asRaw(4, lRow)
-                            asCacheData(3, lCurrentRow) = matCache(12).asRaw(5, lRow)
-                            asCacheData(4, lCurrentRow) = matCache(12).asRaw(6, lRow)
-                            asCacheData(5, lCurrentRow) = matCache(12).asRaw(8, lRow)
-                            asCacheData(6, lCurrentRow) = matCache(12).asRaw(12, lRow)
-                            asCacheData(7, lCurrentRow) = matCache(12).asRaw(10, lRow)
-                            asCacheData(8, lCurrentRow) = matCache(12).asRaw(15, lRow)
+                            asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(1, lRow)
+                            asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(4, lRow)
+                            asCacheData(3, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(5, lRow)
+                            asCacheData(4, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(6, lRow)
+                            asCacheData(5, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(8, lRow)
+                            asCacheData(6, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(12, lRow)
+                            asCacheData(7, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(10, lRow)
+                            asCacheData(8, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(15, lRow)
                         End If
                     Next lRow
 
@@ -444,24 +444,24 @@ Partial Public Class MITAREXApp
                         ' Modes 3 and 4 are inverse on column 2: they keep rows whose raw column 2
                         ' differs from sParm1. Column 2 is also returned, in output column 3, so
                         ' callers can tell the rows apart.
-                        If matCache(12).asRaw(2, lRow) <> sParm1 And matCache(12).asRaw(3, lRow) = sParm2 And matCache(12).asRaw(7, lRow) <> "Y" Then
+                        If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(2, lRow) <> sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(3, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(7, lRow) <> "Y" Then
                             lCurrentRow = lCurrentRow + 1
 
-                            asCacheData(1, lCurrentRow) = matCache(12).asRaw(1, lRow)
-                            asCacheData(2, lCurrentRow) = matCache(12).asRaw(4, lRow)
-                            asCacheData(3, lCurrentRow) = matCache(12).asRaw(2, lRow)
-                            asCacheData(4, lCurrentRow) = matCache(12).asRaw(5, lRow)
-                            asCacheData(5, lCurrentRow) = matCache(12).asRaw(6, lRow)
-                            asCacheData(6, lCurrentRow) = matCache(12).asRaw(8, lRow)
-                            asCacheData(7, lCurrentRow) = matCache(12).asRaw(9, lRow)
-                            asCacheData(8, lCurrentRow) = matCache(12).asRaw(10, lRow)
-                            asCacheData(9, lCurrentRow) = matCache(12).asRaw(11, lRow)
-                            asCacheData(10, lCurrentRow) = matCache(12).asRaw(12, lRow)
+                            asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(1, lRow)
+                            asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(4, lRow)
+                            asCacheData(3, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(2, lRow)
+                            asCacheData(4, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(5, lRow)
+                            asCacheData(5, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(6, lRow)
+                            asCacheData(6, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(8, lRow)
+                            asCacheData(7, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(9, lRow)
+                            asCacheData(8, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(10, lRow)
+                            asCacheData(9, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(11, lRow)
+                            asCacheData(10, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(12, lRow)
                             ' Output columns 8 and 11 both carry raw column 10.
-                            asCacheData(11, lCurrentRow) = matCache(12).asRaw(10, lRow)
-                            asCacheData(12, lCurrentRow) = matCache(12).asRaw(13, lRow)
-                            asCacheData(13, lCurrentRow) = matCache(12).asRaw(14, lRow)
-                            asCacheData(14, lCurrentRow) = matCache(12).asRaw(15, lRow)
+                            asCacheData(11, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(10, lRow)
+                            asCacheData(12, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(13, lRow)
+                            asCacheData(13, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(14, lRow)
+                            asCacheData(14, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(15, lRow)
                         End If
                     Next lRow
 
@@ -473,12 +473,12 @@ Partial Public Class MITAREXApp
                     'store the appropriate columns of data into the Array
 
                     For lRow = 1 To lRows
-                        If matCache(12).asRaw(2, lRow) <> sParm1 And matCache(12).asRaw(3, lRow) = sParm2 And matCache(12).asRaw(7, lRow) <> "Y" Then
+                        If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(2, lRow) <> sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(3, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(7, lRow) <> "Y" Then
                             lCurrentRow = lCurrentRow + 1
 
-                            asCacheData(1, lCurrentRow) = matCache(12).asRaw(1, lRow)
-                            asCacheData(2, lCurrentRow) = matCache(12).asRaw(4, lRow)
-                            asCacheData(3, lCurrentRow) = matCache(12).asRaw(2, lRow)
+                            asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(1, lRow)
+                            asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(4, lRow)
+                            asCacheData(3, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(2, lRow)
                         End If
                     Next lRow
 
@@ -492,11 +492,11 @@ Partial Public Class MITAREXApp
                     For lRow = 1 To lRows
                         ' Mode 5 also requires raw column 8 to equal sParm3, so an empty sParm3
                         ' matches only rows whose column 8 is empty.
-                        If matCache(12).asRaw(2, lRow) = sParm1 And matCache(12).asRaw(3, lRow) = sParm2 And matCache(12).asRaw(7, lRow) <> "Y" And matCache(12).asRaw(8, lRow) = sParm3 Then
+                        If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(2, lRow) = sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(3, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(7, lRow) <> "Y" And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(8, lRow) = sParm3 Then
                             lCurrentRow = lCurrentRow + 1
 
-                            asCacheData(1, lCurrentRow) = matCache(12).asRaw(1, lRow)
-                            asCacheData(2, lCurrentRow) = matCache(12).asRaw(4, lRow)
+                            asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(1, lRow)
+                            asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(4, lRow)
                         End If
                     Next lRow
 
@@ -513,25 +513,25 @@ Partial Public Class MITAREXApp
                         If sParm3 <> Nothing AndAlso sParm3 <> vbNullString Then
                             ' When sParm3 is given, raw column 6 must match it, and five output
                             ' columns are filled.
-                            If matCache(12).asRaw(3, lRow) = sParm1 And matCache(12).asRaw(5, lRow) = sParm2 And matCache(12).asRaw(6, lRow) = sParm3 And matCache(12).asRaw(7, lRow) <> "Y" Then
+                            If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(3, lRow) = sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(5, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(6, lRow) = sParm3 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(7, lRow) <> "Y" Then
                                 lCurrentRow = lCurrentRow + 1
 
-                                asCacheData(1, lCurrentRow) = matCache(12).asRaw(1, lRow)
-                                asCacheData(2, lCurrentRow) = matCache(12).asRaw(4, lRow)
-                                asCacheData(3, lCurrentRow) = matCache(12).asRaw(5, lRow)
-                                asCacheData(4, lCurrentRow) = matCache(12).asRaw(6, lRow)
-                                asCacheData(5, lCurrentRow) = matCache(12).asRaw(8, lRow)
+                                asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(1, lRow)
+                                asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(4, lRow)
+                                asCacheData(3, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(5, lRow)
+                                asCacheData(4, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(6, lRow)
+                                asCacheData(5, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(8, lRow)
                             End If
                         Else
                             ' Without sParm3, only four output columns are filled. Raw column 8
                             ' lands in output column 4 and column 5 is left unset.
-                            If matCache(12).asRaw(3, lRow) = sParm1 And matCache(12).asRaw(5, lRow) = sParm2 And matCache(12).asRaw(7, lRow) <> "Y" Then
+                            If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(3, lRow) = sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(5, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(7, lRow) <> "Y" Then
                                 lCurrentRow = lCurrentRow + 1
 
-                                asCacheData(1, lCurrentRow) = matCache(12).asRaw(1, lRow)
-                                asCacheData(2, lCurrentRow) = matCache(12).asRaw(4, lRow)
-                                asCacheData(3, lCurrentRow) = matCache(12).asRaw(5, lRow)
-                                asCacheData(4, lCurrentRow) = matCache(12).asRaw(8, lRow)
+                                asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(1, lRow)
+                                asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(4, lRow)
+                                asCacheData(3, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(5, lRow)
+                                asCacheData(4, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(8, lRow)
                             End If
                         End If
                     Next lRow
@@ -584,7 +584,7 @@ Partial Public Class MITAREXApp
         Select Case eCacheMode
 
             Case CacheMode.mmCacheModeAttendingProviders0
-                lRows = matCache(13).iLastRows
+                lRows = matCache(CacheIndex.ATTENDING_PROVIDERS).iLastRows
                 If lRows > 0 Then
 
                     iValueColumns = 2
@@ -597,13 +597,13 @@ Partial Public Class MITAREXApp
                         ' No filter is applied, so the output row always equals the cached row.
                         lCurrentRow = lCurrentRow + 1
 
-                        asCacheData(1, lCurrentRow) = matCache(13).asRaw(1, lRow)
-                        asCacheData(2, lCurrentRow) = matCache(13).asRaw(2, lRow)
+                        asCacheData(1, lCurrentRow) = matCache(CacheIndex.ATTENDING_PROVIDERS).asRaw(1, lRow)
+                        asCacheData(2, lCurrentRow) = matCache(CacheIndex.ATTENDING_PROVIDERS).asRaw(2, lRow)
                     Next lRow
                 End If
 
             Case CacheMode.mmCacheModeAttendingProviders1
-                lRows = matCache(18).iLastRows
+                lRows = matCache(CacheIndex.ATTENDING_PROVIDERS_ALL).iLastRows
                 If lRows > 0 Then
 
                     iValueColumns = 3
@@ -615,8 +615,8 @@ Partial Public Class MITAREXApp
                     For lRow = 1 To lRows
                         lCurrentRow = lCurrentRow + 1
 
-                        asCacheData(1, lCurrentRow) = matCache(18).asRaw(1, lRow)
-                        asCacheData(2, lCurrentRow) = matCache(18).asRaw(2, lRow)
+                        asCacheData(1, lCurrentRow) = matCache(CacheIndex.ATTENDING_PROVIDERS_ALL).asRaw(1, lRow)
+                        asCacheData(2, lCurrentRow) = matCache(CacheIndex.ATTENDING_PROVIDERS_ALL).asRaw(2, lRow)
                     Next lRow
                 End If
 
@@ -654,7 +654,7 @@ Partial Public Class MITAREXApp
         Dim lCurrentRow As Short
         Dim iValueColumns As Short
 
-        lRows = matCache(14).iLastRows
+        lRows = matCache(CacheIndex.LOCATIONS).iLastRows
         lCurrentRow = 0
 
         If lRows > 0 Then
@@ -671,9 +671,9 @@ Partial Public Class MITAREXApp
                     For lRow = 1 To lRows
                         ' Every cached row is copied, taking raw columns 1 to 3 in order.
                         lCurrentRow = lCurrentRow + 1
-                        asCacheData(1, lCurrentRow) = matCache(14).asRaw(1, lRow)
-                        asCacheData(2, lCurrentRow) = matCache(14).asRaw(2, lRow)
-                        asCacheData(3, lCurrentRow) = matCache(14).asRaw(3, lRow)
+                        asCacheData(1, lCurrentRow) = matCache(CacheIndex.LOCATIONS).asRaw(1, lRow)
+                        asCacheData(2, lCurrentRow) = matCache(CacheIndex.LOCATIONS).asRaw(2, lRow)
+                        asCacheData(3, lCurrentRow) = matCache(CacheIndex.LOCATIONS).asRaw(3, lRow)
                     Next lRow
             End Select
         End If
@@ -711,7 +711,7 @@ Partial Public Class MITAREXApp
         Dim lCurrentRow As Short
         Dim iValueColumns As Short
 
-        lRows = matCache(16).iLastRows
+        lRows = matCache(CacheIndex.USER_LOCATIONS).iLastRows
         lCurrentRow = 0
 
         If lRows > 0 Then
@@ -728,9 +728,9 @@ Partial Public Class MITAREXApp
                     For lRow = 1 To lRows
                         ' Every cached row is copied, taking raw columns 1 to 3 in order.
                         lCurrentRow = lCurrentRow + 1
-                        asCacheData(1, lCurrentRow) = matCache(16).asRaw(1, lRow)
-                        asCacheData(2, lCurrentRow) = matCache(16).asRaw(2, lRow)
-                        asCacheData(3, lCurrentRow) = matCache(16).asRaw(3, lRow)
+                        asCacheData(1, lCurrentRow) = matCache(CacheIndex.USER_LOCATIONS).asRaw(1, lRow)
+                        asCacheData(2, lCurrentRow) = matCache(CacheIndex.USER_LOCATIONS).asRaw(2, lRow)
+                        asCacheData(3, lCurrentRow) = matCache(CacheIndex.USER_LOCATIONS).asRaw(3, lRow)
                     Next lRow
             End Select
         End If
