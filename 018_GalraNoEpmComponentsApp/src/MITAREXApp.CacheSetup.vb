@@ -35,7 +35,7 @@ Partial Public Class MITAREXApp
 			' All iBase values assigned in this method differ from one another. They run from 1000
 			' to 2200 in steps of 100 across the practice and user caches, plus 3500, 3000, 4000,
 			' 6000, 7000, 8000 and 14000. A new cache needs a value not already used here.
-			.iBase = 1000
+			.iBase = mmBasePracBudgetPref
 			.iCacheType = 1
 			' Thirteen practice caches share mmCacheIDPracMstrPrefs; only PRACTICE_TAX uses its
 			' own ID.
@@ -53,7 +53,7 @@ Partial Public Class MITAREXApp
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.iTimerInc = 305
-			.iBase = 1100
+			.iBase = mmBasePracASPref
 			.iCacheType = 1
 			.iCacheID = PrefCacheID.mmCacheIDPracMstrPrefs
 			ReDim .asRaw(1, 1)
@@ -67,7 +67,7 @@ Partial Public Class MITAREXApp
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.iTimerInc = 305
-			.iBase = 3500
+			.iBase = mmBasePracASPref2
 			.iCacheType = 1
 			.iCacheID = PrefCacheID.mmCacheIDPracMstrPrefs
 			ReDim .asRaw(1, 1)
@@ -79,7 +79,7 @@ Partial Public Class MITAREXApp
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.iTimerInc = 305
-			.iBase = 1200
+			.iBase = mmBasePracticePref
 			.iCacheType = 1
 			.iCacheID = PrefCacheID.mmCacheIDPracMstrPrefs
 			ReDim .asRaw(1, 1)
@@ -91,7 +91,7 @@ Partial Public Class MITAREXApp
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.iTimerInc = 305
-			.iBase = 1300
+			.iBase = mmBasePracFormsPref
 			.iCacheType = 1
 			.iCacheID = PrefCacheID.mmCacheIDPracMstrPrefs
 			ReDim .asRaw(1, 1)
@@ -103,7 +103,7 @@ Partial Public Class MITAREXApp
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.iTimerInc = 305
-			.iBase = 1400
+			.iBase = mmBasePracUDPref
 			.iCacheType = 1
 			.iCacheID = PrefCacheID.mmCacheIDPracMstrPrefs
 			ReDim .asRaw(1, 1)
@@ -115,7 +115,7 @@ Partial Public Class MITAREXApp
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.iTimerInc = 305
-			.iBase = 1500
+			.iBase = mmBasePracAlertsPref
 			.iCacheType = 1
 			.iCacheID = PrefCacheID.mmCacheIDPracMstrPrefs
 			ReDim .asRaw(1, 1)
@@ -127,7 +127,7 @@ Partial Public Class MITAREXApp
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.iTimerInc = 305
-			.iBase = 1800
+			.iBase = mmBasePracTasksPref
 			.iCacheType = 1
 			.iCacheID = PrefCacheID.mmCacheIDPracMstrPrefs
 			ReDim .asRaw(1, 1)
@@ -139,7 +139,7 @@ Partial Public Class MITAREXApp
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.iTimerInc = 305
-			.iBase = 1600
+			.iBase = mmBasePracDefaultsPref
 			.iCacheType = 1
 			.iCacheID = PrefCacheID.mmCacheIDPracMstrPrefs
 			ReDim .asRaw(1, 1)
@@ -151,7 +151,7 @@ Partial Public Class MITAREXApp
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.iTimerInc = 305
-			.iBase = 1700
+			.iBase = mmBasePracMiscPref
 			.iCacheType = 1
 			.iCacheID = PrefCacheID.mmCacheIDPracMstrPrefs
 			ReDim .asRaw(1, 1)
@@ -163,7 +163,7 @@ Partial Public Class MITAREXApp
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.iTimerInc = 305
-			.iBase = 1900
+			.iBase = mmBasePracMiscPref2
 			.iCacheType = 1
 			.iCacheID = PrefCacheID.mmCacheIDPracMstrPrefs
 			ReDim .asRaw(1, 1)
@@ -175,7 +175,7 @@ Partial Public Class MITAREXApp
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.iTimerInc = 305
-			.iBase = 2100
+			.iBase = mmBasePracMiscPref3
 			.iCacheType = 1
 			.iCacheID = PrefCacheID.mmCacheIDPracMstrPrefs
 			ReDim .asRaw(1, 1)
@@ -187,7 +187,7 @@ Partial Public Class MITAREXApp
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.iTimerInc = 305
-			.iBase = 2200
+			.iBase = mmBasePracMiscPref4
 			.iCacheType = 1
 			.iCacheID = PrefCacheID.mmCacheIDPracMstrPrefs
 			ReDim .asRaw(1, 1)
@@ -202,7 +202,7 @@ Partial Public Class MITAREXApp
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.iTimerInc = 305
-			.iBase = 8000
+			.iBase = mmBasePracTaxPref
 			.iCacheType = 1
 			.iCacheID = PrefCacheID.mmCacheIDPracTaxPrefs
 			ReDim .asRaw(1, 1)
@@ -215,7 +215,7 @@ Partial Public Class MITAREXApp
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.iTimerInc = 600
-			.iBase = 2000
+			.iBase = mmBaseUserPref
 			.iCacheType = 1
 			.iCacheID = PrefCacheID.mmCacheIDUserPrefs
 			ReDim .asRaw(1, 1)
@@ -229,7 +229,7 @@ Partial Public Class MITAREXApp
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.iTimerInc = 600
-			.iBase = 14000
+			.iBase = mmBaseUserPref2
 			.iCacheType = 1
 			.iCacheID = PrefCacheID.mmCacheIDUserBasePrefs
 			ReDim .asRaw(1, 1)
@@ -243,7 +243,7 @@ Partial Public Class MITAREXApp
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.iTimerInc = 600
-			.iBase = 7000
+			.iBase = mmBaseUserWLMgrDisplayPrefs
 			.iCacheType = 1
 			.iCacheID = PrefCacheID.mmCacheIDUserPrefs
 			ReDim .asRaw(1, 1)
@@ -256,7 +256,7 @@ Partial Public Class MITAREXApp
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.iTimerInc = 900
-			.iBase = 3000
+			.iBase = mmBaseASPref
 			.iCacheType = 1
 			.iCacheID = PrefCacheID.mmCacheIDASPrefs
 			ReDim .asRaw(1, 1)
@@ -268,7 +268,7 @@ Partial Public Class MITAREXApp
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.iTimerInc = 900
-			.iBase = 6000
+			.iBase = mmBaseASTooltipPref
 			.iCacheType = 1
 			.iCacheID = PrefCacheID.mmCacheIDASTooltipPrefs
 			ReDim .asRaw(1, 1)
@@ -283,7 +283,7 @@ Partial Public Class MITAREXApp
 			.sLastTimestamp = mmInitTimestamp
 			.lLastTimer = 0
 			.iTimerInc = 30000
-			.iBase = 4000
+			.iBase = mmBaseEnterprise
 			.iCacheType = 1
 			.iCacheID = PrefCacheID.mmCacheIDEnterprise
 			ReDim .asRaw(1, 1)
