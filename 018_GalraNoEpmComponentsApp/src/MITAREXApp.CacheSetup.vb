@@ -452,7 +452,7 @@ Partial Public Class MITAREXApp
 		' Slot 9 must stay within the 0 to 50 range set by ReDim .aiFormat(50) in the
 		' PRACTICE_MISC block. This line must also come after that ReDim, since ReDim without
 		' Preserve clears every slot.
-		matCache(CacheIndex.PRACTICE_MISC).aiFormat(9) = 53
+		matCache(CacheIndex.PRACTICE_MISC).aiFormat(9) = FormatCopy.mmFormatLongText
 
 		sColumns = "chrt_req_homeless_uds_ind, chrt_req_mig_wrkr_uds_ind, chrt_req_lang_bar_uds_ind, chrt_req_prim_cov_uds_ind, purch_svc_ind, "
 		' The '' constants in this line and the next, and the one after pat_pay_budget_ind, each
@@ -532,21 +532,21 @@ Partial Public Class MITAREXApp
 		' worklog_lookup_limit, 22 is tasks_forecolor, 34 is batch_lookup_limit and 46 is
 		' annotation_font_size. Adding or dropping a column ahead of them moves those positions
 		' while these indexes stay fixed, so recount when the list changes.
-		matCache(CacheIndex.USER_PREF).aiFormat(10) = 9
-		matCache(CacheIndex.USER_PREF).aiFormat(11) = 9
-		matCache(CacheIndex.USER_PREF).aiFormat(12) = 9
-		matCache(CacheIndex.USER_PREF).aiFormat(13) = 9
-		matCache(CacheIndex.USER_PREF).aiFormat(14) = 9
-		matCache(CacheIndex.USER_PREF).aiFormat(15) = 9
-		matCache(CacheIndex.USER_PREF).aiFormat(16) = 9
-		matCache(CacheIndex.USER_PREF).aiFormat(17) = 9
-		matCache(CacheIndex.USER_PREF).aiFormat(19) = 9
-		matCache(CacheIndex.USER_PREF).aiFormat(22) = 9
-		matCache(CacheIndex.USER_PREF).aiFormat(34) = 9
+		matCache(CacheIndex.USER_PREF).aiFormat(10) = FormatCopy.mmFormatInt
+		matCache(CacheIndex.USER_PREF).aiFormat(11) = FormatCopy.mmFormatInt
+		matCache(CacheIndex.USER_PREF).aiFormat(12) = FormatCopy.mmFormatInt
+		matCache(CacheIndex.USER_PREF).aiFormat(13) = FormatCopy.mmFormatInt
+		matCache(CacheIndex.USER_PREF).aiFormat(14) = FormatCopy.mmFormatInt
+		matCache(CacheIndex.USER_PREF).aiFormat(15) = FormatCopy.mmFormatInt
+		matCache(CacheIndex.USER_PREF).aiFormat(16) = FormatCopy.mmFormatInt
+		matCache(CacheIndex.USER_PREF).aiFormat(17) = FormatCopy.mmFormatInt
+		matCache(CacheIndex.USER_PREF).aiFormat(19) = FormatCopy.mmFormatInt
+		matCache(CacheIndex.USER_PREF).aiFormat(22) = FormatCopy.mmFormatInt
+		matCache(CacheIndex.USER_PREF).aiFormat(34) = FormatCopy.mmFormatInt
 		' These assignments must follow the ReDim .aiFormat(53) in the USER_PREF block, because a
 		' ReDim without Preserve run afterwards would reset every slot to 0. Slot 53 is the
 		' highest index that exists.
-		matCache(CacheIndex.USER_PREF).aiFormat(46) = 9
+		matCache(CacheIndex.USER_PREF).aiFormat(46) = FormatCopy.mmFormatInt
 
 		' The list stays valid only because this first fragment ends in a comma and the second
 		' fragment supplies the last column.
@@ -554,7 +554,7 @@ Partial Public Class MITAREXApp
 		' Slot 1 lines up with ServiceItem_lookup_limit, the first column at 1-based position 1,
 		' and gets the same 9 as the lookup limit columns of USER_PREF. It is also the highest
 		' slot that ReDim .aiFormat(1) allows.
-		matCache(CacheIndex.USER_BASEPREF).aiFormat(1) = 9
+		matCache(CacheIndex.USER_BASEPREF).aiFormat(1) = FormatCopy.mmFormatInt
 		matCache(CacheIndex.USER_BASEPREF).sColumns = matCache(CacheIndex.USER_BASEPREF).sColumns & " auto_launch_image_batch_ind  "
 
 		sColumns = "financial_class_display_ind, appt_date_display_ind, primary_payer_display_ind, "
@@ -567,8 +567,8 @@ Partial Public Class MITAREXApp
 		matCache(CacheIndex.ENTERPRISE_MSTR).sColumns = "max_chart_notes_bytes, external_id_ind, external_id_description, provider_subgrouping1, provider_subgrouping2, NYHCRA_ind, clinic_rate_site_ind, ud_demo1, ud_demo2, ud_demo3, ud_demo4, require_ud_demo1_ind, require_ud_demo2_ind, require_ud_demo3_ind, require_ud_demo4_ind, require_ud_demo1_chart_ind, require_ud_demo2_chart_ind, require_ud_demo3_chart_ind, require_ud_demo4_chart_ind, practice_payers_ind, practice_providers_ind, practice_facility_ind, stored_proc_path, stored_proc_display, EMR_manual_charge_process_ind, save_chart_note_ind, archive_claim_files_ind, rvu1, rvu2, rvu3, rvu4, third_millenium_file_ind, archive_statements_ind, archive_era_files_ind, location_subgrouping1, location_subgrouping2, self_pay_description, ext_manual_charge_process_ind, payer_subgrouping1, payer_subgrouping2, archive_ack_files_ind, tasks_claim_edits_ind, tasks_bill_proc_ind, ics_impersonate_ind,ics_impersonate_user,ics_impersonate_domain,ics_impersonate_password,ics_enable_cat_ind, ics_max_search_results,ics_storage_path, ud_demo5, ud_demo6, ud_demo7, ud_demo8, ud_demo9, ud_demo10, require_ud_demo5_ind, require_ud_demo6_ind, require_ud_demo7_ind, require_ud_demo8_ind, require_ud_demo9_ind, require_ud_demo10_ind, require_ud_demo5_chart_ind, require_ud_demo6_chart_ind, require_ud_demo7_chart_ind, require_ud_demo8_chart_ind, require_ud_demo9_chart_ind, require_ud_demo10_chart_ind, entity_ind, write_EPM_info_to_XML_ind, clinic_rate_site_ind, archive_277_files_ind,ics_remote_scanning_ind, ud_demographic1, ud_demographic2, ud_demographic3, ud_demographic4, require_ud_demographic1_ind, require_ud_demographic2_ind, require_ud_demographic3_ind, require_ud_demographic4_ind, enterprise_patient_alert_ind,compress_image_ind, uds_field_ind, intrf_reorder_charges_ind, req_homeless_uds_ind, req_mig_wrkr_uds_ind, req_lang_bar_uds_ind, req_prim_cov_uds_ind, location_mstr_caption, ics_chart_alert_ind, rvu5, rvu6, rvu7, rvu8,max_ocr_documents, lookup_ud_demo_nbr, ics_max_scanning_services, ics_max_dpi,enterprise_chart_ind, contract_subgrouping1, contract_subgrouping2, req_pub_hsng_pri_care_uds_ind, req_school_hlth_ctr_uds_ind, enterprise_pat_bal_alert_ind, multi_co_pay_ind,practice_quick_file_ind, external_id, EMPI_url, reason_code_subgrouping1, reason_code_subgrouping2, batch_groupings_ind, req_race_ind, req_ethnicity_ind, req_tribal_affiliation_uds_ind, req_blood_quantum_uds_ind, req_veteran_status_uds_ind, ics_printwatermark_ind, ics_watermark_text, ics_watermark_orientation, ics_watermark_fontsize, req_comm_code_ind, enterprise_case_ind, req_head_household_ind, req_ihs_el_sts_uds_ind, req_trib_class_uds_ind, req_decendancy_uds_ind, req_fam_info_uds_ind, ud_demo11, ud_demo12, ud_demo13, ud_demo14, require_ud_demo11_ind, require_ud_demo12_ind, require_ud_demo13_ind, require_ud_demo14_ind, ethnicity_show_general_ind, race_show_general_ind, ethnicity_show_UDS_ind, race_show_UDS_ind, require_ud_demo11_chart_ind, require_ud_demo12_chart_ind, require_ud_demo13_chart_ind, require_ud_demo14_chart_ind, cc_process_ind, cc_vendor_1_ind, cc_vendor_2_ind, cc_vendor_1_user_name, cc_vendor_1_pwd, cc_vendor_2_user_name, cc_vendor_2_pwd, cc_vendor_1_name, cc_vendor_2_name, adv_sim_mode_ind, defined_pricing1_name, defined_pricing2_name, pricing_region_selfpay_lib_id, pricing_region_lib_id, recur_rental_billing_ind, trans_batch_category_ind, trans_batch_category, task_subgrouping1, task_subgrouping2, diagnosis_subgrouping1, diagnosis_subgrouping2,birth_mothers_name_ind,ud_vendor_match1,ud_vendor_match2,ud_vendor_match3,ud_vendor_match4,ud_vendor_match5,ud_vendor_match6,ud_vendor_match7,ud_vendor_match8,ud_vendor_match9,ud_vendor_match10,def_lib_if_sIM_not_found_ind,req_eff_loc_pricing_reg_ind, arch_appointment_rem_ind, arch_budget_let_ind, arch_demand_acc_ind, arch_demand_enc_ind, arch_recall_let_ind , cc_vendor_3_name, cc_vendor_3_ind, req_Gender_Identity_ind, req_Sexual_Orientation_ind, req_Preferred_Pronoun_ind, gender_Identity_general_ind, sexual_Orientation_general_ind, preferred_Pronoun_general_ind, gender_Identity_UDS_ind, sexual_Orientation_UDS_ind, preferred_Pronoun_UDS_ind , archive_budgetstmt_ind, req_current_gender_ind, current_gender_general_ind, current_gender_UDS_ind, gender_details_ind, provider_credential_ind,current_gender_protected_ind,gender_identity_protected_ind,preferred_pronoun_protected_ind,sexual_orientation_protected_ind "
 		' Slots 1 and 119 fall inside the 0 to 121 range of ReDim .aiFormat(121). Slot 1 lines up
 		' with max_chart_notes_bytes, the first column in the list.
-		matCache(CacheIndex.ENTERPRISE_MSTR).aiFormat(1) = 67
-		matCache(CacheIndex.ENTERPRISE_MSTR).aiFormat(119) = 53
+		matCache(CacheIndex.ENTERPRISE_MSTR).aiFormat(1) = FormatCopy.mmFormatNullToZero
+		matCache(CacheIndex.ENTERPRISE_MSTR).aiFormat(119) = FormatCopy.mmFormatLongText
 
 		sColumns = "as_update_minutes, as_start_tab, as_resources_per_screen, as_start_time,"
 		sColumns &= "as_def_resources_ind, as_show_cat_events_ind, as_def_multiview_id,"
@@ -682,9 +682,9 @@ Partial Public Class MITAREXApp
 			' aiFormat(8) gives slots 0 to 8. Only slots 5, 6 and 7 are set here, and the rest
 			' stay 0.
 			ReDim .aiFormat(8)
-			.aiFormat(5) = 18
-			.aiFormat(6) = 5
-			.aiFormat(7) = 53
+			.aiFormat(5) = FormatCopy.mmFormatFullAddress
+			.aiFormat(6) = FormatCopy.mmFormatPhone
+			.aiFormat(7) = FormatCopy.mmFormatLongText
 		End With
 		' Shares mmCacheIDLocations with LOCATIONS but also joins user_location_preferences.
 		With matCache(CacheIndex.USER_LOCATIONS)
@@ -714,9 +714,9 @@ Partial Public Class MITAREXApp
 			.iCacheID = PrefCacheID.mmCacheIDPreferredSchedulingLocations
 			ReDim .asRaw(1, 1)
 			ReDim .aiFormat(8)
-			.aiFormat(5) = 18
-			.aiFormat(6) = 5
-			.aiFormat(7) = 53
+			.aiFormat(5) = FormatCopy.mmFormatFullAddress
+			.aiFormat(6) = FormatCopy.mmFormatPhone
+			.aiFormat(7) = FormatCopy.mmFormatLongText
 		End With
 
 		' InitWhere runs last, after every sTable, sColumns and format slot above has been
