@@ -364,8 +364,8 @@ Partial Public Class MITAREXApp
                     For lRow = 1 To lRows
                         lCurrentRow = lCurrentRow + 1
 
-                        asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(1, lRow)
-                        asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(4, lRow)
+                        asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrDesc40, lRow)
+                        asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrTranCodeID, lRow)
                     Next lRow
 
                 Case CacheMode.mmCacheModeTranCodeMstr1
@@ -380,29 +380,29 @@ Partial Public Class MITAREXApp
                         ' column 12 are also excluded.
                         If sParm3 = "P" Then
                             ' All modes except 0 drop rows whose raw column 7 is "Y".
-                            If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(2, lRow) = sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(3, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(7, lRow) <> "Y" And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(12, lRow) <> "Y" Then
+                            If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrType, lRow) = sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrSource, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrDeleteInd, lRow) <> "Y" And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTrancodeMstrPaymentEntryInd, lRow) <> "Y" Then
                                 lCurrentRow = lCurrentRow + 1
 
-                                asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(1, lRow)
-                                asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(4, lRow)
+                                asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrDesc40, lRow)
+                                asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrTranCodeID, lRow)
                             End If
                         Else
                             ' sParm1 must not be Nothing here, because Length is read. A
                             ' two-character value is a pair of alternatives: "AB" matches rows
                             ' whose raw column 2 is "A" or "B".
                             If sParm1.Length = 2 Then
-                                If (matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(2, lRow) = sParm1.Substring(0, 1) Or matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(2, lRow) = sParm1.Substring(1, 1)) And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(3, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(7, lRow) <> "Y" Then
+                                If (matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrType, lRow) = sParm1.Substring(0, 1) Or matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrType, lRow) = sParm1.Substring(1, 1)) And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrSource, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrDeleteInd, lRow) <> "Y" Then
                                     lCurrentRow = lCurrentRow + 1
 
-                                    asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(1, lRow)
-                                    asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(4, lRow)
+                                    asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrDesc40, lRow)
+                                    asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrTranCodeID, lRow)
                                 End If
                             Else
-                                If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(2, lRow) = sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(3, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(7, lRow) <> "Y" Then
+                                If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrType, lRow) = sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrSource, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrDeleteInd, lRow) <> "Y" Then
                                     lCurrentRow = lCurrentRow + 1
 
-                                    asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(1, lRow)
-                                    asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(4, lRow)
+                                    asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrDesc40, lRow)
+                                    asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrTranCodeID, lRow)
                                 End If
 
                             End If
@@ -419,17 +419,17 @@ Partial Public Class MITAREXApp
 
                     For lRow = 1 To lRows
                         ' Mode 2 keeps rows whose raw columns 2 and 3 equal sParm1 and sParm2.
-                        If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(2, lRow) = sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(3, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(7, lRow) <> "Y" Then
+                        If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrType, lRow) = sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrSource, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrDeleteInd, lRow) <> "Y" Then
                             lCurrentRow = lCurrentRow + 1
 
-                            asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(1, lRow)
-                            asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(4, lRow)
-                            asCacheData(3, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(5, lRow)
-                            asCacheData(4, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(6, lRow)
-                            asCacheData(5, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(8, lRow)
-                            asCacheData(6, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(12, lRow)
-                            asCacheData(7, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(10, lRow)
-                            asCacheData(8, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(15, lRow)
+                            asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrDesc40, lRow)
+                            asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrTranCodeID, lRow)
+                            asCacheData(3, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrSignType, lRow)
+                            asCacheData(4, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrAllowSignOverrideInd, lRow)
+                            asCacheData(5, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrBadDebtOnlyInd, lRow)
+                            asCacheData(6, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTrancodeMstrPaymentEntryInd, lRow)
+                            asCacheData(7, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrInProgressInd, lRow)
+                            asCacheData(8, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrOptikInd, lRow)
                         End If
                     Next lRow
 
@@ -444,24 +444,24 @@ Partial Public Class MITAREXApp
                         ' Modes 3 and 4 are inverse on column 2: they keep rows whose raw column 2
                         ' differs from sParm1. Column 2 is also returned, in output column 3, so
                         ' callers can tell the rows apart.
-                        If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(2, lRow) <> sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(3, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(7, lRow) <> "Y" Then
+                        If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrType, lRow) <> sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrSource, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrDeleteInd, lRow) <> "Y" Then
                             lCurrentRow = lCurrentRow + 1
 
-                            asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(1, lRow)
-                            asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(4, lRow)
-                            asCacheData(3, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(2, lRow)
-                            asCacheData(4, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(5, lRow)
-                            asCacheData(5, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(6, lRow)
-                            asCacheData(6, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(8, lRow)
-                            asCacheData(7, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(9, lRow)
-                            asCacheData(8, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(10, lRow)
-                            asCacheData(9, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(11, lRow)
-                            asCacheData(10, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(12, lRow)
+                            asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrDesc40, lRow)
+                            asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrTranCodeID, lRow)
+                            asCacheData(3, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrType, lRow)
+                            asCacheData(4, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrSignType, lRow)
+                            asCacheData(5, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrAllowSignOverrideInd, lRow)
+                            asCacheData(6, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrBadDebtOnlyInd, lRow)
+                            asCacheData(7, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrDiscountInd, lRow)
+                            asCacheData(8, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrInProgressInd, lRow)
+                            asCacheData(9, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrContractedPayerInd, lRow)
+                            asCacheData(10, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTrancodeMstrPaymentEntryInd, lRow)
                             ' Output columns 8 and 11 both carry raw column 10.
-                            asCacheData(11, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(10, lRow)
-                            asCacheData(12, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(13, lRow)
-                            asCacheData(13, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(14, lRow)
-                            asCacheData(14, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(15, lRow)
+                            asCacheData(11, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrInProgressInd, lRow)
+                            asCacheData(12, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrNonContractedPayerInd, lRow)
+                            asCacheData(13, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrDiscNoneInd, lRow)
+                            asCacheData(14, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrOptikInd, lRow)
                         End If
                     Next lRow
 
@@ -473,12 +473,12 @@ Partial Public Class MITAREXApp
                     'store the appropriate columns of data into the Array
 
                     For lRow = 1 To lRows
-                        If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(2, lRow) <> sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(3, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(7, lRow) <> "Y" Then
+                        If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrType, lRow) <> sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrSource, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrDeleteInd, lRow) <> "Y" Then
                             lCurrentRow = lCurrentRow + 1
 
-                            asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(1, lRow)
-                            asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(4, lRow)
-                            asCacheData(3, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(2, lRow)
+                            asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrDesc40, lRow)
+                            asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrTranCodeID, lRow)
+                            asCacheData(3, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrType, lRow)
                         End If
                     Next lRow
 
@@ -492,11 +492,11 @@ Partial Public Class MITAREXApp
                     For lRow = 1 To lRows
                         ' Mode 5 also requires raw column 8 to equal sParm3, so an empty sParm3
                         ' matches only rows whose column 8 is empty.
-                        If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(2, lRow) = sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(3, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(7, lRow) <> "Y" And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(8, lRow) = sParm3 Then
+                        If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrType, lRow) = sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrSource, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrDeleteInd, lRow) <> "Y" And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrBadDebtOnlyInd, lRow) = sParm3 Then
                             lCurrentRow = lCurrentRow + 1
 
-                            asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(1, lRow)
-                            asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(4, lRow)
+                            asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrDesc40, lRow)
+                            asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrTranCodeID, lRow)
                         End If
                     Next lRow
 
@@ -513,25 +513,25 @@ Partial Public Class MITAREXApp
                         If sParm3 <> Nothing AndAlso sParm3 <> vbNullString Then
                             ' When sParm3 is given, raw column 6 must match it, and five output
                             ' columns are filled.
-                            If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(3, lRow) = sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(5, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(6, lRow) = sParm3 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(7, lRow) <> "Y" Then
+                            If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrSource, lRow) = sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrSignType, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrAllowSignOverrideInd, lRow) = sParm3 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrDeleteInd, lRow) <> "Y" Then
                                 lCurrentRow = lCurrentRow + 1
 
-                                asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(1, lRow)
-                                asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(4, lRow)
-                                asCacheData(3, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(5, lRow)
-                                asCacheData(4, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(6, lRow)
-                                asCacheData(5, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(8, lRow)
+                                asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrDesc40, lRow)
+                                asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrTranCodeID, lRow)
+                                asCacheData(3, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrSignType, lRow)
+                                asCacheData(4, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrAllowSignOverrideInd, lRow)
+                                asCacheData(5, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrBadDebtOnlyInd, lRow)
                             End If
                         Else
                             ' Without sParm3, only four output columns are filled. Raw column 8
                             ' lands in output column 4 and column 5 is left unset.
-                            If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(3, lRow) = sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(5, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(7, lRow) <> "Y" Then
+                            If matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrSource, lRow) = sParm1 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrSignType, lRow) = sParm2 And matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrDeleteInd, lRow) <> "Y" Then
                                 lCurrentRow = lCurrentRow + 1
 
-                                asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(1, lRow)
-                                asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(4, lRow)
-                                asCacheData(3, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(5, lRow)
-                                asCacheData(4, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(8, lRow)
+                                asCacheData(1, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrDesc40, lRow)
+                                asCacheData(2, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrTranCodeID, lRow)
+                                asCacheData(3, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrSignType, lRow)
+                                asCacheData(4, lCurrentRow) = matCache(CacheIndex.TRAN_CODE_MSTR).asRaw(mmTranCodeMstrBadDebtOnlyInd, lRow)
                             End If
                         End If
                     Next lRow
@@ -597,8 +597,8 @@ Partial Public Class MITAREXApp
                         ' No filter is applied, so the output row always equals the cached row.
                         lCurrentRow = lCurrentRow + 1
 
-                        asCacheData(1, lCurrentRow) = matCache(CacheIndex.ATTENDING_PROVIDERS).asRaw(1, lRow)
-                        asCacheData(2, lCurrentRow) = matCache(CacheIndex.ATTENDING_PROVIDERS).asRaw(2, lRow)
+                        asCacheData(1, lCurrentRow) = matCache(CacheIndex.ATTENDING_PROVIDERS).asRaw(mmRenderingProvidersDesc30, lRow)
+                        asCacheData(2, lCurrentRow) = matCache(CacheIndex.ATTENDING_PROVIDERS).asRaw(mmRenderingProvidersProviderID, lRow)
                     Next lRow
                 End If
 
@@ -615,8 +615,8 @@ Partial Public Class MITAREXApp
                     For lRow = 1 To lRows
                         lCurrentRow = lCurrentRow + 1
 
-                        asCacheData(1, lCurrentRow) = matCache(CacheIndex.ATTENDING_PROVIDERS_ALL).asRaw(1, lRow)
-                        asCacheData(2, lCurrentRow) = matCache(CacheIndex.ATTENDING_PROVIDERS_ALL).asRaw(2, lRow)
+                        asCacheData(1, lCurrentRow) = matCache(CacheIndex.ATTENDING_PROVIDERS_ALL).asRaw(mmRenderingProvidersDesc30, lRow)
+                        asCacheData(2, lCurrentRow) = matCache(CacheIndex.ATTENDING_PROVIDERS_ALL).asRaw(mmRenderingProvidersProviderID, lRow)
                     Next lRow
                 End If
 
@@ -671,9 +671,9 @@ Partial Public Class MITAREXApp
                     For lRow = 1 To lRows
                         ' Every cached row is copied, taking raw columns 1 to 3 in order.
                         lCurrentRow = lCurrentRow + 1
-                        asCacheData(1, lCurrentRow) = matCache(CacheIndex.LOCATIONS).asRaw(1, lRow)
-                        asCacheData(2, lCurrentRow) = matCache(CacheIndex.LOCATIONS).asRaw(2, lRow)
-                        asCacheData(3, lCurrentRow) = matCache(CacheIndex.LOCATIONS).asRaw(3, lRow)
+                        asCacheData(1, lCurrentRow) = matCache(CacheIndex.LOCATIONS).asRaw(mmLocationsDesc40, lRow)
+                        asCacheData(2, lCurrentRow) = matCache(CacheIndex.LOCATIONS).asRaw(mmLocationsLocationID, lRow)
+                        asCacheData(3, lCurrentRow) = matCache(CacheIndex.LOCATIONS).asRaw(mmLocationsPos, lRow)
                     Next lRow
             End Select
         End If
@@ -728,9 +728,9 @@ Partial Public Class MITAREXApp
                     For lRow = 1 To lRows
                         ' Every cached row is copied, taking raw columns 1 to 3 in order.
                         lCurrentRow = lCurrentRow + 1
-                        asCacheData(1, lCurrentRow) = matCache(CacheIndex.USER_LOCATIONS).asRaw(1, lRow)
-                        asCacheData(2, lCurrentRow) = matCache(CacheIndex.USER_LOCATIONS).asRaw(2, lRow)
-                        asCacheData(3, lCurrentRow) = matCache(CacheIndex.USER_LOCATIONS).asRaw(3, lRow)
+                        asCacheData(1, lCurrentRow) = matCache(CacheIndex.USER_LOCATIONS).asRaw(mmLocationsDesc40, lRow)
+                        asCacheData(2, lCurrentRow) = matCache(CacheIndex.USER_LOCATIONS).asRaw(mmLocationsLocationID, lRow)
+                        asCacheData(3, lCurrentRow) = matCache(CacheIndex.USER_LOCATIONS).asRaw(mmLocationsPos, lRow)
                     Next lRow
             End Select
         End If
