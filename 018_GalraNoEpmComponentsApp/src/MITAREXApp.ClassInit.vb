@@ -16,7 +16,6 @@ Partial Public Class MITAREXApp
     ' CLASS FUNCTIONS
     '************************************************************************************************************
     Public Function AppClassInit() As Boolean
-        Dim bReturn As Boolean = False
 
 
 
@@ -26,10 +25,7 @@ Partial Public Class MITAREXApp
             Return False
         End If
 
-        bReturn = True
-
-
-        Return bReturn
+        Return True
     End Function
 
 
