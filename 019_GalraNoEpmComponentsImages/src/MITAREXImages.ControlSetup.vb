@@ -218,10 +218,7 @@ Partial Public Class MITAREXImages
 
         Dim icoIcon As System.Drawing.Icon
 
-        Dim systImage As System.Drawing.Image
-        systImage = pbBtn.Image
-
-        Dim bitMap As Bitmap = CType(systImage, Bitmap)
+        Dim bitMap As Bitmap = CType(pbBtn.Image, Bitmap)
 
         icoIcon = System.Drawing.Icon.FromHandle(bitMap.GetHicon())
 

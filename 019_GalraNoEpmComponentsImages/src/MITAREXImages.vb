@@ -64,7 +64,6 @@ Partial Public Class MITAREXImages
     Public Shared Function LoadImageCursor(ByVal eCursorType As CursorType) As Image
         Dim sCursorID As String = String.Empty
         Dim icoCursor As Icon = Nothing
-        Dim imgcvtImage As ImageConverter
 
         Try
             'get string value
@@ -74,10 +73,6 @@ Partial Public Class MITAREXImages
             icoCursor = _
                 CType(My.Resources.CursorResources.ResourceManager.GetObject(
                     "cur" + sCursorID), Icon)
-
-            'image converter
-            '- icon convert
-            imgcvtImage = New ImageConverter()
 
             'return image
             Return icoCursor.ToBitmap()
@@ -89,7 +84,6 @@ Partial Public Class MITAREXImages
                 icoCursor.Dispose()
                 icoCursor = Nothing
             End If
-            imgcvtImage = Nothing
         End Try
 
     End Function
@@ -114,7 +108,6 @@ Partial Public Class MITAREXImages
     Public Shared Function LoadImageIcon(ByVal eIconType As IconType) As Image
         Dim sIcoType As String
         Dim icoIcon As Icon = Nothing
-        Dim imgCnvtImage As ImageConverter
 
 
         Try
@@ -127,17 +120,12 @@ Partial Public Class MITAREXImages
             'load ico
             icoIcon = CType(My.Resources.IconResources.ResourceManager.GetObject("ico" + sIcoType), Icon)
 
-            'image converter
-            '- icon convert
-            imgCnvtImage = New ImageConverter()
-
             'return image
             Return icoIcon.ToBitmap()
 
         Finally
             If icoIcon IsNot Nothing Then
                 icoIcon.Dispose()
-                imgCnvtImage = Nothing
             End If
         End Try
 
