@@ -101,7 +101,7 @@ Partial Public Class MITAREXMisc
         HideList = True    '...default
         If Not bHideDirtyFlag Then Exit Function
         If iCheckHide = 1 Then
-            If ShowMessageBox("Confirm hide of " & sTemp & "?", CType(CType(vbYesNo + vbQuestion, Microsoft.VisualBasic.MsgBoxStyle) + CType(vbDefaultButton2, Microsoft.VisualBasic.MsgBoxStyle), Microsoft.VisualBasic.MsgBoxStyle), String.Empty) = vbNo Then HideList = False
+            If ShowMessageBox("Confirm hide of " & sTemp & "?", CType(vbYesNo + vbQuestion + vbDefaultButton2, Microsoft.VisualBasic.MsgBoxStyle), String.Empty) = vbNo Then HideList = False
         End If
     End Function
 
@@ -111,9 +111,9 @@ Partial Public Class MITAREXMisc
         If iCheckHide = 1 Then
             ' A patient count of zero or less skips the prompt and allows the hide.
             If mPatients > 1 Then
-                If ShowMessageBox("There are (" & CStr(mPatients) & ") patients associated to " & sTemp & " do you wish to hide the Pharmacy?", CType(CType(vbYesNo + vbQuestion, Microsoft.VisualBasic.MsgBoxStyle) + CType(vbDefaultButton2, Microsoft.VisualBasic.MsgBoxStyle), Microsoft.VisualBasic.MsgBoxStyle), String.Empty) = vbNo Then HideListPharmPatient = False
+                If ShowMessageBox("There are (" & CStr(mPatients) & ") patients associated to " & sTemp & " do you wish to hide the Pharmacy?", CType(vbYesNo + vbQuestion + vbDefaultButton2, Microsoft.VisualBasic.MsgBoxStyle), String.Empty) = vbNo Then HideListPharmPatient = False
             ElseIf mPatients = 1 Then
-                If ShowMessageBox("There is (" & CStr(mPatients) & ") patient associated to " & sTemp & " do you wish to hide the Pharmacy?", CType(CType(vbYesNo + vbQuestion, Microsoft.VisualBasic.MsgBoxStyle) + CType(vbDefaultButton2, Microsoft.VisualBasic.MsgBoxStyle), Microsoft.VisualBasic.MsgBoxStyle), String.Empty) = vbNo Then HideListPharmPatient = False
+                If ShowMessageBox("There is (" & CStr(mPatients) & ") patient associated to " & sTemp & " do you wish to hide the Pharmacy?", CType(vbYesNo + vbQuestion + vbDefaultButton2, Microsoft.VisualBasic.MsgBoxStyle), String.Empty) = vbNo Then HideListPharmPatient = False
             End If
         End If
     End Function
@@ -127,7 +127,7 @@ Partial Public Class MITAREXMisc
         If Not bHideDirtyFlag Then Exit Function
         If iCheckHide = 1 Then
             sMessage = "This action will hide " & sTemp & " in other practices." & vbCrLf & "Confirm hide of " & sTemp & "?"
-            If ShowMessageBox(sMessage, CType(CType(vbYesNo + vbQuestion, Microsoft.VisualBasic.MsgBoxStyle) + CType(vbDefaultButton2, Microsoft.VisualBasic.MsgBoxStyle), Microsoft.VisualBasic.MsgBoxStyle), String.Empty) = vbNo Then HideListMulti = False
+            If ShowMessageBox(sMessage, CType(vbYesNo + vbQuestion + vbDefaultButton2, Microsoft.VisualBasic.MsgBoxStyle), String.Empty) = vbNo Then HideListMulti = False
         End If
     End Function
 

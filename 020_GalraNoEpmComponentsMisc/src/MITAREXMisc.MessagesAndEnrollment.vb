@@ -455,7 +455,7 @@ Partial Public Class MITAREXMisc
         Dim iPortalPersonEnrollementStat As Integer
         iPortalPersonEnrollementStat = EnrollmentStatus(msPersonID, dbClient)
 
-        SetPPEnrollmentImage(CInt(iPortalPersonEnrollementStat), pictureBox)
+        SetPPEnrollmentImage(iPortalPersonEnrollementStat, pictureBox)
         Return iPortalPersonEnrollementStat
     End Function
     'Code Inspection: Overload for (msPersonID As String, Optional dbClient As Data.DatabaseClient = Nothing)

@@ -980,7 +980,7 @@ Partial Public Class MITAREXMisc
             Finally
                 ' The Graphics object holds a native handle and is disposed on every exit,
                 ' including exceptions.
-                If Not (graphicsImage Is Nothing) Then DirectCast(graphicsImage, System.IDisposable).Dispose()
+                If Not (graphicsImage Is Nothing) Then graphicsImage.Dispose()
             End Try
         End With
     End Function

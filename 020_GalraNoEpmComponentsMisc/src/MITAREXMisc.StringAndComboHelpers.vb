@@ -212,7 +212,7 @@ ErrorHandler:
 
             With cb
                 Dim matchFound As Boolean = False
-                Dim ctrlRowValue As String = CStr("")
+                Dim ctrlRowValue As String = ""
                 Dim idx As Integer
 
                 For idx = 0 To .ListCount - 1
