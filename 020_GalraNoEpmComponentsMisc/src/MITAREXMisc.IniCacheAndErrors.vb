@@ -25,22 +25,22 @@ Partial Public Class MITAREXMisc
         Dim IDayMod As Short
 
         Select Case iDateSelection
-            Case 1
+            Case mmTodaysDate
                 sDate = msDate
-            Case 2
+            Case mmCurBeginMonth
                 ' First of the current month: 20240315 becomes 20240301.
                 sDate = Left(msDate, 6) & "01"
-            Case 4
+            Case mmCurBeginYear
                 sDate = Left(msDate, 4) & "0101"
-            Case 5
+            Case mmCurEndYear
                 sDate = Left(msDate, 4) & "1231"
-            Case 7, 10
+            Case mmLastWeek, mmLastWeekDay
                 sDate = msDate
-            Case 6
+            Case mmQuarterEnd
                 sDate = Left(msDate, 4) & "0101"
-            Case 8, 9
+            Case mmNextWeek, mmNextWeekDay
                 sDate = msDate
-            Case 11
+            Case mmFiscalBeginYear
                 Select Case miReportFirstQtr
                     Case 0
                         sDate = Left(msDate, 4) & "0101"
@@ -58,7 +58,7 @@ Partial Public Class MITAREXMisc
                 ' becomes -1 and the result is 10/01/2023. iNumber is ByRef, so the caller's
                 ' variable changes too.
                 If sDate > msDate Then iNumber = iNumber - 1
-            Case 12
+            Case mmFiscalEndYear
                 Select Case miReportFirstQtr
                     Case 0
                         sDate = Left(msDate, 4) & "1231"
@@ -86,8 +86,8 @@ Partial Public Class MITAREXMisc
                 ' the month end, so 01/31 plus one month gives the last day of February.
                 sDate = VB6Helper.Format(CStr(DateAdd(sInterval, iNumber, CDate(sDate))), "mm/dd/yyyy", VB6Helper.FormatTypes.DateFormat)
             Case "w"
-                If iDateSelection = 7 Then sDate = VB6Helper.Format(CStr(DateAdd(DateInterval.WeekOfYear, -1, CDate(sDate))), "mm/dd/yyyy", VB6Helper.FormatTypes.DateFormat)
-                If iDateSelection = 8 Then sDate = VB6Helper.Format(CStr(DateAdd(DateInterval.WeekOfYear, 1, CDate(sDate))), "mm/dd/yyyy", VB6Helper.FormatTypes.DateFormat)
+                If iDateSelection = mmLastWeek Then sDate = VB6Helper.Format(CStr(DateAdd(DateInterval.WeekOfYear, -1, CDate(sDate))), "mm/dd/yyyy", VB6Helper.FormatTypes.DateFormat)
+                If iDateSelection = mmNextWeek Then sDate = VB6Helper.Format(CStr(DateAdd(DateInterval.WeekOfYear, 1, CDate(sDate))), "mm/dd/yyyy", VB6Helper.FormatTypes.DateFormat)
                 ' Weekday counts Sunday as 1, so stepping back weekday-1 days lands on the Sunday
                 ' of that week; a Wednesday (4) goes back 3. Selections 7 and 8 first move one
                 ' week back or forward. iNumber is not used for "w".
@@ -98,12 +98,12 @@ Partial Public Class MITAREXMisc
                 sDate = VB6Helper.Format(CStr(DateAdd(sInterval, iNumber, CDate(sDate))), "mm/dd/yyyy", VB6Helper.FormatTypes.DateFormat)
                 ' Starting from January 1, adding iNumber quarters and taking off a day gives the
                 ' end of the previous quarter. With iNumber 1, 04/01 becomes 03/31.
-                If iDateSelection = 6 Then sDate = VB6Helper.Format(CStr(DateAdd(DateInterval.Day, -1, CDate(sDate))), "mm/dd/yyyy", VB6Helper.FormatTypes.DateFormat)
+                If iDateSelection = mmQuarterEnd Then sDate = VB6Helper.Format(CStr(DateAdd(DateInterval.Day, -1, CDate(sDate))), "mm/dd/yyyy", VB6Helper.FormatTypes.DateFormat)
             Case Else
                 sDate = sDate
         End Select
 
-        If iDateSelection = 9 Then
+        If iDateSelection = mmNextWeekDay Then
             iWeekday = CShort(Weekday(CDate(sDate), FirstDayOfWeek.Sunday))
             If iWeekday = 6 Or iWeekday = 7 Or iWeekday = 1 Then
                 Select Case iWeekday
@@ -123,7 +123,7 @@ Partial Public Class MITAREXMisc
             End If
         End If
 
-        If iDateSelection = 10 Then
+        If iDateSelection = mmLastWeekDay Then
             iWeekday = CShort(Weekday(CDate(sDate), FirstDayOfWeek.Sunday))
             If iWeekday = 2 Or iWeekday = 7 Or iWeekday = 1 Then
                 Select Case iWeekday
