@@ -110,7 +110,7 @@ Exit_Function:
         End Function
 
         Public Sub SetFormFonts(Controls As Control.ControlCollection)
-            fntDefaultForm = New Font(constDefaultFontName, 8)
+            fntDefaultForm = New Font(constDefaultFontName, constDefaultFontSize)
 
             For Each ctrl As Control In Controls
 
@@ -145,7 +145,7 @@ Exit_Function:
 
         Public Sub SetFormDefaults(ByRef oForm As Object, Optional bSetFonts As Boolean = True)
 
-            fntDefaultControls = New Font(constDefaultFontName, 8)
+            fntDefaultControls = New Font(constDefaultFontName, constDefaultFontSize)
 
             ' Panels keep their own background; everything else gets the system control colour.
             If Not TypeOf oForm Is MITAREXPanel Then oForm.BackColor = SystemColors.Control
