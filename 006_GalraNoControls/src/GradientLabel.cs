@@ -252,7 +252,7 @@ namespace GalraNo.Controls
 				if (m_DrawGrad.NGBorder != NGBorderStyles.None)
 				{
 					using (Pen pItem = new Pen(	m_DrawGrad.NGBorderBeginColor, 
-												(float)m_DrawGrad.NGBorderWidth))
+												m_DrawGrad.NGBorderWidth))
 					{
 						// The border is drawn around the client area, so a partial repaint
 						// keeps it at the label's outer edges.
@@ -270,7 +270,7 @@ namespace GalraNo.Controls
 				if (m_DrawGrad.NGBorder != NGBorderStyles.None)
 				{
 					using (Pen pItem = new Pen(	m_DrawGrad.NGBorderBeginColor, 
-												(float)m_DrawGrad.NGBorderWidth))
+												m_DrawGrad.NGBorderWidth))
 					{
 						pevent.Graphics.DrawRectangle(pItem, 0, 0, this.ClientSize.Width - 1, this.ClientSize.Height - 1);
 					}

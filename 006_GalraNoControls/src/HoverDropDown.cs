@@ -74,7 +74,7 @@ namespace GalraNo.Controls
                     apt.x = (short)(message.LParam.ToInt32() & 0xffff);
                     apt.y = (short)((message.LParam.ToInt32() & 0xffff0000) >> 16);
 
-                    bool bInsideMe = this.ClientRectangle.Contains((int)apt.x, (int)apt.y);
+                    bool bInsideMe = this.ClientRectangle.Contains(apt.x, apt.y);
                     if (bInsideMe == true)
                     {
                         this.Close();

@@ -66,7 +66,7 @@ namespace GalraNo.Controls.Combobox
       }
       // The fallback cannot be told apart from a stored zero. The same holds for each typed getter
       // below.
-      return (byte)0;
+      return 0;
     }
     
     /// <summary>
@@ -135,7 +135,7 @@ namespace GalraNo.Controls.Combobox
       if (floatObj is float) {
         return (float)floatObj;
       }
-      return (float)0;
+      return 0;
     }
 
     /// <summary>
@@ -158,7 +158,7 @@ namespace GalraNo.Controls.Combobox
       if (intObj is int) {
         return (int)intObj;
       }
-      return (int)0;
+      return 0;
     }
     
     /// <summary>
@@ -181,7 +181,7 @@ namespace GalraNo.Controls.Combobox
       if (longObj is long) {
         return (long)longObj;
       }
-      return (long)0;
+      return 0;
     }
     
     /// <summary>
@@ -224,7 +224,7 @@ namespace GalraNo.Controls.Combobox
       if (shortObj is short) {
         return (short)shortObj;
       }
-      return (short)0;
+      return 0;
     }
 
     /// <summary>

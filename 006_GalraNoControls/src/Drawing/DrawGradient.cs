@@ -96,7 +96,7 @@ namespace GalraNo.Controls.Drawing
                 // entries only.
                 if (a > 1.0 || a < 0.0)
                     return;
-                fFloat[i] = (float)a;
+                fFloat[i] = a;
             }
         }
 

@@ -138,7 +138,7 @@ namespace GalraNo.Controls.TextBox
                 if (msText.Length > this.msMask.Length - 2)
                 {
                     this.Text = this.msTextField;
-                    this.SelectionStart = (int)iCaretEndPosition;
+                    this.SelectionStart = iCaretEndPosition;
                     SystemSounds.Beep.Play();
                     this.mbChanging = false;
                     base.OnTextChanged(e);
@@ -173,7 +173,7 @@ namespace GalraNo.Controls.TextBox
                 {
                     if (iCaretEndPosition == this.msMask.Length - 3)
                     {
-                        this.SelectionStart = (int)iCaretEndPosition;
+                        this.SelectionStart = iCaretEndPosition;
                     }
                     else
                     {
@@ -198,7 +198,7 @@ namespace GalraNo.Controls.TextBox
                     sSymbol = sMask.Substring(iCaretEndPosition - 2,1);
                     if (int.TryParse(sSymbol, out iCommaCount))
                     {
-                        this.SelectionStart = (int)iCaretEndPosition;
+                        this.SelectionStart = iCaretEndPosition;
                     }
                     else
                     {
