@@ -500,7 +500,6 @@ namespace GalraNo.Controls
 		private void CatchHandler(Exception eEx, string sFunction)
 		{
 			string sMessage = "";
-			Type t = null;
 
 			if (null == eEx)
 			{
@@ -508,7 +507,6 @@ namespace GalraNo.Controls
 			}
 			else
 			{
-				t   = eEx.GetType();			
 				sMessage = eEx.Message;
 
 				ExceptionHandler.HandleException(eEx);

@@ -307,11 +307,9 @@ namespace GalraNo.Controls
             }
             else
             {
-                System.Type tType;
                 string sMsg;
 
 
-                tType = eEx.GetType();
                 sMsg = eEx.Message;
 
                 throw new System.Exception ( "GradientPanel::" + sFunction + "\n" + sMsg );

@@ -670,16 +670,14 @@ namespace GalraNo.Controls.Grids
         /// <returns>The total height of the rendered string.</returns>
         private int RenderTextInRectangle(EditControlParameters parms, string s, Font f, int x, int y, Color fcolor)
         {
-            string s2 = s;
-            Font f2 = f;
-            int iWidth = parms.GetWidthForStringAndFont(s2, f2);
+            int iWidth = parms.GetWidthForStringAndFont(s, f);
             // The rectangle is a quarter wider than the measured text, for example 120 px measured
             // gives 120 + 30 = 150 px. The graphics clipping is kept, so anything past the cell
             // edge is still clipped.
             int iWidthAddon = iWidth / 4;
-            int iHeight = parms.GetHeightForStringAndFont(s2, f2);
+            int iHeight = parms.GetHeightForStringAndFont(s, f);
             Rectangle r = new Rectangle(x, y, iWidth + iWidthAddon, iHeight);
-            TextRenderer.DrawText(parms.CellPaintingArgs.Graphics, s2, f2, r, fcolor,
+            TextRenderer.DrawText(parms.CellPaintingArgs.Graphics, s, f, r, fcolor,
                 TextFormatFlags.PreserveGraphicsClipping |
                 TextFormatFlags.EndEllipsis |
                 TextFormatFlags.NoPrefix);

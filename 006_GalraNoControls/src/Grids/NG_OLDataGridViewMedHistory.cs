@@ -214,14 +214,11 @@ namespace GalraNo.Controls.Grids
       // equal dates keep their list order.
       if( direction == ListSortDirection.Descending )
       {
-        IOrderedEnumerable<NG_OLDataGridViewData> data = sortedList.OrderByDescending( row => row.LastFillDate );
-
-        return data;
+        return sortedList.OrderByDescending( row => row.LastFillDate );
       }
       else
       {
-        IOrderedEnumerable<NG_OLDataGridViewData> data = sortedList.OrderBy( row => row.LastFillDate );
-        return data;
+        return sortedList.OrderBy( row => row.LastFillDate );
       }
     }
 
@@ -981,12 +978,10 @@ namespace GalraNo.Controls.Grids
     {
       EditControlParameters parms = new EditControlParameters( e, bindRowData, cellStyle );
 
-      // Grab the text to be used.
-      string cellText = stringToDraw;
       Font cellFont = parms.BoldFont;
 
       // Measure the text to be displayed
-      Size textBounds = TextRenderer.MeasureText( e.Graphics, cellText, parms.BoldFont );
+      Size textBounds = TextRenderer.MeasureText( e.Graphics, stringToDraw, parms.BoldFont );
 
       // Construct the rectangle bounds that the text will be drawn inside.
       int left = e.CellBounds.Left + cellStyle.Padding.Left;
@@ -1001,7 +996,7 @@ namespace GalraNo.Controls.Grids
       }
 
       // Paint the cell.
-      TextRenderer.DrawText( e.Graphics, cellText, cellFont, new Rectangle( left, top, width, height ), fcolor, TextFormatFlags.EndEllipsis | TextFormatFlags.VerticalCenter | TextFormatFlags.PreserveGraphicsClipping );
+      TextRenderer.DrawText( e.Graphics, stringToDraw, cellFont, new Rectangle( left, top, width, height ), fcolor, TextFormatFlags.EndEllipsis | TextFormatFlags.VerticalCenter | TextFormatFlags.PreserveGraphicsClipping );
 
       // dispose the fonts
       parms.BoldFont?.Dispose();
@@ -1023,15 +1018,12 @@ namespace GalraNo.Controls.Grids
     /// <returns></returns>
     private int RenderTextInRectangle( EditControlParameters parms, string s, Font f, int x, int y, Color fcolor )
     {
-      string cellText = s;
-      Font cellFont = f;
-
-      int width = parms.GetWidthForStringAndFont( cellText, cellFont );
-      int height = parms.GetHeightForStringAndFont( cellText, cellFont );
+      int width = parms.GetWidthForStringAndFont( s, f );
+      int height = parms.GetHeightForStringAndFont( s, f );
 
       Rectangle r = new Rectangle( x, y, width, height );
 
-      TextRenderer.DrawText( parms.CellPaintingArgs.Graphics, cellText, cellFont, r, fcolor, TextFormatFlags.EndEllipsis | TextFormatFlags.NoPrefix | TextFormatFlags.PreserveGraphicsClipping );
+      TextRenderer.DrawText( parms.CellPaintingArgs.Graphics, s, f, r, fcolor, TextFormatFlags.EndEllipsis | TextFormatFlags.NoPrefix | TextFormatFlags.PreserveGraphicsClipping );
 
       return height;
     }
@@ -1132,9 +1124,8 @@ namespace GalraNo.Controls.Grids
       // throws and is swallowed in CellPainting, leaving default painting.
       if( bindRowData.AdditionalColumns[e.ColumnIndex - 5] is string )
       {
-        string stringToDraw = bindRowData.AdditionalColumns[e.ColumnIndex - 5].ToString();
         // Grab the text to be used.
-        string cellText = (string)stringToDraw;
+        string cellText = bindRowData.AdditionalColumns[e.ColumnIndex - 5].ToString();
         Font cellFont = cellStyle.Font;
 
         // Measure the text to be displayed

@@ -230,18 +230,17 @@ namespace GalraNo.Controls.TextBox
                     data = Clipboard.GetDataObject();
                     string value = (string)data.GetData(typeof(string));
 
-                    string tempText = value;
                     int insertAt = this.SelectionStart;
 
                     // Only numeric characters are inserted.
                     // Reverse for loop, otherwise we clobber the passed string
-                    for (int i = tempText.Length - 1; i >= 0; i--)
+                    for (int i = value.Length - 1; i >= 0; i--)
                     {
-                        if (NumericTextBox.IsNumeric(tempText[i]))
+                        if (NumericTextBox.IsNumeric(value[i]))
                         {
                             // Each assignment raises TextChanged, so MoneyTextBox refills once per
                             // inserted character.
-                            Text = Text.Insert(insertAt, tempText[i].ToString());
+                            Text = Text.Insert(insertAt, value[i].ToString());
                         }
                     }
                     
