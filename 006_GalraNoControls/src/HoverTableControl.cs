@@ -66,17 +66,17 @@ namespace GalraNo.Controls
 			this.Width = dgDataGrid.Width;
 		}
 
-		bool _bHideHeader = true;
+		bool _bColumnHeadersVisible = true;
 		/// <summary>
 		/// Set this flag to false to hide control header,for example replacing components for home page , consolidated medical history
 		/// </summary>
 		public bool ColumnHeadersVisible
 		{
-			get { return _bHideHeader; }
+			get { return _bColumnHeadersVisible; }
 			set
 			{
-				_bHideHeader = value;
-				if (!_bHideHeader)
+				_bColumnHeadersVisible = value;
+				if (!_bColumnHeadersVisible)
 				{
 					dgDataGrid.ColumnHeadersVisible = false;
 				}

@@ -222,8 +222,8 @@ namespace GalraNo.Controls.Grids
             {
                 // Removes each subscriber so this item no longer holds references to its listeners
                 // after disposal.
-                foreach (Delegate document in _changed.GetInvocationList())
-                    _changed -= document as PropertyChangedEventHandler;
+                foreach (Delegate handler in _changed.GetInvocationList())
+                    _changed -= handler as PropertyChangedEventHandler;
                 // Cleared so a later OnPropertyChanged finds no handlers.
                 _changed = null;
             }

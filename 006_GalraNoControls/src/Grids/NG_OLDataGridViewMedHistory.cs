@@ -816,7 +816,7 @@ namespace GalraNo.Controls.Grids
         // colour.
         if( !bSelected )
           textColor = bindRowData.ImageTextColor;
-        SolidBrush blackBrush = new SolidBrush( textColor );
+        SolidBrush textBrush = new SolidBrush( textColor );
         StringFormat format = new StringFormat();
         format.Alignment = StringAlignment.Center;
         format.FormatFlags = StringFormatFlags.NoWrap;
@@ -824,12 +824,12 @@ namespace GalraNo.Controls.Grids
         format.Trimming = StringTrimming.None;
         RectangleF rec = new RectangleF( 0, 0, bitmap.Width, bitmap.Height );
 
-        gfx.DrawString( bindRowData.ImageText, font, blackBrush, rec, format );
+        gfx.DrawString( bindRowData.ImageText, font, textBrush, rec, format );
 
         e.Graphics.DrawImage( bitmap, e.CellBounds.Left, e.CellBounds.Top );
 
         font.Dispose();
-        blackBrush.Dispose();
+        textBrush.Dispose();
         gfx.Dispose();
         bitmap.Dispose();
         format.Dispose();
@@ -1052,14 +1052,14 @@ namespace GalraNo.Controls.Grids
       // indent for italic
       int newY = parms.Y;
       int newX = parms.X;
-      string focusMarker = "";
+      string padding = "";
       // In single-line format the parts run left to right, each shifted by the previous part's
       // padded width less 1 and prefixed with five spaces. Otherwise each part goes one padded
       // line height (less 1) lower.
       if( bUseSingleLineFormat )
       {
         newX += parms.GetWidthForStringAndFont( parms.FromClause, font ) - 1;
-        focusMarker = "     ";
+        padding = "     ";
       }
       else
       {
@@ -1072,7 +1072,7 @@ namespace GalraNo.Controls.Grids
       if( parms.Subject != string.Empty
         || parms.Description != string.Empty )
       {
-        int height = this.RenderTextInRectangle( parms, focusMarker + parms.Subject, font, newX, newY, this.RightColumnForeColor == Color.Empty ? fcolor : this.RightColumnForeColor );
+        int height = this.RenderTextInRectangle( parms, padding + parms.Subject, font, newX, newY, this.RightColumnForeColor == Color.Empty ? fcolor : this.RightColumnForeColor );
         if( !bUseSingleLineFormat )
         {
           rowHeight += height;
@@ -1082,11 +1082,11 @@ namespace GalraNo.Controls.Grids
       if( parms.Description != string.Empty )
       {
         // indent for italic
-        focusMarker = "";
+        padding = "";
         if( bUseSingleLineFormat )
         {
           newX += parms.GetWidthForStringAndFont( parms.Subject, font ) - 1;
-          focusMarker = "     ";
+          padding = "     ";
         }
         else
         {
@@ -1094,7 +1094,7 @@ namespace GalraNo.Controls.Grids
         }
 
         font = parms.ItalicFont;
-        int height = this.RenderTextInRectangle( parms, focusMarker + parms.Description, font, newX, newY, this.RightColumnForeColor == Color.Empty ? fcolor : this.RightColumnForeColor );
+        int height = this.RenderTextInRectangle( parms, padding + parms.Description, font, newX, newY, this.RightColumnForeColor == Color.Empty ? fcolor : this.RightColumnForeColor );
         if( !bUseSingleLineFormat )
         {
           rowHeight += height;

@@ -51,7 +51,7 @@ namespace GalraNo.Controls.GroupBox {
             CollapseButtonGradient.SpectRelIntensities = "0.0, 0.4, 0.5, 0.6, 1.0";
             CollapseButtonGradient.SpectRelPositions = "0.0, 0.4, 0.5, 0.6, 1.0";
             CollapseButtonGradient.SpectrumCentering = SpectrumTypes.Custom;
-            MouseClick += new MouseEventHandler(CustomControl1_MouseClick);
+            MouseClick += new MouseEventHandler(CollapsibleGradientGroupBox_MouseClick);
 		}
 		#endregion Constructor
 
@@ -62,7 +62,7 @@ namespace GalraNo.Controls.GroupBox {
         /// </summary>
         /// <param name="sender"></param>
         /// <param name="e"></param>
-        private void CustomControl1_MouseClick(object sender, MouseEventArgs e) {
+        private void CollapsibleGradientGroupBox_MouseClick(object sender, MouseEventArgs e) {
             // Clicks outside the button are ignored, including clicks elsewhere in the titlebar.
             if(ButtonBounds.Contains(e.Location)) {
                 ToggleCollapse();

@@ -244,7 +244,7 @@ namespace GalraNo.Controls.WordViewer
                 try
                 {
                     // Try capturing the main window of the process
-                    int iSemaphore = 0;
+                    int iPollCount = 0;
                     // Polls about 2000 times, sleeping 1 ms each time and pumping messages so the
                     // UI stays responsive, until the process reports a main window.
                     while (_process.MainWindowHandle.ToInt32() == 0)
@@ -252,11 +252,11 @@ namespace GalraNo.Controls.WordViewer
                         System.Threading.Thread.Sleep(1);
                         _process.Refresh();
                         Application.DoEvents();
-                        if (iSemaphore == 2000)
+                        if (iPollCount == 2000)
                         {
                             throw new Exception("Fail to capture process main window.");
                         }
-                        ++iSemaphore;
+                        ++iPollCount;
                     }
                     _wordhWnd = _process.MainWindowHandle.ToInt32();
                 }
