@@ -757,11 +757,11 @@ namespace GalraNo.iFX.Utilities.LogViewer.NGLogViewer
         public void grabFile(string filePath, bool lastFile = true)
         {
             XElement xml;
-            bool keepTrying = false;
+            bool done = false;
 
-            // The loop ends after one pass. keepTrying becomes true both when parsing succeeds and
+            // The loop ends after one pass. done becomes true both when parsing succeeds and
             // when it throws XmlException.
-            while (!keepTrying)
+            while (!done)
             {
                 try
                 {
@@ -769,7 +769,7 @@ namespace GalraNo.iFX.Utilities.LogViewer.NGLogViewer
                     // Wrapping the text in a <logfile> element gives the file's <event> elements
                     // the single root that XElement.Parse needs.
                     xml = XElement.Parse("<logfile>" + File.ReadAllText(filePath) + "</logfile>");
-                    keepTrying = true;
+                    done = true;
 
                     // Exceptions other than XmlException, such as a failed file read, pass to the
                     // caller.
@@ -785,7 +785,7 @@ namespace GalraNo.iFX.Utilities.LogViewer.NGLogViewer
                 }
                 catch (System.Xml.XmlException xe)
                 {
-                    keepTrying = true;
+                    done = true;
                     ErrorHandler.HandleException(xe, "Unable to parse the log file.");
                 }
             }
