@@ -80,13 +80,11 @@ namespace GalraNo.AuditReportTool.Report
                     // Only the platform newline sequence is flattened, and single and double
                     // quotes become spaces so the wrapping quotes added below stay balanced.
                     recordAsLine = recordAsLine.Replace(Environment.NewLine, " ").Replace("'", " ").Replace('"', ' ');
-                    // Only values that contain something shaped like a tag are decoded, collapsed,
-                    // cleared of the line breaks and quotes that decoding brings back, and wrapped
-                    // in double quotes.
+                    // Only values that contain something shaped like a tag are decoded, collapsed
+                    // and wrapped in double quotes.
                     if (regex.IsMatch(recordAsLine))
                     {
-                        recordAsLine = ConvertHtmlToSingleLine(recordAsLine)
-                            .Replace('\r', ' ').Replace('\n', ' ').Replace('"', ' ');
+                        recordAsLine = ConvertHtmlToSingleLine(recordAsLine);
                         recordAsLine = string.Format("\"{0}\"", recordAsLine);
                     }
 
@@ -135,8 +133,7 @@ namespace GalraNo.AuditReportTool.Report
                     recordAsLine = recordAsLine.Replace(Environment.NewLine, " ").Replace("'", " ").Replace('"', ' ');
                     if (regex.IsMatch(recordAsLine))
                     {
-                        recordAsLine = ConvertHtmlToSingleLine(recordAsLine)
-                            .Replace('\r', ' ').Replace('\n', ' ').Replace('"', ' ');
+                        recordAsLine = ConvertHtmlToSingleLine(recordAsLine);
                         recordAsLine = string.Format("\"{0}\"", recordAsLine);
                     }
 
@@ -162,7 +159,9 @@ namespace GalraNo.AuditReportTool.Report
             // next tag start into ">.<", so "</b>\r\n  <i>" becomes "</b>.<i>".
             var replace = new Regex("(>|$)(\\W|\\n|\\r)+<", RegexOptions.Multiline);
             resultString = replace.Replace(resultString, ">.<");
-            return resultString;
+            // Line breaks and double quotes that decoding brought back become spaces, so the value
+            // stays on one line inside the quotes its caller wraps it in.
+            return resultString.Replace('\r', ' ').Replace('\n', ' ').Replace('"', ' ');
         }
     }
 }
