@@ -691,13 +691,15 @@ namespace GalraNo.iFX.Utilities.LogViewer.NGLogViewer
                 // paint the cursor to a wait state...
                 this.Cursor = Cursors.WaitCursor;
 
+                // Paths are matched ignoring case, as Windows paths are.
+                bool isOpen(string file) => fileMetaDataList.Exists(s => string.Equals(s.fullFileName,
+                    file, StringComparison.CurrentCultureIgnoreCase));
+
                 // Walks backwards so RemoveAt(x) shifts only entries already visited.
                 for (int x = selectedFiles.Count - 1; x >= 0; x--)
                 {
                     var selectedFile = selectedFiles[x];
-                    // Paths are matched ignoring case, as Windows paths are.
-                    if (fileMetaDataList.FindIndex(s => string.Equals(s.fullFileName,
-                        selectedFile, StringComparison.CurrentCultureIgnoreCase)) > -1)
+                    if (isOpen(selectedFile))
                     {
                         // In multi-select an open file is dropped while others remain; as the last
                         // one left, it stops with a message. In single select it returns without a
@@ -734,8 +736,7 @@ namespace GalraNo.iFX.Utilities.LogViewer.NGLogViewer
                     // The walk is backwards, so the front-most file not already open is loaded
                     // last. Only that call binds the grid and sets the sort indicators; the
                     // earlier files only add rows.
-                    grabFile(selectedFile, selectedFiles.Take(x).All(f => fileMetaDataList.Exists(s => string.Equals(s.fullFileName,
-                        f, StringComparison.CurrentCultureIgnoreCase))));
+                    grabFile(selectedFile, selectedFiles.Take(x).All(isOpen));
 
                     if (singleFileMode)
                     {
