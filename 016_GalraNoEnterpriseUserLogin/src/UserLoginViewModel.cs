@@ -439,10 +439,7 @@ namespace GalraNo.Enterprise.UserLogin
             Enterprises = new List<EnterpriseModel>(enters);
             EnterpriseSelectedItem = Enterprises.FirstOrDefault();
 
-            var practs = await _userLoginDataAccess.Practices();
-
-            Practices = practs.Where(x => x.EnterpriseId == Enterprises.FirstOrDefault()?.EnterpriseId).ToList();
-            PracticeSelectedItem = Practices.FirstOrDefault();
+            await LoadPracticesOfSelectedEnterprise();
 
             Release = await _userLoginDataAccess.Release();
             Database = await _userLoginDataAccess.Database();
@@ -514,6 +511,16 @@ namespace GalraNo.Enterprise.UserLogin
         }
 
         /// <summary>
+        /// Shows only the practices of the selected enterprise and selects the first of them.
+        /// </summary>
+        private async Task LoadPracticesOfSelectedEnterprise()
+        {
+            var practs = await _userLoginDataAccess.Practices();
+            Practices = practs.Where(x => x.EnterpriseId == EnterpriseSelectedItem?.EnterpriseId).ToList();
+            PracticeSelectedItem = Practices.FirstOrDefault();
+        }
+
+        /// <summary>
         /// Blank domain names are dropped. The first remaining name is selected, or null when none
         /// remain.
         /// </summary>
@@ -566,9 +573,7 @@ namespace GalraNo.Enterprise.UserLogin
                     }
                 }
 
-                var practs = await _userLoginDataAccess.Practices();
-                Practices = practs.Where(x => x.EnterpriseId == EnterpriseSelectedItem?.EnterpriseId).ToList();
-                PracticeSelectedItem = Practices.FirstOrDefault();
+                await LoadPracticesOfSelectedEnterprise();
             }
             catch (Exception)
             {
