@@ -6,6 +6,8 @@ Imports VB6 = Microsoft.VisualBasic.Compatibility.VB6.Support
 Partial Public Class MITAREXImages
     Implements System.IDisposable
 
+    Private Declare Function DestroyIcon Lib "user32" (ByVal hIcon As IntPtr) As Boolean
+
 #Region "Public Methods"
     ''' <summary>
     ''' Same as SetImageAnimation.
@@ -220,7 +222,10 @@ Partial Public Class MITAREXImages
 
         Dim bitMap As Bitmap = CType(pbBtn.Image, Bitmap)
 
-        icoIcon = System.Drawing.Icon.FromHandle(bitMap.GetHicon())
+        Dim hIcon As IntPtr = bitMap.GetHicon()
+        icoIcon = CType(System.Drawing.Icon.FromHandle(hIcon).Clone(), System.Drawing.Icon)
+        ' user32 is there only on Windows; Mono elsewhere has no DestroyIcon entry point.
+        If Environment.OSVersion.Platform = PlatformID.Win32NT Then DestroyIcon(hIcon)
 
         ' The target's Icon property is tried first and Picture second; if it has neither, the
         ' failure is swallowed and the control is left unchanged.
