@@ -1110,13 +1110,14 @@ Fail:
     Public Function ComputeEndTime30DayIntervalHack(ByRef sTime As String, ByRef ID As Long) As String
         ' Same arithmetic as ComputeEndTime, but with a Long interval and no error handler, so bad
         ' input raises to the caller.
-        Dim sHour, sMin As New VB6Helper.FixedLengthString(2)
+        Dim sHour As String
+        Dim sMin As New VB6Helper.FixedLengthString(2)
 
         ' Hours are not reduced modulo 24. "0800" plus 12000 minutes gives hour 8 + 200 = 208 and
         ' minute 0.
-        sHour.Value = VB6Helper.Format(CStr(CDbl(Left(Trim(sTime), 2)) + Int(ID / 60) + Int((CDbl(Right(Trim(sTime), 2)) + (ID Mod 60)) / 60)), "00")
+        sHour = VB6Helper.Format(CStr(CDbl(Left(Trim(sTime), 2)) + Int(ID / 60) + Int((CDbl(Right(Trim(sTime), 2)) + (ID Mod 60)) / 60)), "00")
         sMin.Value = VB6Helper.Format(CStr((CDbl(Right(Trim(sTime), 2)) + (ID Mod 60)) Mod 60), "00")
-        ComputeEndTime30DayIntervalHack = sHour.Value & sMin.Value
+        ComputeEndTime30DayIntervalHack = sHour & sMin.Value
 
     End Function
 
