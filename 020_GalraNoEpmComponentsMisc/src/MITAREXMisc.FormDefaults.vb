@@ -98,7 +98,7 @@ Exit_Function:
                     StringParse = sElements(iFrom - 1)
                 Else
                     'Each element is followed by a separator
-                    For iLoop = iFrom To iThru
+                    For iLoop = iFrom To Math.Min(iThru, sElements.Length)
                         ' A range result keeps a trailing separator, so "a|b|c" with fields 1 to 2
                         ' gives "a|b|".
                         sNew = sNew & sElements(iLoop - 1) & sSeparator
@@ -134,6 +134,7 @@ Exit_Function:
                 If ctrl.Controls.Count > 0 Then
                     If processChildren Then
                         SetFormFonts(ctrl.Controls)
+                        fntDefaultForm = New Font(constDefaultFontName, constDefaultFontSize)
                     End If
                 End If
 
