@@ -44,7 +44,7 @@ Partial Public Class MITAREXMisc
             ' Control types not listed here keep their current colour and font.
             Select Case sControlType
                 Case "LABEL", "SSFRAME", "FRAME", "CHECKBOX", "FPBTN",
-                     "NGEPMCFPBTN", "GROUPBOX", "NGEPMCLABEL", "NGEPMCCHECKBOX", "ULTRALABEL"
+                     "NGEPMCFPBTN", "GROUPBOX", "NGEPMCLABEL", "NGEPMCCHECKBOX", "ULTRAGROUPBOX", "ULTRALABEL"
                     acLabels(iControlIndex).ForeColor = SystemColors.WindowText
                     fntReqFont3 = New Font(CType(acLabels(iControlIndex).Font, Font), FontStyle.Regular)
                     acLabels(iControlIndex).Font = fntReqFont3
@@ -176,7 +176,7 @@ ErrorHandler:
                         If (StringParse(CStr(.Items(i).TagVariant), vbTab, iSearchCol, iSearchCol).Equals(sMatch)) Then
                             ' In multi-select lists the match is added to any existing selection.
                             ' Only the first match is taken.
-                            If (.SelectionMode = SelectionMode.MultiSimple OrElse .SelectionMode =
+                            If TypeOf cCtrl Is ListBox AndAlso (.SelectionMode = SelectionMode.MultiSimple OrElse .SelectionMode =
                                 SelectionMode.MultiExtended) Then
                                 .SetSelected(i, True)
                                 Exit For
@@ -186,7 +186,7 @@ ErrorHandler:
                             End If
                         Else
                             If .Items.Item(i).Text.Trim().ToUpper() = sMatch Then
-                                If (.SelectionMode = SelectionMode.MultiSimple OrElse .SelectionMode =
+                                If TypeOf cCtrl Is ListBox AndAlso (.SelectionMode = SelectionMode.MultiSimple OrElse .SelectionMode =
                                     SelectionMode.MultiExtended) Then
                                     .SetSelected(i, True)
                                     Exit For
@@ -204,7 +204,7 @@ ErrorHandler:
                 ' The loop ends with i equal to iTotal only when no Exit For ran, which means no
                 ' match was found.
                 If (i = iTotal) Then
-                    .ListIndex = -1
+                    .SelectedIndex = -1
                 End If
             End With
         ElseIf Not cCtrl.GetType().FullName.IndexOf("MITAREXComboEx") < 0 Then
