@@ -924,15 +924,13 @@ Partial Public Class MITAREXMisc
         Get
             ' The cached value is reused unless it is still null or empty.
             If String.IsNullOrEmpty(msExceptionLogfile) Then
-                If Not String.IsNullOrEmpty(msErrorLogfile) Then
+                If Not String.IsNullOrEmpty(msErrorLogfile) AndAlso msErrorLogfile.Contains("\") Then
                     ' Keeps the error log's folder and swaps in a fixed file name. For example,
                     ' "C:\Logs\err.log" gives "C:\Logs" and then "C:\Logs\NGExceptions.log".
-                    ' ErrorLogfile must contain at least one backslash for Substring to accept the
-                    ' length.
                     Dim sExceptionLogfile As String = msErrorLogfile.Substring(0, msErrorLogfile.LastIndexOf("\"))
                     msExceptionLogfile = sExceptionLogfile & "\NGExceptions.log"
                 Else
-                    ' Falls back to LocalDirectory when no error log path is set, so
+                    ' Falls back to LocalDirectory when no error log folder is set, so
                     ' LocalDirectory should be assigned before the first read.
                     msExceptionLogfile = msLocalDirectory & "\NGExceptions.log"
                 End If
