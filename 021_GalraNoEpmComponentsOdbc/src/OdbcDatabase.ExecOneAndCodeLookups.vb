@@ -57,6 +57,7 @@ Partial Public Class OdbcDatabase
         While iCount <= c_DBDEADLOCKMAX
           If bAllocateStatement Then
             macConstants(meConnectionID).Hstmt = lHstmt
+            iReturn = -1
           Else
             ' Without statement allocation, iReturn is reset on each pass so the statement runs
             ' again.
@@ -356,6 +357,7 @@ Partial Public Class OdbcDatabase
             End If
         End Select
 
+        SyncLock mobjLock
         macConstants(meConnectionID).Hstmt = iHstmt
 
         If lRetCode = -1 Then
@@ -401,11 +403,9 @@ Partial Public Class OdbcDatabase
 
         'Save the Date/Time Found and when ...
         msDBLastDateTime = Mid(sDateResult, 6, 2) & "/" & Mid(sDateResult, 9, 2) & "/" & Mid(sDateResult, 3, 2) & " " & DBFormat(sDateResult, TransTypeFormat.mmFormatDateTimeTime, True) & "M"
+        msNowLastDateTime = CStr(DateAndTime.Now)
+        End SyncLock
       End If
-
-      ' This is refreshed on every call, so the elapsed time above is measured from the previous
-      ' call, not from the last server query.
-      msNowLastDateTime = CStr(DateAndTime.Now)
 
       Select Case sFormat
         Case "KEY"
