@@ -611,7 +611,7 @@ Public Class Database
                 Try
                     Return moRemoteDB.DBExecDirect(lHstmt, sSQL, sError)
                 Catch ex As Exception
-
+                    Throw
                 End Try
             End If
         Else
@@ -860,7 +860,7 @@ Public Class Database
             ' You can return null if InitialLeaseTime is set to null in the 
             ' config file or by Lifetime services.
             Console.WriteLine("Cannot lease.")
-            Return 0
+            Return Nothing
         Else
             ' Only set InitialLeaseTime if you want to override the one in config file.
             lease.InitialLeaseTime = New TimeSpan(365, 0, 0)
@@ -904,7 +904,7 @@ Public Class Database
     ' ##ModelId=32EDBB7B02C6
     Public Function DBLoadSingle(ByVal oTrans() As Object, ByRef cTrans As MITAREXTransType, Optional ByRef abBinOut As Object = Nothing) As Short
         CheckMisc()
-        Return moDB.DBLoadSingle(oTrans, cTrans)
+        Return moDB.DBLoadSingle(oTrans, cTrans, abBinOut)
     End Function
 
     ' ##ModelId=32EDBB7B034A
@@ -968,7 +968,7 @@ Public Class Database
     ' ##ModelId=32EDBB7C018E
     Public Function DBTransSingle(ByVal oTrans() As Object, ByRef cTrans As MITAREXTransType, Optional ByRef abBinOut As Object = Nothing) As Short
         CheckMisc()
-        Return moDB.DBTransSingle(oTrans, cTrans)
+        Return moDB.DBTransSingle(oTrans, cTrans, abBinOut)
     End Function
 
     ' ##ModelId=32EDBB7D00E3
@@ -1122,7 +1122,7 @@ Public Class Database
     'New cache load methods
     Public Function LoadFromCache(ByRef asCacheData(,) As String, ByVal eCacheMode As Epm.Components.App.CacheMode, Optional ByVal vParm1 As Object = Nothing, _
        Optional ByVal vParm2 As Object = Nothing, Optional ByVal vParm3 As Object = Nothing) As Short
-        Return moDB.LoadFromCache(asCacheData, eCacheMode, vParm1, vParm2)
+        Return moDB.LoadFromCache(asCacheData, eCacheMode, vParm1, vParm2, vParm3)
     End Function
 
     Public Function FormatQuotes(ByVal sInput As String, ByVal iFormat As TransTypeFormat) As String
