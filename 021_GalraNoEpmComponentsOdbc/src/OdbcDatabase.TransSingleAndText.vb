@@ -29,256 +29,259 @@ Partial Public Class OdbcDatabase
         Dim sExecTrans As String
 
         System.Threading.Monitor.Enter(mobjLock)
+        Try
 
-        sExecTrans = cTrans.Trans.Substring(0, 3).ToUpper()
-        Select Case sExecTrans
-            Case "SEL", "SP_"
-                dbtr = DBLoadSingle(oTrans, cTrans, abBinOut)
-            Case "INS"
-                If String.IsNullOrEmpty(cTrans.Values) OrElse cTrans.Values.Trim.Length = 0 Then
-                    NumParams = 0
-                    sInsVals = String.Empty
-                    sInsCols = String.Empty
-                    If Not cTrans.VarColumns Is Nothing AndAlso cTrans.VarColumns.Trim().Length > 0 _
-                        AndAlso Not cTrans.Columns Is Nothing AndAlso cTrans.Columns.Trim().Length > 0 Then
-                        sInsCols = Trim(cTrans.VarColumns) & ","
-                    Else
-                        sInsCols = Trim(cTrans.VarColumns)
-                    End If
-
-                    i = 0
-                    While (True)
-                        sParsedColumn = Trim(modODBC.String_parse(cTrans.VarColumns, ",", CShort(i + 1), CShort(i + 1)))
-                        If sParsedColumn = String.Empty Then
-                            Exit While
+            sExecTrans = cTrans.Trans.Substring(0, 3).ToUpper()
+            Select Case sExecTrans
+                Case "SEL", "SP_"
+                    dbtr = DBLoadSingle(oTrans, cTrans, abBinOut)
+                Case "INS"
+                    If String.IsNullOrEmpty(cTrans.Values) OrElse cTrans.Values.Trim.Length = 0 Then
+                        NumParams = 0
+                        sInsVals = String.Empty
+                        sInsCols = String.Empty
+                        If Not cTrans.VarColumns Is Nothing AndAlso cTrans.VarColumns.Trim().Length > 0 _
+                            AndAlso Not cTrans.Columns Is Nothing AndAlso cTrans.Columns.Trim().Length > 0 Then
+                            sInsCols = Trim(cTrans.VarColumns) & ","
+                        Else
+                            sInsCols = Trim(cTrans.VarColumns)
                         End If
-                        i = CInt(i) + 1
-                        If Len(sParsedColumn) >= 5 Then
-                            If (InStr(1, ",_ind,", "," & LCase(Right(sParsedColumn, 4)) & ",") > 0 Or InStr(1, ",_ind1,ind_1,ind_2,ind_3,", "," & LCase(Right(sParsedColumn, 5)) & ",") > 0) And cTrans.VarFormat(i) = TransTypeFormat.mmFormatText Then
-                                cTrans.VarFormat(i) = TransTypeFormat.mmFormatIsNullN
+
+                        i = 0
+                        While (True)
+                            sParsedColumn = Trim(modODBC.String_parse(cTrans.VarColumns, ",", CShort(i + 1), CShort(i + 1)))
+                            If sParsedColumn = String.Empty Then
+                                Exit While
                             End If
-                        End If
-
-                        If cTrans.VarFormat(i) = TransTypeFormat.mmFormatOracleToDate24H And DatabaseKind = DBMSList.ngOracle Then
-                            wrkstr = "TO_DATE(" & modODBC.FormatQuotesBase(cTrans.Vars(i), TransTypeFormat.mmFormatBlanktoNull) & ",'MM/DD/YYYY HH24:MI:SS')"
-
-                        ElseIf cTrans.VarFormat(i) = TransTypeFormat.mmFormatOracleToDate12H And DatabaseKind = DBMSList.ngOracle Then
-                            wrkstr = "TO_DATE(" & modODBC.FormatQuotesBase(cTrans.Vars(i), TransTypeFormat.mmFormatBlanktoNull) & ",'MM/DD/YYYY HH:MI:SSAM')"
-                        ElseIf cTrans.VarFormat(i) = TransTypeFormat.mmFormatOracleToDateOnly And DatabaseKind = DBMSList.ngOracle Then
-                            wrkstr = "TO_DATE(" & modODBC.FormatQuotesBase(cTrans.Vars(i), TransTypeFormat.mmFormatBlanktoNull) & ",'MM/DD/YYYY')"
-                        ElseIf cTrans.VarFormat(i) = TransTypeFormat.mmFormatOracleToDateTS And DatabaseKind = DBMSList.ngOracle Then
-                            wrkstr = "TO_TIMESTAMP(" & modODBC.FormatQuotesBase(cTrans.Vars(i), TransTypeFormat.mmFormatBlanktoNull) & ",'YYYY-MM-DD HH24:MI:SS FF3')"
-                        Else
-                            wrkstr = modODBC.FormatQuotesBase(DBCheckSingleQuotes(cTrans.Vars(i)), cTrans.VarFormat(i))
-                        End If
-
-                        If cTrans.VarFormat(i) = TransTypeFormat.mmFormatClob And DatabaseKind = DBMSList.ngOracle Then
-                            sClobVar = sClobVar & "sClob" & CStr(i) & " CLOB; "
-                            sSetVar = sSetVar & "sClob" & CStr(i) & " := " & wrkstr & "; "
-                            wrkstr = "sClob" & CStr(i)
-                        End If
-
-                        If i = 1 Then
-                            sInsVals = wrkstr
-                        Else
-                            sInsVals = sInsVals & "," & wrkstr
-                        End If
-
-                    End While
-                    NumParams = i
-
-                    i = 0
-                    If Trim(modODBC.String_parse(cTrans.Columns, ",", CShort(i + 1), CShort(i + 1))) <> String.Empty Then
-                        While (Trim(modODBC.String_parse(cTrans.Columns, ",", CShort(i + 1), CShort(i + 1))) <> String.Empty)
                             i = CInt(i) + 1
-                            wrkstr = modODBC.GetControlData((oTrans(i)), cTrans.FormatCol(i))
-                            If i = 1 And NumParams = 0 Then
+                            If Len(sParsedColumn) >= 5 Then
+                                If (InStr(1, ",_ind,", "," & LCase(Right(sParsedColumn, 4)) & ",") > 0 Or InStr(1, ",_ind1,ind_1,ind_2,ind_3,", "," & LCase(Right(sParsedColumn, 5)) & ",") > 0) And cTrans.VarFormat(i) = TransTypeFormat.mmFormatText Then
+                                    cTrans.VarFormat(i) = TransTypeFormat.mmFormatIsNullN
+                                End If
+                            End If
+
+                            If cTrans.VarFormat(i) = TransTypeFormat.mmFormatOracleToDate24H And DatabaseKind = DBMSList.ngOracle Then
+                                wrkstr = "TO_DATE(" & modODBC.FormatQuotesBase(cTrans.Vars(i), TransTypeFormat.mmFormatBlanktoNull) & ",'MM/DD/YYYY HH24:MI:SS')"
+
+                            ElseIf cTrans.VarFormat(i) = TransTypeFormat.mmFormatOracleToDate12H And DatabaseKind = DBMSList.ngOracle Then
+                                wrkstr = "TO_DATE(" & modODBC.FormatQuotesBase(cTrans.Vars(i), TransTypeFormat.mmFormatBlanktoNull) & ",'MM/DD/YYYY HH:MI:SSAM')"
+                            ElseIf cTrans.VarFormat(i) = TransTypeFormat.mmFormatOracleToDateOnly And DatabaseKind = DBMSList.ngOracle Then
+                                wrkstr = "TO_DATE(" & modODBC.FormatQuotesBase(cTrans.Vars(i), TransTypeFormat.mmFormatBlanktoNull) & ",'MM/DD/YYYY')"
+                            ElseIf cTrans.VarFormat(i) = TransTypeFormat.mmFormatOracleToDateTS And DatabaseKind = DBMSList.ngOracle Then
+                                wrkstr = "TO_TIMESTAMP(" & modODBC.FormatQuotesBase(cTrans.Vars(i), TransTypeFormat.mmFormatBlanktoNull) & ",'YYYY-MM-DD HH24:MI:SS FF3')"
+                            Else
+                                wrkstr = modODBC.FormatQuotesBase(DBCheckSingleQuotes(cTrans.Vars(i)), cTrans.VarFormat(i))
+                            End If
+
+                            If cTrans.VarFormat(i) = TransTypeFormat.mmFormatClob And DatabaseKind = DBMSList.ngOracle Then
+                                sClobVar = sClobVar & "sClob" & CStr(i) & " CLOB; "
+                                sSetVar = sSetVar & "sClob" & CStr(i) & " := " & wrkstr & "; "
+                                wrkstr = "sClob" & CStr(i)
+                            End If
+
+                            If i = 1 Then
                                 sInsVals = wrkstr
                             Else
                                 sInsVals = sInsVals & "," & wrkstr
                             End If
+
                         End While
-                    End If
+                        NumParams = i
 
-                    If sClobVar <> String.Empty Then
-                        sSql = "DECLARE " & sClobVar & " BEGIN " & sSetVar
-                    End If
-
-                    If cTrans.Signature = SignatureFormat.mmSigPartial Then
-                        sSql = sSql & "INSERT INTO " & cTrans.Table & "(" & sInsCols & cTrans.Columns & ",created_by,modified_by,modify_timestamp) values " & "(" & sInsVals & "," & mcMisc.User & "," & mcMisc.User & ",getdate())"
-                    ElseIf cTrans.Signature = SignatureFormat.mmSigFull Then
-                        sSql = sSql & "INSERT INTO " & cTrans.Table & "(" & sInsCols & cTrans.Columns & ",created_by,create_timestamp,modified_by,modify_timestamp) values " & "(" & sInsVals & "," & mcMisc.User & ",getdate()," & mcMisc.User & ",getdate())"
-                    Else
-                        sSql = sSql & "INSERT INTO " & cTrans.Table & "(" & sInsCols & cTrans.Columns & ") values (" & sInsVals & ")"
-                    End If
-                    If sClobVar <> String.Empty Then
-                        sSql = sSql & "; COMMIT; END;"
-                    End If
-                Else
-                    If cTrans.Signature = SignatureFormat.mmSigPartial Then
-                        sSql = "INSERT INTO " & cTrans.Table & "(" & cTrans.Columns & ",created_by,modified_by,modify_timestamp) values " & "(" & cTrans.Values & "," & mcMisc.User & "," & mcMisc.User & ",getdate())"
-                    ElseIf cTrans.Signature = SignatureFormat.mmSigFull Then
-                        sSql = "INSERT INTO " & cTrans.Table & "(" & cTrans.Columns & ",created_by,create_timestamp,modified_by,modify_timestamp) values " & "(" & cTrans.Values & "," & mcMisc.User & ",getdate()," & mcMisc.User & ",getdate())"
-                    Else
-                        sSql = "INSERT INTO " & cTrans.Table & "(" & cTrans.Columns & ") values (" & cTrans.Values & ")"
-                    End If
-                End If
-                cTrans.Sql = sSql
-
-                If cTrans.GenSQL Then
-                    dbtr = -1
-                Else
-                    dbtr = DBExecOne(sSql, RowCnt, True)
-                    If dbtr = -1 Then
-                        cTrans.Rows = RowCnt
-                    End If
-                End If
-
-            Case "UPD"
-                If Trim(cTrans.SetStr) = String.Empty Then
-                    NumParams = 0
-                    sSetStr = String.Empty
-                    sInsCols = String.Empty
-                    If Trim(cTrans.VarColumns) <> String.Empty And Trim(cTrans.Columns) <> String.Empty Then
-                        sInsCols = Trim(cTrans.VarColumns) & ","
-                    Else
-                        sInsCols = Trim(cTrans.VarColumns)
-                    End If
-
-                    i = 0
-                    While (True)
-                        sParsedColumn = Trim(modODBC.String_parse(cTrans.VarColumns, ",", CShort(i + 1), CShort(i + 1)))
-                        If sParsedColumn = String.Empty Then
-                            Exit While
+                        i = 0
+                        If Trim(modODBC.String_parse(cTrans.Columns, ",", CShort(i + 1), CShort(i + 1))) <> String.Empty Then
+                            While (Trim(modODBC.String_parse(cTrans.Columns, ",", CShort(i + 1), CShort(i + 1))) <> String.Empty)
+                                i = CInt(i) + 1
+                                wrkstr = modODBC.GetControlData((oTrans(i)), cTrans.FormatCol(i))
+                                If i = 1 And NumParams = 0 Then
+                                    sInsVals = wrkstr
+                                Else
+                                    sInsVals = sInsVals & "," & wrkstr
+                                End If
+                            End While
                         End If
 
-                        i = CInt(i) + 1
-                        If Len(sParsedColumn) >= 5 Then
-                            If (InStr(1, ",_ind,", "," & LCase(Right(sParsedColumn, 4)) & ",") > 0 Or InStr(1, ",_ind1,ind_1,ind_2,ind_3,", "," & LCase(Right(sParsedColumn, 5)) & ",") > 0) And cTrans.VarFormat(i) = TransTypeFormat.mmFormatText Then
-                                cTrans.VarFormat(i) = TransTypeFormat.mmFormatIsNullN
+                        If sClobVar <> String.Empty Then
+                            sSql = "DECLARE " & sClobVar & " BEGIN " & sSetVar
+                        End If
+
+                        If cTrans.Signature = SignatureFormat.mmSigPartial Then
+                            sSql = sSql & "INSERT INTO " & cTrans.Table & "(" & sInsCols & cTrans.Columns & ",created_by,modified_by,modify_timestamp) values " & "(" & sInsVals & "," & mcMisc.User & "," & mcMisc.User & ",getdate())"
+                        ElseIf cTrans.Signature = SignatureFormat.mmSigFull Then
+                            sSql = sSql & "INSERT INTO " & cTrans.Table & "(" & sInsCols & cTrans.Columns & ",created_by,create_timestamp,modified_by,modify_timestamp) values " & "(" & sInsVals & "," & mcMisc.User & ",getdate()," & mcMisc.User & ",getdate())"
+                        Else
+                            sSql = sSql & "INSERT INTO " & cTrans.Table & "(" & sInsCols & cTrans.Columns & ") values (" & sInsVals & ")"
+                        End If
+                        If sClobVar <> String.Empty Then
+                            sSql = sSql & "; COMMIT; END;"
+                        End If
+                    Else
+                        If cTrans.Signature = SignatureFormat.mmSigPartial Then
+                            sSql = "INSERT INTO " & cTrans.Table & "(" & cTrans.Columns & ",created_by,modified_by,modify_timestamp) values " & "(" & cTrans.Values & "," & mcMisc.User & "," & mcMisc.User & ",getdate())"
+                        ElseIf cTrans.Signature = SignatureFormat.mmSigFull Then
+                            sSql = "INSERT INTO " & cTrans.Table & "(" & cTrans.Columns & ",created_by,create_timestamp,modified_by,modify_timestamp) values " & "(" & cTrans.Values & "," & mcMisc.User & ",getdate()," & mcMisc.User & ",getdate())"
+                        Else
+                            sSql = "INSERT INTO " & cTrans.Table & "(" & cTrans.Columns & ") values (" & cTrans.Values & ")"
+                        End If
+                    End If
+                    cTrans.Sql = sSql
+
+                    If cTrans.GenSQL Then
+                        dbtr = -1
+                    Else
+                        dbtr = DBExecOne(sSql, RowCnt, True)
+                        If dbtr = -1 Then
+                            cTrans.Rows = RowCnt
+                        End If
+                    End If
+
+                Case "UPD"
+                    If Trim(cTrans.SetStr) = String.Empty Then
+                        NumParams = 0
+                        sSetStr = String.Empty
+                        sInsCols = String.Empty
+                        If Trim(cTrans.VarColumns) <> String.Empty And Trim(cTrans.Columns) <> String.Empty Then
+                            sInsCols = Trim(cTrans.VarColumns) & ","
+                        Else
+                            sInsCols = Trim(cTrans.VarColumns)
+                        End If
+
+                        i = 0
+                        While (True)
+                            sParsedColumn = Trim(modODBC.String_parse(cTrans.VarColumns, ",", CShort(i + 1), CShort(i + 1)))
+                            If sParsedColumn = String.Empty Then
+                                Exit While
                             End If
-                        End If
 
-                        If cTrans.VarFormat(i) = TransTypeFormat.mmFormatOracleToDate24H And DatabaseKind = DBMSList.ngOracle Then
-                            wrkstr = "TO_DATE(" & modODBC.FormatQuotesBase(cTrans.Vars(i), TransTypeFormat.mmFormatBlanktoNull) & ",'MM/DD/YYYY HH24:MI:SS')"
-
-                        ElseIf cTrans.VarFormat(i) = TransTypeFormat.mmFormatOracleToDate12H And DatabaseKind = DBMSList.ngOracle Then
-                            wrkstr = "TO_DATE(" & modODBC.FormatQuotesBase(cTrans.Vars(i), TransTypeFormat.mmFormatBlanktoNull) & ",'MM/DD/YYYY HH:MI:SSAM')"
-                        ElseIf cTrans.VarFormat(i) = TransTypeFormat.mmFormatOracleToDateOnly And DatabaseKind = DBMSList.ngOracle Then
-                            wrkstr = "TO_DATE(" & modODBC.FormatQuotesBase(cTrans.Vars(i), TransTypeFormat.mmFormatBlanktoNull) & ",'MM/DD/YYYY')"
-                        ElseIf cTrans.VarFormat(i) = TransTypeFormat.mmFormatOracleToDateTS And DatabaseKind = DBMSList.ngOracle Then
-                            wrkstr = "TO_TIMESTAMP(" & modODBC.FormatQuotesBase(cTrans.Vars(i), TransTypeFormat.mmFormatBlanktoNull) & ",'YYYY-MM-DD HH24:MI:SS FF3')"
-                        Else
-                            wrkstr = modODBC.FormatQuotesBase(DBCheckSingleQuotes(cTrans.Vars(i)), cTrans.VarFormat(i))
-                        End If
-
-                        If cTrans.VarFormat(i) = TransTypeFormat.mmFormatClob And DatabaseKind = DBMSList.ngOracle Then
-                            sClobVar = sClobVar & "sClob" & CStr(i) & " CLOB; "
-                            sSetVar = sSetVar & "sClob" & CStr(i) & " := " & wrkstr & "; "
-                            wrkstr = "sClob" & CStr(i)
-                        End If
-
-                        If i = 1 Then
-                            sSetStr = "Set " & sParsedColumn & "=" & wrkstr
-                        Else
-                            sSetStr = sSetStr & "," & sParsedColumn & "=" & wrkstr
-                        End If
-                    End While
-                    NumParams = i
-
-                    i = 0
-                    If Trim(modODBC.String_parse(cTrans.Columns, ",", CShort(i + 1), CShort(i + 1))) <> String.Empty Then
-                        While (Trim(modODBC.String_parse(cTrans.Columns, ",", CShort(i + 1), CShort(i + 1))) <> String.Empty)
                             i = CInt(i) + 1
-                            wrkstr = modODBC.GetControlData((oTrans(i)), cTrans.FormatCol(i))
-                            If i = 1 And NumParams = 0 Then
-                                sSetStr = "Set " & modODBC.String_parse(cTrans.Columns, ",", i, i) & "=" & wrkstr
+                            If Len(sParsedColumn) >= 5 Then
+                                If (InStr(1, ",_ind,", "," & LCase(Right(sParsedColumn, 4)) & ",") > 0 Or InStr(1, ",_ind1,ind_1,ind_2,ind_3,", "," & LCase(Right(sParsedColumn, 5)) & ",") > 0) And cTrans.VarFormat(i) = TransTypeFormat.mmFormatText Then
+                                    cTrans.VarFormat(i) = TransTypeFormat.mmFormatIsNullN
+                                End If
+                            End If
+
+                            If cTrans.VarFormat(i) = TransTypeFormat.mmFormatOracleToDate24H And DatabaseKind = DBMSList.ngOracle Then
+                                wrkstr = "TO_DATE(" & modODBC.FormatQuotesBase(cTrans.Vars(i), TransTypeFormat.mmFormatBlanktoNull) & ",'MM/DD/YYYY HH24:MI:SS')"
+
+                            ElseIf cTrans.VarFormat(i) = TransTypeFormat.mmFormatOracleToDate12H And DatabaseKind = DBMSList.ngOracle Then
+                                wrkstr = "TO_DATE(" & modODBC.FormatQuotesBase(cTrans.Vars(i), TransTypeFormat.mmFormatBlanktoNull) & ",'MM/DD/YYYY HH:MI:SSAM')"
+                            ElseIf cTrans.VarFormat(i) = TransTypeFormat.mmFormatOracleToDateOnly And DatabaseKind = DBMSList.ngOracle Then
+                                wrkstr = "TO_DATE(" & modODBC.FormatQuotesBase(cTrans.Vars(i), TransTypeFormat.mmFormatBlanktoNull) & ",'MM/DD/YYYY')"
+                            ElseIf cTrans.VarFormat(i) = TransTypeFormat.mmFormatOracleToDateTS And DatabaseKind = DBMSList.ngOracle Then
+                                wrkstr = "TO_TIMESTAMP(" & modODBC.FormatQuotesBase(cTrans.Vars(i), TransTypeFormat.mmFormatBlanktoNull) & ",'YYYY-MM-DD HH24:MI:SS FF3')"
                             Else
-                                sSetStr = sSetStr & "," & modODBC.String_parse(cTrans.Columns, ",", i, i) & "=" & wrkstr
+                                wrkstr = modODBC.FormatQuotesBase(DBCheckSingleQuotes(cTrans.Vars(i)), cTrans.VarFormat(i))
+                            End If
+
+                            If cTrans.VarFormat(i) = TransTypeFormat.mmFormatClob And DatabaseKind = DBMSList.ngOracle Then
+                                sClobVar = sClobVar & "sClob" & CStr(i) & " CLOB; "
+                                sSetVar = sSetVar & "sClob" & CStr(i) & " := " & wrkstr & "; "
+                                wrkstr = "sClob" & CStr(i)
+                            End If
+
+                            If i = 1 Then
+                                sSetStr = "Set " & sParsedColumn & "=" & wrkstr
+                            Else
+                                sSetStr = sSetStr & "," & sParsedColumn & "=" & wrkstr
                             End If
                         End While
-                    End If
+                        NumParams = i
 
-                    If Not sClobVar = String.Empty Then
-                        sSql = "DECLARE " & sClobVar & " BEGIN " & sSetVar
-                    End If
+                        i = 0
+                        If Trim(modODBC.String_parse(cTrans.Columns, ",", CShort(i + 1), CShort(i + 1))) <> String.Empty Then
+                            While (Trim(modODBC.String_parse(cTrans.Columns, ",", CShort(i + 1), CShort(i + 1))) <> String.Empty)
+                                i = CInt(i) + 1
+                                wrkstr = modODBC.GetControlData((oTrans(i)), cTrans.FormatCol(i))
+                                If i = 1 And NumParams = 0 Then
+                                    sSetStr = "Set " & modODBC.String_parse(cTrans.Columns, ",", i, i) & "=" & wrkstr
+                                Else
+                                    sSetStr = sSetStr & "," & modODBC.String_parse(cTrans.Columns, ",", i, i) & "=" & wrkstr
+                                End If
+                            End While
+                        End If
 
-                    If cTrans.Signature <> 0 Then
-                        sSql = sSql & cTrans.Trans & " " & cTrans.Table & " " & sSetStr & ",modified_by=" & mcMisc.User & ",modify_timestamp=getdate() " & cTrans.Where
+                        If Not sClobVar = String.Empty Then
+                            sSql = "DECLARE " & sClobVar & " BEGIN " & sSetVar
+                        End If
+
+                        If cTrans.Signature <> 0 Then
+                            sSql = sSql & cTrans.Trans & " " & cTrans.Table & " " & sSetStr & ",modified_by=" & mcMisc.User & ",modify_timestamp=getdate() " & cTrans.Where
+                        Else
+                            sSql = sSql & cTrans.Trans & " " & cTrans.Table & " " & sSetStr & " " & cTrans.Where
+                        End If
+
+                        If Not sClobVar = String.Empty Then
+                            sSql = sSql & "; COMMIT; END;"
+                        End If
                     Else
-                        sSql = sSql & cTrans.Trans & " " & cTrans.Table & " " & sSetStr & " " & cTrans.Where
+                        If cTrans.Signature <> 0 Then
+                            sSql = cTrans.Trans & " " & cTrans.Table & " " & cTrans.SetStr & ",modified_by=" & mcMisc.User & ",modify_timestamp=getdate() " & cTrans.Where
+                        Else
+                            sSql = cTrans.Trans & " " & cTrans.Table & " " & cTrans.SetStr & " " & cTrans.Where
+                        End If
                     End If
+                    cTrans.Sql = sSql
 
-                    If Not sClobVar = String.Empty Then
-                        sSql = sSql & "; COMMIT; END;"
-                    End If
-                Else
-                    If cTrans.Signature <> 0 Then
-                        sSql = cTrans.Trans & " " & cTrans.Table & " " & cTrans.SetStr & ",modified_by=" & mcMisc.User & ",modify_timestamp=getdate() " & cTrans.Where
+                    If cTrans.GenSQL Then
+                        dbtr = -1
                     Else
-                        sSql = cTrans.Trans & " " & cTrans.Table & " " & cTrans.SetStr & " " & cTrans.Where
-                    End If
-                End If
-                cTrans.Sql = sSql
-
-                If cTrans.GenSQL Then
-                    dbtr = -1
-                Else
-                    If gbTSEnableFlag Then
-                        If Trim(cTrans.Timestamp) <> String.Empty Then
-                            oTimestamp.Table = cTrans.Table
-                            oTimestamp.Where = cTrans.Where
-                            dbtr = DBGetTimeStamp(oTimestamp, "SINGLE")
-                            If Trim(oTimestamp.Timestamp) = Trim(cTrans.Timestamp) Then
-                                dbtr = DBExecOne(sSql, RowCnt, True)
+                        If gbTSEnableFlag Then
+                            If Trim(cTrans.Timestamp) <> String.Empty Then
+                                oTimestamp.Table = cTrans.Table
+                                oTimestamp.Where = cTrans.Where
+                                dbtr = DBGetTimeStamp(oTimestamp, "SINGLE")
+                                If Trim(oTimestamp.Timestamp) = Trim(cTrans.Timestamp) Then
+                                    dbtr = DBExecOne(sSql, RowCnt, True)
+                                Else
+                                    dbtr = -1500
+                                End If
                             Else
-                                dbtr = -1500
+                                dbtr = DBExecOne(sSql, RowCnt, True)
                             End If
                         Else
                             dbtr = DBExecOne(sSql, RowCnt, True)
                         End If
-                    Else
-                        dbtr = DBExecOne(sSql, RowCnt, True)
+                        If dbtr = -1 Then
+                            cTrans.Rows = RowCnt
+                        End If
                     End If
-                    If dbtr = -1 Then
-                        cTrans.Rows = RowCnt
-                    End If
-                End If
 
-            Case "DEL"
-                sSql = cTrans.Trans & " from " & cTrans.Table & " " & cTrans.Where
-                cTrans.Sql = sSql
-                If cTrans.GenSQL Then
-                    dbtr = -1
-                Else
-                    If gbTSEnableFlag Then
-                        If Trim(cTrans.Timestamp) <> String.Empty Then
-                            oTimestamp.Table = cTrans.Table
-                            oTimestamp.Where = cTrans.Where
-                            dbtr = DBGetTimeStamp(oTimestamp, "SINGLE")
-                            If Trim(oTimestamp.Timestamp) = Trim(cTrans.Timestamp) Then
-                                dbtr = DBExecOne(sSql, RowCnt, True)
+                Case "DEL"
+                    sSql = cTrans.Trans & " from " & cTrans.Table & " " & cTrans.Where
+                    cTrans.Sql = sSql
+                    If cTrans.GenSQL Then
+                        dbtr = -1
+                    Else
+                        If gbTSEnableFlag Then
+                            If Trim(cTrans.Timestamp) <> String.Empty Then
+                                oTimestamp.Table = cTrans.Table
+                                oTimestamp.Where = cTrans.Where
+                                dbtr = DBGetTimeStamp(oTimestamp, "SINGLE")
+                                If Trim(oTimestamp.Timestamp) = Trim(cTrans.Timestamp) Then
+                                    dbtr = DBExecOne(sSql, RowCnt, True)
+                                Else
+                                    dbtr = -1500
+                                End If
                             Else
-                                dbtr = -1500
+                                dbtr = DBExecOne(sSql, RowCnt, True)
                             End If
                         Else
                             dbtr = DBExecOne(sSql, RowCnt, True)
                         End If
-                    Else
-                        dbtr = DBExecOne(sSql, RowCnt, True)
+
+                        If dbtr = -1 Then
+                            cTrans.Rows = RowCnt
+                        End If
                     End If
 
-                    If dbtr = -1 Then
-                        cTrans.Rows = RowCnt
-                    End If
-                End If
+            End Select
+            ' RETURN VALUE
 
-        End Select
-        ' RETURN VALUE
-
-        DBTransSingle = dbtr
-        oTimestamp = Nothing
-        System.Threading.Monitor.Exit(mobjLock)
+            DBTransSingle = dbtr
+            oTimestamp = Nothing
+        Finally
+            System.Threading.Monitor.Exit(mobjLock)
+        End Try
 
     End Function
 
@@ -311,6 +314,7 @@ NonRemoteProcess:
 			Dim oTimestamp As New MITAREXTransTSType
 
 			Dim MAXCOLSIZE As Integer = 25601
+			Dim bStmtStarted As Boolean = False
 			
 			Try 
 				System.Threading.Monitor.Enter(mobjLock)
@@ -341,6 +345,7 @@ NonRemoteProcess:
 							Return -1
 						Else
 							dbtr = DBStartTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBTransText", sSql, iStartMode)
+							bStmtStarted = (dbtr = -1)
 							Dim hStmt As Integer = macConstants(meConnectionID).Hstmt
 							If dbtr <> -1 Then
 								Return dbtr
@@ -361,6 +366,7 @@ NonRemoteProcess:
 									End If
 								End If
 								dbtr = DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBTransText")
+								bStmtStarted = False
 							End If
 							msBuff = String.Empty
 							If COLSTR <> String.Empty Then
@@ -470,6 +476,9 @@ NonRemoteProcess:
 				
 			Catch ex As Exception
 				LogDBError(ex, Nothing)
+				If bStmtStarted Then
+					DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBTransText")
+				End If
 				dbtr = 0
 			Finally
 				System.Threading.Monitor.Exit(mobjLock)
