@@ -54,12 +54,12 @@ Partial Public Class OdbcDatabase
 			mcMisc.ShowMessageBox("NGEPMODBC::NGEPMCDB::DBCounter - Error: The length of" & " Site ID + Practice ID is not equal to 7 characters." & vbNewLine & vbNewLine & _
 			  mcMisc.ErrorContactMsg, MsgBoxStyle.Exclamation, "")
 			' error should be handled before call by return code
-			DBCounter = ""
+			sCounter = ""
 		ElseIf mcMisc.SiteID = "" Or mcMisc.PracticeID = "" Then
 			mcMisc.ShowMessageBox("NGEPMODBC::NGEPMCDB::DBCounter - Error: Practice ID" & " and/or Site ID is blank." & vbNewLine & vbNewLine & _
 			  mcMisc.ErrorContactMsg, MsgBoxStyle.Exclamation, "")
 			' error should be handled before call by return code
-			DBCounter = ""
+			sCounter = ""
 		Else
 			Select Case sMode
 				Case CounterMode.ngCounterModeGetNext
@@ -350,10 +350,6 @@ ErrorHandler:
 				' start from nothing, and a failed delete is ignored.
 				File.Delete(sTempFile)
 				On Error GoTo 0
-				If abBinOut Is Nothing Then
-					iFileNum = CShort(FreeFile())
-					FileOpen(iFileNum, sTempFile, OpenMode.Binary, OpenAccess.Write)
-				End If
 				sTemp = New String(vbNullChar, iBUFFER_LENGTH)
 				lTempLen = 0
 				lBytesRead = 0
@@ -375,6 +371,8 @@ ErrorHandler:
 				End While
 
 				If abBinOut Is Nothing Then
+					iFileNum = CShort(FreeFile())
+					FileOpen(iFileNum, sTempFile, OpenMode.Binary, OpenAccess.Write)
 					FilePut(iFileNum, abTempVal)
 					FileClose(iFileNum)
 				Else
