@@ -132,7 +132,7 @@ Partial Public Class OdbcDatabase
 			If enumImageStorageType <> ImageStorageType.ngImageStorageSameDSN Then
 				On Error Resume Next
 				Kill(oTrans.Vars(1))
-				On Error GoTo 0
+				On Error GoTo ErrHandler
 			End If
 
 			Select Case enumImageStorageType
@@ -332,7 +332,7 @@ ErrHandler:
 		If enumImageStorageType <> ImageStorageType.ngImageStorageSameDSN Then
 			On Error Resume Next
 			Kill(oTrans.Vars(1))
-			On Error GoTo 0
+			On Error GoTo ErrHandler
 		End If
 
 		Select Case enumImageStorageType
