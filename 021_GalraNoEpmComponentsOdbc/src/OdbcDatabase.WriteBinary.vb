@@ -131,7 +131,8 @@ Partial Public Class OdbcDatabase
         'rename the zip file with a .zip extension
         On Error Resume Next
         ' Errors from this rename are ignored. If it fails, FileLen below raises on the new name
-        ' and the error is reported there.
+        ' and the error is reported there. Any older archive with the new name is removed first.
+        File.Delete(DBGetImageCacheFile(sImageID, True, False) & ".zip")
         Rename(sZipFile, DBGetImageCacheFile(sImageID, True, False) & ".zip")
 
         'Set the temp zipped Image file path to the .zip extension
@@ -256,7 +257,7 @@ Partial Public Class OdbcDatabase
                                             ' to 99, so 100 is reached only after the loop. For
                                             ' 25000 bytes, chunk 1 gives CInt(39.6) = 40 and chunk
                                             ' 2 gives 79.
-                                            mcFloatingStatus.FloatingStatus(CInt(iChunk * iPkgChunk * 99 / iFileLen), iChunk * iPkgChunk, "", False)
+                                            mcFloatingStatus.FloatingStatus(CInt(CLng(iChunk) * iPkgChunk * 99 / iFileLen), iChunk * iPkgChunk, "", False)
                                         End If
                                     End If
 
@@ -278,6 +279,7 @@ Partial Public Class OdbcDatabase
 
                                 'Close the file
                                 FileClose(iFile)
+                                iFile = 0
 
                                 If Me.moParent.IsServerSide OrElse Not Me.moParent.IsDistributed Then
                                     'Write the image to the database
@@ -334,6 +336,7 @@ Partial Public Class OdbcDatabase
                 ' Returns 0 so the caller sees the failure.
                 If Not bResult Then
                     iRetcode = 0
+                    If bDisplayStatus AndAlso Not mcMisc.SilentMode Then mcFloatingStatus.StopFloating()
                     GoTo Exit_Function
                 End If
         End Select
@@ -409,6 +412,7 @@ ErrorHandler:
         mcMisc.LastSQL = msSaveLastSQL
         mcMisc.LastSQLError = Err.Description
         Call LogDBError(New Exception(Err.Description), Nothing)
+        If iFile <> 0 Then FileClose(iFile)
         GoTo Exit_Function
     End Function
 
