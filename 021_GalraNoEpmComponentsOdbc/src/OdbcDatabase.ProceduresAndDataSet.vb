@@ -179,7 +179,7 @@ Partial Public Class OdbcDatabase
                     parameter.Direction = ParameterDirection.Output
                 End If
 
-                If sParmValue.Length > 2 AndAlso sParmValue(0) = "'"c Then
+                If sParmValue IsNot Nothing AndAlso sParmValue.Length > 2 AndAlso sParmValue(0) = "'"c Then
                     'new stuff
                     sParmValue = sParmValue.Substring(1, sParmValue.Length - 2)
                     sParmValue = sParmValue.Replace("''", "'")
@@ -418,7 +418,7 @@ Partial Public Class OdbcDatabase
                 End If
             End If
 
-            If Not moParent.IsDistributed Then
+            If Not moParent.IsDistributed OrElse moParent.IsServerSide Then
 
 
                 If Not String.IsNullOrEmpty(sTableName) Then
@@ -486,11 +486,11 @@ Partial Public Class OdbcDatabase
         If moParent.IsDistributed = True Then
             If moParent.IsServerSide = False Then
                 Try
-                    Return moParent.RemoteDB.DBLoadArray(cTrans,
+                    Return moParent.RemoteDB.LoadSPResultsArrayDS(cTrans,
                                                          asSQLData,
                                                          iNumCols,
                                                          lNumRows,
-                                                         abBinOut)
+                                                         Nothing)
                 Catch ex As Exception
 
                     CheckRemotingException(ex)
