@@ -78,7 +78,7 @@ Partial Public Class OdbcDatabase
             ' Determine the column widths
             For Each drow In dtCols.Columns
                 sColName = drow.ColumnName
-                If (drow.DataType.Equals(GetType(String))) Then
+                If (drow.DataType.Equals(GetType(String)) AndAlso Not matTableMaxLengths(iIndex).bLoaded) Then
                     objDBColumns = New NGEPMCDBColumns
                     objDBColumns.ColumnLength = drow.MaxLength
                     mcolDBColumns.Add(objDBColumns, sSql & "." & sColName)
@@ -148,65 +148,68 @@ Partial Public Class OdbcDatabase
         End Try
 
         System.Threading.Monitor.Enter(mobjLock)
+        Try
 
-        macConstants(meConnectionID).Hstmt = hStmt
+            macConstants(meConnectionID).Hstmt = hStmt
 
-        OpenConnection()
+            OpenConnection()
 
-        mDbCommand.CommandText = UCase(sProcedureName)
-        mDbCommand.CommandType = CommandType.StoredProcedure
+            mDbCommand.CommandText = UCase(sProcedureName)
+            mDbCommand.CommandType = CommandType.StoredProcedure
 
-        System.Data.SqlClient.SqlCommandBuilder.DeriveParameters(mDbCommand)
+            System.Data.SqlClient.SqlCommandBuilder.DeriveParameters(mDbCommand)
 
-        If Not bEndTranReturn Then
-            DBLoadProcedureParms = NG_FAILURE
-            Exit Function
-        End If
-
-        fNumParms = 0
-        lStartIndex = CShort(mcolCachedProcedureParms.Count)
-
-        ' for each parm
-        For Each row In mDbCommand.Parameters
-            sParmName = row.ParameterName
-            If Left(sParmName, 1) = "@" Then
-                sParmName = Right(sParmName, Len(sParmName) - 1)
+            If Not bEndTranReturn Then
+                DBLoadProcedureParms = NG_FAILURE
+                Exit Function
             End If
 
-            If sParmName <> "RETURN_VALUE" Then
-                fNumParms = fNumParms + 1
+            fNumParms = 0
+            lStartIndex = CShort(mcolCachedProcedureParms.Count)
 
-                objOwner = New MITAREXProcedureParm
-                objOwner.ParmName = sParmName
-                If (row.Direction = ParameterDirection.Input) Then
-                    objOwner.ParmDirection = ParmDirection.ngParmDirectionInput
-                ElseIf (row.Direction = ParameterDirection.InputOutput) Then
-                    objOwner.ParmDirection = ParmDirection.ngParmDirectionInputOutput
-                Else
-                    objOwner.ParmDirection = ParmDirection.ngParmDirectionOutput
+            ' for each parm
+            For Each row In mDbCommand.Parameters
+                sParmName = row.ParameterName
+                If Left(sParmName, 1) = "@" Then
+                    sParmName = Right(sParmName, Len(sParmName) - 1)
                 End If
-                objOwner.ParmSQLDataType = row.DbType
-                objOwner.ParmLength = row.Size
-                objOwner.ParmDefault = Not (row.IsNullable)
-                mcolCachedProcedureParms.Add(objOwner, sProcedureName & "." & sParmName)
 
-            End If
+                If sParmName <> "RETURN_VALUE" Then
+                    fNumParms = fNumParms + 1
 
-        Next
-        row = Nothing
+                    objOwner = New MITAREXProcedureParm
+                    objOwner.ParmName = sParmName
+                    If (row.Direction = ParameterDirection.Input) Then
+                        objOwner.ParmDirection = ParmDirection.ngParmDirectionInput
+                    ElseIf (row.Direction = ParameterDirection.InputOutput) Then
+                        objOwner.ParmDirection = ParmDirection.ngParmDirectionInputOutput
+                    Else
+                        objOwner.ParmDirection = ParmDirection.ngParmDirectionOutput
+                    End If
+                    objOwner.ParmSQLDataType = row.DbType
+                    objOwner.ParmLength = row.Size
+                    objOwner.ParmDefault = Not (row.IsNullable)
+                    mcolCachedProcedureParms.Add(objOwner, sProcedureName & "." & sParmName)
 
-        objOwner = New MITAREXProcedureParm
-        mcolCachedProcedureParms.Add(objOwner, sProcedureName)
-        objDBIndex = New MITAREXIndex
-        objDBIndex.StartIndex = lStartIndex
-        objDBIndex.EndIndex = lStartIndex + fNumParms - 1
-        mcolProcedureIndex.Add(objDBIndex, sProcedureName)
+                End If
 
-        DBLoadProcedureParms = NG_SUCCESS
+            Next
+            row = Nothing
 
-        CloseConnection()
+            objOwner = New MITAREXProcedureParm
+            mcolCachedProcedureParms.Add(objOwner, sProcedureName)
+            objDBIndex = New MITAREXIndex
+            objDBIndex.StartIndex = lStartIndex
+            objDBIndex.EndIndex = lStartIndex + fNumParms - 1
+            mcolProcedureIndex.Add(objDBIndex, sProcedureName)
 
-        System.Threading.Monitor.Exit(mobjLock)
+            DBLoadProcedureParms = NG_SUCCESS
+
+        Finally
+            CloseConnection()
+
+            System.Threading.Monitor.Exit(mobjLock)
+        End Try
         objOwner = Nothing
     End Function
 
@@ -296,7 +299,11 @@ ErrorHandler:
             Next
         End If
 
-        sConcat = Left(sConcat, Len(sConcat) - 1) & ")"
+        If Right(sConcat, 1) = "," Then
+            sConcat = Left(sConcat, Len(sConcat) - 1) & ")"
+        Else
+            bAllSelected = False
+        End If
 
         'Clear the out string and return
         If Not bAllSelected Then
@@ -364,6 +371,11 @@ ErrorHandler:
         If (bTruncateTable) Then
             udtTrans(0).Sql = "DELETE FROM " & sBatchInsertTable
             iStatus = DBExecManyTS(udtTrans, False, False)
+            If iStatus <> NG_SUCCESS Then
+                DBMousePointer((False), iMousePointer)
+                DBBatchInsert = iStatus
+                Exit Function
+            End If
         End If
 
 
@@ -385,6 +397,8 @@ ErrorHandler:
 
         sOneLine = LineInput(iFileNumber)
         If (EOF(iFileNumber) And (sOneLine = vbNullString)) Then
+            FileClose(iFileNumber)
+            DBMousePointer((False), iMousePointer)
             DBBatchInsert = NG_SUCCESS
             Exit Function
         End If
@@ -467,7 +481,7 @@ ErrorHandler:
 
         ' verification step, is the number of records in the file equal to the number of records inserted
 
-        If iStatus = NG_SUCCESS Then
+        If iStatus = NG_SUCCESS AndAlso bTruncateTable Then
             With usTrans
                 .Init()
                 .Trans = "select"
