@@ -47,7 +47,7 @@ Partial Public Class OdbcDatabase
                 ' Only preference 1307 holds a stored binary file, and an empty value or the text
                 ' "False" means none is stored. Otherwise the file is copied to a temporary path,
                 ' and that path is returned instead of the stored location.
-                If vBinaryFileLocation.ToString <> String.Empty And Not vBinaryFileLocation.ToString.Equals("False") And ePref = 1307 Then
+                If vBinaryFileLocation IsNot Nothing AndAlso vBinaryFileLocation.ToString <> String.Empty AndAlso Not vBinaryFileLocation.ToString.Equals("False") AndAlso ePref = 1307 Then
 
                     sBinaryPath = CStr(vBinaryFileLocation)
 
@@ -77,7 +77,7 @@ Partial Public Class OdbcDatabase
             Case 1201 To 1300
                 GetPracticePref = GetPref(CacheNameEnum.ngBAPCSACache, CInt(ePref) - 1200, bFormatRaw, 1200)
             Case 2500 To 2999
-                GetPracticePref = GetPref(CacheNameEnum.ngPracAccReqCache, CInt(ePref) - 2500, bFormatRaw, 3000)
+                GetPracticePref = GetPref(CacheNameEnum.ngPracAccReqCache, CInt(ePref) - 2500, bFormatRaw, 2500)
             Case 7000 To 7999
                 GetPracticePref = GetPref(CacheNameEnum.ngClinAccReqCache, CInt(ePref) - 7000, bFormatRaw, 7000)
             Case Else
@@ -234,7 +234,7 @@ ErrorHandler:
         sFileName = String.Empty
         If Len(sFilePath) > 0 Then
             sInput = sFilePath
-            iLen = 1
+            iLen = InStr(1, sInput, "\")
             ' Each pass searches after the previous backslash, and iCnt keeps the last position
             ' found. For "C:\dir\a.txt" the last backslash is at 7, and the 12-character path
             ' yields "a.txt".
@@ -292,9 +292,9 @@ ErrorHandler:
         ' -1 means success, and any exception sets it to 0 before it is returned.
         Dim ret As Int16 = -1
         Dim iDBDis As Short
+        Dim iInFile As Short
         Dim bLockTaken As Boolean = False
         Try
-            Dim iInFile As Short
             Dim lFileSize As Integer
             Dim abytData() As Byte
             Dim lLoop As Integer
@@ -357,7 +357,8 @@ ErrorHandler:
                         lLastStage = CInt(lFileSize Mod 10000)
                         If lLastStage = 0 And lLastLoopRem = 0 Then
                             ReDim abytData(CShort(1))
-                            abytData(0) = CByte(String.Empty)
+                            abytData(0) = 0
+                            bHold = New Byte() {}
                         ElseIf lLastStage > 0 Then
                             ReDim abytData(lLastStage - 1)
                             FileSystem.FileGet(iInFile, abytData)
@@ -371,7 +372,7 @@ ErrorHandler:
                             ' Progress is scaled to 99, so the bar only reaches 100 with the final
                             ' call after the loop. For chunk 2 of a 25,000-byte file it shows 79.
                             If bStatusBar AndAlso Not (mcMisc.SilentMode) Then _
-                            Call mcFloatingStatus.FloatingStatus(CInt(lLoop * 10000 * 99 / lFileSize), lLoop * 10000, "", False)
+                            Call mcFloatingStatus.FloatingStatus(CInt(CLng(lLoop) * 10000 * 99 / lFileSize), lLoop * 10000, "", False)
                             FileSystem.FileGet(iInFile, abytData)
                             ReDim Preserve bHold(iPos + 10000 - 1)
                             System.Array.Copy(abytData, 0, bHold, iPos, 10000)
@@ -380,6 +381,7 @@ ErrorHandler:
 
                         If bStatusBar AndAlso Not (mcMisc.SilentMode) Then Call mcFloatingStatus.FloatingStatus(100, lFileSize, "", False)
                         FileClose(iInFile)
+                        iInFile = 0
                         DBParam.Value = bHold
 
                         Dim sPrefix As String = String.Empty
@@ -427,6 +429,7 @@ ErrorHandler:
             ' This runs on every exit: the pointer is restored, the lock released, the result
             ' returned and the connection closed.
             Call DBMousePointer(False, iDBDis)
+            If iInFile <> 0 Then FileClose(iInFile)
 
             If bLockTaken Then Monitor.Exit(mobjLock)
             DBWriteBinarySQL = ret
