@@ -475,7 +475,7 @@ LocalError:
             Windows.Forms.Application.Exit()
             ' Kill ends the process even if the Exit calls leave threads running.
             p.Kill()
-        ElseIf ex.Message.Contains("The connection is closed.") Or Runtime.InteropServices.Marshal.GetHRForException(ex) = ERR_CONNCLOSED Then
+        ElseIf ex.Message.Contains("The connection is closed.") Or (Runtime.InteropServices.Marshal.GetHRForException(ex) = ERR_CONNCLOSED And InStr(ex.Message, "connection", CompareMethod.Text) > 0 And InStr(ex.Message, "closed", CompareMethod.Text) > 0) Then
             mcMisc.ShowMessageBox("Connection to the database has been lost." & vbCrLf & "The application will now close.", MsgBoxStyle.OkOnly, "")
             CloseConnection()
             Windows.Forms.Application.ExitThread()
