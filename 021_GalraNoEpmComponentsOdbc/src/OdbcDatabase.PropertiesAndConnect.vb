@@ -702,11 +702,10 @@ ErrHandler:
             ' SetDatabaseClient hands InstanceMgr.ProcessInstance to the client, so the
             ' process instance has to exist before that call.
             If InstanceMgr.ProcessInstance Is Nothing Then
-                Using oWriter = New Logging.XLogWriter("PM", System.Environment.CurrentDirectory + "\allsql.log")
-                    Dim oAppInstance = New InstanceMgr("GalraNo " & My.Application.Info.Version.Major & ", " & My.Application.Info.Version.Minor & ", " & My.Application.Info.Version.MajorRevision & ", " & My.Application.Info.Version.MinorRevision, oWriter)
+                Dim oWriter = New Logging.XLogWriter("PM", System.Environment.CurrentDirectory + "\allsql.log")
+                Dim oAppInstance = New InstanceMgr("GalraNo " & My.Application.Info.Version.Major & ", " & My.Application.Info.Version.Minor & ", " & My.Application.Info.Version.MajorRevision & ", " & My.Application.Info.Version.MinorRevision, oWriter)
 
-                    InstanceMgr.InitializeProcessInstance(oAppInstance)
-                End Using
+                InstanceMgr.InitializeProcessInstance(oAppInstance)
             End If
 
             oDatabase = SetDatabaseClient(sConnectionString)
@@ -748,10 +747,10 @@ ErrHandler:
                     End If
                 Catch ex As Exception
                 End Try
+            End If
 
-                If logger IsNot Nothing Then
-                    Logging.Logger.StartLogging(logger)
-                End If
+            If logger IsNot Nothing Then
+                Logging.Logger.StartLogging(logger)
             End If
 
 
