@@ -205,13 +205,13 @@ Partial Public Class OdbcDatabase
 	End Sub
 
 	Public Sub Connect() Implements IDatabase.Connect
-		If Not (macConstants(CInt(meConnectionID)) Is Nothing Or macConstants(CInt(meConnectionID)).DbConnection Is Nothing) Then
+		If Not (macConstants(CInt(meConnectionID)) Is Nothing OrElse macConstants(CInt(meConnectionID)).DbConnection Is Nothing) Then
 			macConstants(CInt(meConnectionID)).DbConnection.Open()
 		End If
 	End Sub
 
 	Public Sub Disconnect() Implements IDatabase.Disconnect
-		If Not (macConstants(CInt(meConnectionID)) Is Nothing Or macConstants(CInt(meConnectionID)).DbConnection Is Nothing) Then
+		If Not (macConstants(CInt(meConnectionID)) Is Nothing OrElse macConstants(CInt(meConnectionID)).DbConnection Is Nothing) Then
 			macConstants(CInt(meConnectionID)).DbConnection.Close()
 		End If
 	End Sub
@@ -282,14 +282,16 @@ Partial Public Class OdbcDatabase
 					If (Not mDbReader Is Nothing AndAlso Not mDbReader.IsClosed) Then mDbReader.Close()
 					mDbTransaction.Commit()
 				Catch
-					mDbReader.Close()
+					If Not mDbReader Is Nothing Then mDbReader.Close()
 					mDbTransaction.Commit()
 				End Try
 			End If
-			CloseConnection()
 			Return lRC
 		Catch
-			'Don't have to do anything, as we are just making sure we close the connection.
+			'Commit errors are passed on to the caller; the Finally block makes sure we close the connection.
+			Throw
+		Finally
+			CloseConnection()
 		End Try
 	End Function
 
@@ -346,7 +348,7 @@ Partial Public Class OdbcDatabase
 		End If
 		On Error GoTo 0
 		If gbLogSQLtoFile Then inRC = mcMisc.WriteToLogFile(GetSQLLogDirectory & "allsql.log", _
-		"*** Rows affected = " & Trim(Str(lRowsAffected)) & "; iRC = " & inRC)
+		"*** Rows affected = " & Trim(Str(lRowsAffected)) & "; iRC = " & iRC)
 
 		If Err.Number Then
 			iRC = -1
