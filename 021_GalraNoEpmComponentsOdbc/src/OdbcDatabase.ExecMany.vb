@@ -44,6 +44,7 @@ Partial Public Class OdbcDatabase
         Dim bMsgBoxFlag As Boolean
         Dim i3 As Integer
         Dim bDeadlockFlag As Boolean
+        Dim bLockTaken As Boolean
 
         Dim lLoadStartIndex As Integer
 
@@ -74,6 +75,7 @@ Partial Public Class OdbcDatabase
 
             i2 = 1
             Do
+                If i2 > 1 Then lLoadStartIndex = -1
                 If gbTSEnableFlag Then
                     iLoop = -1
                     For i = 1 To iUBound
@@ -157,7 +159,7 @@ Partial Public Class OdbcDatabase
                 End If
 
                 mcMisc.SuppressMessageBox = True
-                Monitor.Enter(mobjLock)
+                If Not bLockTaken Then Monitor.Enter(mobjLock, bLockTaken)
 
                 Call OpenConnection()
                 If acTransTS(1) IsNot Nothing Then
@@ -348,6 +350,7 @@ Partial Public Class OdbcDatabase
                         mDbTransaction.Dispose()
                         mDbTransaction = Nothing
                     Catch
+                        lRetCode = 0
                     End Try
                     If lRetCode <> -1 Then lLoadStartIndex = lRetCode
 
@@ -375,6 +378,7 @@ Partial Public Class OdbcDatabase
             If bThrowEx = False Then
                 LogDBError(ex2, Nothing)
                 mcMisc.MMErrorMsg(Err, TypeName(Me), "DBExecManyTS")
+                lLoadStartIndex = 0
             Else
                 lLoadStartIndex = 0
                 Throw
@@ -385,13 +389,13 @@ Partial Public Class OdbcDatabase
                     If mDbReader IsNot Nothing AndAlso Not mDbReader.IsClosed Then
                         mDbReader.Close()
                     End If
-                    mDbTransaction.Commit()
+                    mDbTransaction.Rollback()
                 Catch
-                    mDbReader.Close()
-                    mDbTransaction.Commit()
+                    If mDbReader IsNot Nothing Then mDbReader.Close()
+                    mDbTransaction.Rollback()
                 End Try
             End If
-            If gbTSEnableFlag = False Or iLoop = -1 Then
+            If bLockTaken Then
                 Monitor.Exit(mobjLock)
             End If
 
@@ -415,6 +419,7 @@ Partial Public Class OdbcDatabase
             If Not bInProgress Then
                 Call OpenConnection()
                 mDbCommand.CommandText = sSQL
+                lRet = -1
             Else
                 lRet = -1
             End If
