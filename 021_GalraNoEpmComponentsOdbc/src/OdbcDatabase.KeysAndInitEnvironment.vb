@@ -32,7 +32,7 @@ Partial Public Class OdbcDatabase
 
         sKeyIDSerial = DBGetDateTime("KEY")
 
-        If sID = "ERROR" Then
+        If sKeyIDSerial = "ERROR" Then
             DBGetKey2 = "ERROR"
 
         Else
@@ -195,7 +195,7 @@ Partial Public Class OdbcDatabase
             Next
 
             'roll off the final ', '
-            sRetval = Left(sRetval, Len(sRetval) - 2)
+            sRetval = Left(sRetval, Len(sRetval) - If(cmd.Parameters.Count > 0, 2, 1))
         End If
 
         DBGetNativeSQL = sRetval
@@ -416,6 +416,7 @@ Partial Public Class OdbcDatabase
         Catch e As Exception
             ' After logging, the bare Throw rethrows with the original stack trace.
             LogDBError(e, Nothing)
+            CloseConnection()
             ' throw to original caller
             Throw
         End Try
@@ -697,7 +698,7 @@ Partial Public Class OdbcDatabase
             ' usable only when it is exactly one row.
             .Table = "sys_info, local_site_info"
             .Columns = "EPM_image_storage_type, EPM_image_UNC_path, EPM_image_alt_data_source, site_id, replication_role, isnull(epm_pay_entry_acct_limit,0), report_read_unc_ind, single_signon_parms "
-            .FormatCol(12) = TransTypeFormat.mmFormatLongText
+            .FormatCol(8) = TransTypeFormat.mmFormatLongText
         End With
 
         iStatus = DBLoadArray(cSQLTrans, asData, iArraySize, iDataCount, Nothing)
