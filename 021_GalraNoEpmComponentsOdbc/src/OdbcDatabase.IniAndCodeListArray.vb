@@ -98,21 +98,24 @@ Partial Public Class OdbcDatabase
         ' AppConfig is one shared instance, so its INI file name is swapped only for this lookup
         ' and put back before returning.
         Dim _oldFileName As String = GalraNo.Core.Configuration.AppConfig.Instance.INI_FileName
+        Try
 
-        'get the actual data source name
-        GalraNo.Core.Configuration.AppConfig.Instance.INI_FileName = sIniFileName
-        sDSN = CStr(GalraNo.Core.Configuration.AppConfig.Instance.Item("Data Sources/" & sSource).ToString)
+            'get the actual data source name
+            GalraNo.Core.Configuration.AppConfig.Instance.INI_FileName = sIniFileName
+            sDSN = CStr(GalraNo.Core.Configuration.AppConfig.Instance.Item("Data Sources/" & sSource).ToString)
 
-        ' For a trusted DSN the user name and password are not touched, so callers keep whatever
-        ' they passed in.
-        macConstants(meConnectionID).IsTrusted = IsDataSourceTrustedConnection(sDSN)
+            ' For a trusted DSN the user name and password are not touched, so callers keep whatever
+            ' they passed in.
+            macConstants(meConnectionID).IsTrusted = IsDataSourceTrustedConnection(sDSN)
 
-        If macConstants(meConnectionID).IsTrusted = False Then
-            sUserName = GalraNo.Core.Configuration.AppConfig.Instance.GetUID(sDSN)
-            sPassword = GalraNo.Core.Configuration.AppConfig.Instance.GetPWD(sDSN)
-        End If
+            If macConstants(meConnectionID).IsTrusted = False Then
+                sUserName = GalraNo.Core.Configuration.AppConfig.Instance.GetUID(sDSN)
+                sPassword = GalraNo.Core.Configuration.AppConfig.Instance.GetPWD(sDSN)
+            End If
 
-        GalraNo.Core.Configuration.AppConfig.Instance.INI_FileName = _oldFileName
+        Finally
+            GalraNo.Core.Configuration.AppConfig.Instance.INI_FileName = _oldFileName
+        End Try
     End Sub
 
     Private Function IsDataSourceTrustedConnection(ByVal dataSourceName As String) As Boolean
