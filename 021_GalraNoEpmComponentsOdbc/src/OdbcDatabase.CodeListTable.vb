@@ -101,12 +101,15 @@ Partial Public Class OdbcDatabase
 
 					If bShowHiddenItems = True Then
 						'show all the items in that code table
+						iRow = 0
 						For lRow = matMLIndex(lIndex).iStart To matMLIndex(lIndex).iEnd
 							If bCheckShowInList = False Or (bCheckShowInList = True AndAlso QPTrim(MasterLists(5, lRow)) = mcMisc.PracticeID) Then
-								asCodes(1, lRow - matMLIndex(lIndex).iStart + 1) = QPTrim(MasterLists(2, lRow))
-								asCodes(2, lRow - matMLIndex(lIndex).iStart + 1) = QPTrim(MasterLists(3, lRow))
+								iRow = CShort(iRow + 1)
+								asCodes(1, iRow) = QPTrim(MasterLists(2, lRow))
+								asCodes(2, iRow) = QPTrim(MasterLists(3, lRow))
 							End If
 						Next
+						ReDim Preserve asCodes(2, iRow)
 					Else
 						iRow = 0
 						For lRow = matMLIndex(lIndex).iStart To matMLIndex(lIndex).iEnd
