@@ -38,7 +38,7 @@ Partial Public Class OdbcDatabase
 
            ' The upper-cased type name is searched for in this list, and zero means no match. An
            ' unsupported control gets 0 back and no query is run.
-           Select Case InStr(1, "AXSSCOMBOBOXEX,SSCOMBOBOXEX,VASPREAD,NGEPMCSPREAD,LISTBOX,SFTTREE,NGEPMCLISTBOX,NGEPMCCOMBOEX", iCtrl)
+           Select Case InStr(1, ",AXSSCOMBOBOXEX,SSCOMBOBOXEX,VASPREAD,NGEPMCSPREAD,LISTBOX,SFTTREE,NGEPMCLISTBOX,NGEPMCCOMBOEX,", "," & iCtrl & ",")
                Case 0
                    DBLoadMulti = 0
                Case Else
@@ -153,9 +153,9 @@ Partial Public Class OdbcDatabase
                                        ' with BlankCol 2 and a row of A,B the string is
                                        ' "A<tab><tab>B".
                                        If iCol = cTrans.BlankCol Then
-                                           sSQLBuffer = sSQLBuffer + ChrW(9) + String.Empty
+                                           If iCol = 1 Then sSQLBuffer = String.Empty Else sSQLBuffer = sSQLBuffer + ChrW(9) + String.Empty
                                        End If
-                                       If iCol >= 2 Then
+                                       If iCol >= 2 Or iCol = cTrans.BlankCol Then
                                            sSQLBuffer = sSQLBuffer + ChrW(9) + Trim(sInsertText)
                                        Else
                                            sSQLBuffer = Trim(sInsertText)
