@@ -226,7 +226,6 @@ Partial Public Class OdbcDatabase
                 sFile = Nothing
             End If
         Catch
-            Throw
         End Try
     End Sub
 
@@ -291,10 +290,10 @@ Partial Public Class OdbcDatabase
         Dim iStart, iEqual, iDelim As Short
         Dim sResult As String = String.Empty
         If DatabaseKind = DBMSList.ngOracle Then
-            ' Line breaks are removed, not replaced with spaces, so the clause is searched as one
+            ' Line breaks are replaced with spaces, so the clause is searched as one
             ' line.
             If InStr(1, sUpdateStatement, vbCrLf) <> 0 Then
-                sUpdateStatement = Replace(sUpdateStatement, vbCrLf, String.Empty)
+                sUpdateStatement = Replace(sUpdateStatement, vbCrLf, " ")
             End If
             ' Keywords are found in an upper-cased copy, and text is then cut from the original.
             ' Case changes keep the length, so the positions match. Positions are Short, so
