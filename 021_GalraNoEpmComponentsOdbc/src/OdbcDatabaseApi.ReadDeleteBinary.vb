@@ -289,8 +289,8 @@ Partial Public Class OdbcDatabaseApi
 			' and the older cache entry is not matched.
 			sImageFileName = sImageID & sExtension ' sImageFileName is only temporarily used in the process
 
-			' From here on, errors are no longer sent to DBReadBinary_Error and go straight to the
-			' caller.
+			' From here on, errors go straight to the caller, except in the alternate-DSN fetch
+			' below, which sends them to DBReadBinary_Error to set the connection back to primary.
 			On Error GoTo 0
 			sCacheFile = DBCheckImageCache(sImageFileName, bCacheInd)
 
@@ -339,6 +339,7 @@ Partial Public Class OdbcDatabaseApi
 					Case ImageStorageType.ngImageStorageSameDSN
 						sFile = oTrans.Vars(1)
 					Case ImageStorageType.ngImageStorageAlternateDSN
+						On Error GoTo DBReadBinary_Error
 						' The alternate connection is opened only once, and after a failed attempt
 						' it is not retried.
 						If macConstants(1).Hdbc = 0 And Not mbAltDSNFailed Then iRet = ConnectToAlternateDSN(Nothing)
@@ -357,6 +358,7 @@ Partial Public Class OdbcDatabaseApi
 						sFile = oTrans.Vars(1)
 
 						meConnectionID = ConnectionType.ngConnectionPrimary
+						On Error GoTo 0
 
 					Case ImageStorageType.ngImageStorageUNC
 						' The remote file is copied directly under the cache name. A failed copy
@@ -438,7 +440,7 @@ DBReadBinary_Exit:
 		Exit Function
 
 DBReadBinary_Error:
-		If meImageStorage = ImageStorageType.ngImageStorageAlternateDSN Then meConnectionID = ConnectionType.ngConnectionPrimary
+		If meImageStorage = ImageStorageType.ngImageStorageAlternateDSN Or iImageStorageType = ImageStorageType.ngImageStorageAlternateDSN Then meConnectionID = ConnectionType.ngConnectionPrimary
 		oTrans = Nothing
 		oCompress = Nothing
 		Array.Clear(vData, 0, vData.Length)
@@ -458,7 +460,7 @@ DBReadBinary_Error:
 		DBReadBinaryUNC = True
 
 		If oCopyFile.CopyFile(sRemoteFile, sFile) <> 0 Then
-			mcMisc.ShowMessageBox("NGEPMODBC::NGEPMCDB::DBReadBinaryUNC - Cannot retrieve file via UNC path: " & msUNCPath & "." & vbCrLf & vbCrLf & mcMisc.ErrorContactMsg, MsgBoxStyle.Exclamation, "")
+			mcMisc.ShowMessageBox("NGEPMODBC::NGEPMCDB::DBReadBinaryUNC - Cannot retrieve file via UNC path: " & sRemoteFile & "." & vbCrLf & vbCrLf & mcMisc.ErrorContactMsg, MsgBoxStyle.Exclamation, "")
 			DBReadBinaryUNC = False
 		End If
 
@@ -553,7 +555,7 @@ DBDeleteBinary_Error:
 		File.Delete(sRemoteFile)
 
 		If Err.Number Then
-			mcMisc.ShowMessageBox("NGEPMODBC::NGEPMCDB::DBDeleteBinaryUNC - Cannot delete file via UNC path: " & msUNCPath & "." & vbCrLf & vbCrLf & mcMisc.ErrorContactMsg, MsgBoxStyle.Exclamation, "")
+			mcMisc.ShowMessageBox("NGEPMODBC::NGEPMCDB::DBDeleteBinaryUNC - Cannot delete file via UNC path: " & sRemoteFile & "." & vbCrLf & vbCrLf & mcMisc.ErrorContactMsg, MsgBoxStyle.Exclamation, "")
 			DBDeleteBinaryUNC = False
 		End If
 		On Error GoTo 0
