@@ -183,6 +183,7 @@ Partial Public Class OdbcDatabaseApi
                             mcFloatingStatus.FloatingStatus(CInt((CDbl(iCtr) * 10000 * 99) / iLenImageFile), iCtr * 10000, "", False)
                         End If
                     End If
+                    If siResult <> -1 Then Exit For
                     FileGet(iFileNum, ayTmpBuff)
                     siResult = Attempt(mODBC.SQLPutData(macConstants(meConnectionID).Hstmt, ayTmpBuff(0), 10000), "DBWriteBinary SQLPutData", 1)
                 Next
@@ -194,6 +195,8 @@ Partial Public Class OdbcDatabaseApi
                 End If
                 FileClose(iFileNum)
 
+                If siResult <> -1 Then GoTo DBWriteBinaryEndTrans
+
                 iCtr = 0
                 siResult = Attempt(mODBC.SQLParamData(macConstants(meConnectionID).Hstmt, iCtr), "DBWriteBinary SQLParamData", 1)
                 If siResult = 2716 Then
@@ -201,7 +204,11 @@ Partial Public Class OdbcDatabaseApi
                 End If
 
 DBWriteBinaryEndTrans:
-                siResult = DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBWriteBinary")
+                If siResult = -1 Then
+                    siResult = DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBWriteBinary")
+                Else
+                    DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBWriteBinary")
+                End If
 
                 If meImageStorage = ImageStorageType.ngImageStorageAlternateDSN Then
                     meConnectionID = ConnectionType.ngConnectionPrimary
@@ -215,6 +222,9 @@ DBWriteBinaryEndTrans:
                 bResult = DBWriteBinaryUNC(sZipFile, sUNCPathRemoteFile, bFloatingProcess)
                 If Not bResult Then
                     siResult = 0
+                    If bFloatingProcess Then
+                        If Not mcMisc.SilentMode Then mcFloatingStatus.StopFloating()
+                    End If
                     GoTo DBWriteBinaryExit
                 End If
 
@@ -264,6 +274,7 @@ DBWriteBinaryEndTrans:
         On Error GoTo 0
 
 DBWriteBinaryExit:
+        If meImageStorage = ImageStorageType.ngImageStorageAlternateDSN Then meConnectionID = ConnectionType.ngConnectionPrimary
         If bLockTaken Then System.Threading.Monitor.Exit(mobjLock)
         DBMousePointer(False, iMousePointer)
         cCompress = Nothing
