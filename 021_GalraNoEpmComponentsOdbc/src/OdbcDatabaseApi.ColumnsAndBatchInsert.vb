@@ -104,6 +104,7 @@ Partial Public Class OdbcDatabaseApi
 
 			If Not iRetCode Then
 				DBLoadColumns = 0
+				iRetCode = DBEndTrans(macConstants(meConnectionID).Hdbc, Hstmt, "DBLoadColumns")
 				Exit Function
 			End If
 
@@ -202,6 +203,7 @@ Partial Public Class OdbcDatabaseApi
 		On Error GoTo 0
 
 		System.Threading.Monitor.Enter(mobjLock)
+		On Error GoTo DBLoadProcedureParms_Error
 
 		iRetCode = Attempt(SQLAllocStmt(macConstants(meConnectionID).Hdbc, Hstmt), "DBLoadProcedureParms SQLAllocStmt", 1)
 		
@@ -216,6 +218,7 @@ Partial Public Class OdbcDatabaseApi
 
 		If Not iRetCode Then
 			DBLoadProcedureParms = 0
+			iRetCode = DBEndTrans(macConstants(meConnectionID).Hdbc, Hstmt, "DBLoadProcedureParms")
 			System.Threading.Monitor.Exit(mobjLock)
 			Exit Function
 		End If
@@ -283,6 +286,11 @@ Partial Public Class OdbcDatabaseApi
 		System.Threading.Monitor.Exit(mobjLock)
 
 		cParm = Nothing
+		Exit Function
+
+		DBLoadProcedureParms_Error:
+		System.Threading.Monitor.Exit(mobjLock)
+		Err.Raise(Err.Number, Err.Source, Err.Description)
 		
 	End Function
 	
@@ -376,8 +384,8 @@ Partial Public Class OdbcDatabaseApi
                             '61870 - do not return if the column value is "SELF" even if ListBox item has "Selected" True
                             If String_parse(oCtrl.ListItems.Item(iIndex).TagVariant, vbTab, iKeyColumn, iKeyColumn) <> "SELF" Then
                                 sListBoxVals = sListBoxVals & "'" & Replace(String_parse(oCtrl.ListItems.Item(iIndex).TagVariant, vbTab, iKeyColumn, iKeyColumn), "'", "''") & "',"
+                                bOutputMade = True
                             End If
-                            bOutputMade = True
                         End If
                     End If
                 Next iIndex
