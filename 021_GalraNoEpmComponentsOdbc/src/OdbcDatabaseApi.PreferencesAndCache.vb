@@ -142,7 +142,7 @@ CheckValidCache_Error:
                 ' Only preference 1307 is treated as a path whose contents are read through
                 ' DBReadBinary. Other logo preferences, and an empty or "False" value, return the
                 ' cached text unchanged.
-                objReturn = GetPref(App.CacheNameEnum.eImageCache, ePref - 300, bFormatRaw, 300).ToString
+                objReturn = Convert.ToString(GetPref(App.CacheNameEnum.eImageCache, ePref - 300, bFormatRaw, 300))
                 'If the return is not blank the save if off to disk
                 '3/4/2002 Added condition on value of ePref.
                 If objReturn <> String.Empty And Not objReturn.Equals("False") And ePref = 1307 Then
@@ -223,7 +223,7 @@ GetPref_Error:
         If ePref \ 1000 = mcApp.GetBase(App.CacheNameEnum.eUserCache) \ 1000 Then
             If mcApp.UserID <> mcMisc.User Then mcApp.InitWhere()
             GetUserPref = GetPref(App.CacheNameEnum.eUserCache, ePref, bFormatRaw)
-        ElseIf ePref \ 7000 = mcApp.GetBase(App.CacheNameEnum.eUserCache) \ 2000 Then
+        ElseIf ePref \ 1000 = mcApp.GetBase(App.CacheNameEnum.eUserPreferencesCache) \ 1000 Then
             If mcApp.UserID <> mcMisc.User Then mcApp.InitWhere()
             GetUserPref = GetPref(App.CacheNameEnum.eUserPreferencesCache, ePref, bFormatRaw)
         Else
@@ -545,6 +545,7 @@ GetPref_Error:
                         ' CLOSE FILE
 
                         FileClose(iFileNum)
+                        iFileNum = 0
 
                         ' FINALLY CALL THIS FUNCTION BEFORE COMMIT
 
@@ -566,13 +567,13 @@ GetPref_Error:
         ' what the function returns.
         iErrorCode = DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBWriteBinary")
 
+DBWriteBinary_Exit:
         ' After a write through the alternate image DSN, later calls go back to the primary
         ' connection.
         If meImageStorage = ImageStorageType.ngImageStorageAlternateDSN Then
             meConnectionID = ConnectionType.ngConnectionPrimary
         End If
 
-DBWriteBinary_Exit:
         DBMousePointer(False, iDummy)
         If bLockTaken Then System.Threading.Monitor.Exit(mobjLock)
         DBWriteBinarySQL = iErrorCode
@@ -581,6 +582,7 @@ DBWriteBinary_Exit:
 
 DBWriteBinary_Error:
         mcMisc.ShowMessageBox("NGEPMODBC::NGEPMCDB::DBWriteBinarySQL - " & Err.Description, vbExclamation, "DBWriteBinaryGenericError")
+        If iFileNum <> 0 Then FileClose(iFileNum)
         ' The handler is switched off here so that a failure during cleanup goes to the caller
         ' instead of re-entering this handler.
         On Error GoTo 0
