@@ -765,7 +765,7 @@ Partial Public Class OdbcDatabaseApi
 
 	''' <summary>
 	''' Commits on Hdbc using this connection's environment handle, then closes and drops Hstmt. The
-	''' statement is freed only if the commit returned -1 or 0.
+	''' statement is freed whatever the commit returned, and a failed commit's result is kept.
 	''' </summary>
 	Public Function DBEndTrans(ByVal Hdbc As Integer, ByVal Hstmt As Integer, ByVal sProc As String) As Short Implements IDatabase.DBEndTrans
 		Dim lResult As Short
@@ -776,6 +776,9 @@ Partial Public Class OdbcDatabaseApi
 			lResult = Attempt(SQLFreeStmt(Hstmt, SQL_CLOSE), "DBEndTrans SQLFreeStmt SQL_CLOSE", 1)
 			'Terminate the Statement Handle
 			If lResult = -1 Or lResult = 0 Then lResult = Attempt(SQLFreeStmt(Hstmt, SQL_DROP), "DBEndTrans SQLFreeStmt SQL_DROP", 1)
+		Else
+			Attempt(SQLFreeStmt(Hstmt, SQL_CLOSE), "DBEndTrans SQLFreeStmt SQL_CLOSE", 1)
+			Attempt(SQLFreeStmt(Hstmt, SQL_DROP), "DBEndTrans SQLFreeStmt SQL_DROP", 1)
 		End If
 		' A 0 from the last step is reported as -1.
 		If lResult = 0 Then lResult = -1
