@@ -32,7 +32,7 @@ Partial Public Class OdbcDatabaseApi
 			Loop While lRC = SQL_STILL_EXECUTING
 
 			' Async mode is switched off so that later calls on this handle run synchronously.
-			lRC = Attempt(SQLSetStmtAttr(lHstmt, SQL_ATTR_ASYNC_ENABLE, SQL_ASYNC_ENABLE_OFF, 0), sError, 1)
+			Call Attempt(SQLSetStmtAttr(lHstmt, SQL_ATTR_ASYNC_ENABLE, SQL_ASYNC_ENABLE_OFF, 0), sError, 1)
 		End If
 		' msSaveLastSQL holds the SQL only while it is executing.
 		msSaveLastSQL = String.Empty
@@ -49,6 +49,7 @@ Partial Public Class OdbcDatabaseApi
 		iRC = Attempt(SQLRowCount(lHstmt, iTRC), "DBRowCount SQLRowCount", 1)
 		On Error Resume Next
 		lRowCount = iTRC
+		If Err.Number Then lRowCount = -1
 		On Error GoTo 0
 		If gbLogSQLtoFile Then
 			iRC = mcMisc.WriteToLogFile(GetSQLLogDirectory() & "allsql.log", "*** Rows affected = " & Trim(Str(iTRC)) & "; iRC = " & iRC)
@@ -328,6 +329,7 @@ Partial Public Class OdbcDatabaseApi
 					' is issued.
 					If Not (bNothingExecuted) Then
 						iRC1 = Attempt(SQLTransact(macConstants(meConnectionID).Henv, macConstants(meConnectionID).Hdbc, SQL_COMMIT), "DBExecManyTS SQlExecDirect Commit", 1)
+						If iRC1 <> -1 Then lRC = iRC1
 					End If
 				Else
 					iRC1 = Attempt(SQLTransact(macConstants(meConnectionID).Henv, macConstants(meConnectionID).Hdbc, SQL_ROLLBACK), "DBExecManyTS SQlExecDirect Rollback", 1)
@@ -377,6 +379,11 @@ PROC_EXIT:
 		Return lRC
 oops:
 		Call mcMisc.MMErrorMsg(Err, TypeName(Me), "DBExecManyTS")
+		If bLocked And lHstmt <> 0 And macConstants(meConnectionID).Hstmt = lHstmt Then
+			Call Attempt(SQLTransact(macConstants(meConnectionID).Henv, macConstants(meConnectionID).Hdbc, SQL_ROLLBACK), "DBExecManyTS SQlExecDirect Rollback", 1)
+			Call Attempt(SQLFreeStmt(lHstmt, SQL_DROP), "DBEndTrans SQLFreeStmt SQL_DROP", 1)
+			macConstants(meConnectionID).Hstmt = 0
+		End If
 		GoTo PROC_EXIT
 	End Function
 
