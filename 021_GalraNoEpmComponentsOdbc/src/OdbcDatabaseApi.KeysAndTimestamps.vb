@@ -134,7 +134,7 @@ Partial Public Class OdbcDatabaseApi
         sFormat = UCase(sFormat)
 
         ' A cached date is reused only when two things hold. First, the last database time plus
-        ' the minutes since the previous call plus 10 minutes still falls on the same day. Second,
+        ' the minutes since that read plus 10 minutes still falls on the same day. Second,
         ' sFormat is found in the date-only list, and this is a substring search. On that path
         ' sTempDateTime stays empty, so only the branches that read gsCurrentDate give a value.
         If DateDiff(DateInterval.Day, CDate(msDBLastDateTime), DateAdd(DateInterval.Minute, Math.Abs(DateDiff(DateInterval.Minute, CDate(msNowLastDateTime), DateAdd(DateInterval.Minute, 10, Now), Microsoft.VisualBasic.FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)), CDate(msDBLastDateTime)), Microsoft.VisualBasic.FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1) = 0 And (InStr(1, "MM/DD/YYYY,YYYYMMDD,MM/DD/YY,DD,MM,YY,YYYY", sFormat)) > 0 Then
@@ -194,9 +194,9 @@ Partial Public Class OdbcDatabaseApi
             msDBLastDateTime = Mid(sTempDateTime, 6, 2) & "/" & Mid(sTempDateTime, 9, 2) & "/" & Mid(sTempDateTime, 3, 2) & " " & DBFormat(sTempDateTime, TransTypeFormat.mmFormatDateTimeTime, True) & "M"
         End If
 
-        ' This is reset on every call, cache hits included, so the next cache check measures
-        ' elapsed time from this call and not from the last database read.
-        msNowLastDateTime = CStr(Now)
+        ' This is reset only after a database read, so the next cache check measures
+        ' elapsed time from the last database read.
+        If Not bDBHit Then msNowLastDateTime = CStr(Now)
 
         Select Case sFormat
             Case "KEY" 'Returns the date/time in the format YYYYMMDDHHMMSS
@@ -322,9 +322,9 @@ Partial Public Class OdbcDatabaseApi
             sKeyNumber = String.Empty
 
             For i1 = 0 To 3
-                ' Each group becomes two characters, the group \ 36 and the group Mod 35, with 0-9
+                ' Each group becomes two characters, the group \ 36 and the group Mod 36, with 0-9
                 ' mapped to "0"-"9" and 10 up mapped to "A" onward. For example, 123 gives "3" and
-                ' "I", and 999 gives "R" and "J".
+                ' "F", and 999 gives "R" and "R".
                 i2 = CShort(Val(Mid(sTempDateTime, 1 + (i1 * 3), 3)) \ 36)
                 If i2 <= 9 Then
                     i2 = i2 + 48
@@ -332,7 +332,7 @@ Partial Public Class OdbcDatabaseApi
                     i2 = i2 + 55
                 End If
 
-                var_Key = CShort(Val(Mid(sTempDateTime, 1 + (i1 * 3), 3)) Mod 35)
+                var_Key = CShort(Val(Mid(sTempDateTime, 1 + (i1 * 3), 3)) Mod 36)
 
                 If var_Key <= 9 Then
                     var_Key = var_Key + 48
@@ -524,7 +524,7 @@ Partial Public Class OdbcDatabaseApi
                         mtSQLNative.Columns = "MAX(" & sTable & ".row_timestamp),COUNT(*)"
                 End Select
 
-            Case "USER"
+            Case "USER", "ALL"
                 mtSQLNative.FormatCol(1) = TransTypeFormat.mmFormatTimeStamp
                 Select Case _dbms
                     Case DBMSList.ngSQLServer
@@ -563,7 +563,7 @@ Partial Public Class OdbcDatabaseApi
                         End If
                     End If
 
-                Case "USER"
+                Case "USER", "ALL"
                     ' cTransTS.Timestamp was just cleared, so a non-empty mtSQLNative.Timestamp is
                     ' always taken. The user is then taken from the first row whose stamp equals
                     ' it.
