@@ -299,7 +299,7 @@ Partial Public Class OdbcDatabaseApi
             .Trans = "Select"
             .Table = "sys_info, local_site_info"
             .Columns = "EPM_image_storage_type, EPM_image_UNC_path, EPM_image_alt_data_source, site_id, replication_role, isnull(epm_pay_entry_acct_limit,0), report_read_unc_ind, single_signon_parms "
-            .FormatCol(12) = TransTypeFormat.mmFormatLongText
+            .FormatCol(8) = TransTypeFormat.mmFormatLongText
         End With
 
         ' Falls back when the join fails or does not return exactly one row, for example when
