@@ -241,7 +241,7 @@ Partial Public Class OdbcDatabaseApi
                         Case SPIN_BOX_TYPE2, SPIN_BOX_TYPE3
                             ' Values below minvalue are raised to minvalue. There is no upper
                             ' limit here.
-                            If CInt(sData) < CInt([oTrans](iCount).minvalue) Then
+                            If sData = String.Empty OrElse CInt(sData) < CInt([oTrans](iCount).minvalue) Then
                                 [oTrans](iCount).Text = CStr([oTrans](iCount).minvalue)
                             Else
                                 [oTrans](iCount).Text = sData
