@@ -126,7 +126,7 @@ Partial Public Class OdbcDatabaseApi
          Case "CT"
             'This forces a refresh every 2 minutes to the cache whether anything has changed or not
             'Timer resets every midnight
-            If (Microsoft.VisualBasic.Timer - mlCTTimer) > 120 Then
+            If (Microsoft.VisualBasic.Timer - mlCTTimer) > 120 OrElse Microsoft.VisualBasic.Timer < mlCTTimer - 1 Then
                ' The timer is reset before the timestamp check, so the two-minute window restarts
                ' even when the timestamp turns out unchanged.
                mlCTTimer = Microsoft.VisualBasic.Timer
@@ -202,6 +202,7 @@ Partial Public Class OdbcDatabaseApi
                   If masCodeTables(1, i) <> sTemp Then
                      Count = Count + 1
                      If Count > UBound(matCTIndex) Then
+                        Count = Count - 1
                         mcMisc.ShowMessageBox("NGEPMODBC::NGEPMCDB::DBRefreshMasters - Code Tables or Master Lists have exceeded their capacity." & vbNewLine & vbNewLine & mcMisc.ErrorContactMsg, MsgBoxStyle.Exclamation, "")
                         Exit For
                      End If
@@ -222,7 +223,7 @@ Partial Public Class OdbcDatabaseApi
             If sTableType = "ML" Then
                'This forces a refresh every 30 sec to the cache whether anything has changed or not
                'Timer resets every midnight
-               If (Microsoft.VisualBasic.Timer - mlMLTimer) > 30 Then
+               If (Microsoft.VisualBasic.Timer - mlMLTimer) > 30 OrElse Microsoft.VisualBasic.Timer < mlMLTimer - 1 Then
                   mlMLTimer = Microsoft.VisualBasic.Timer
                Else
                   DBRefreshMasters = -1
@@ -363,7 +364,7 @@ Partial Public Class OdbcDatabaseApi
                ' Keys have the form TABLE.COLUMN in upper case.
                aCol(iCol) = mcolDBColumns.Item(UCase(cTrans.Table) & "." & sColumnName).ColumnLength
             Next iCol
-            On Error GoTo 0
+            On Error GoTo DBSetMaxLengths_Exit
             lReturn = -1
          Else
             ' Only a Where made of blanks takes this branch. A Nothing or empty Where goes to the
@@ -405,7 +406,7 @@ Partial Public Class OdbcDatabaseApi
                ' This is a raw ODBC return, so 0 means success here, unlike the -1 the wrapper
                ' calls return. Any other code leaves that column's size at 0.
                lReturn = SQLDescribeCol(Hstmt, iCol, cDummyColumn.Value, Len(cDummyColumn.Value), iSQLDataType, iNullable, lColumnSize, 0, 0)
-               If lReturn = 0 Then
+               If lReturn = 0 AndAlso lColumnSize <= Short.MaxValue Then
                   aCol(iCol) = lColumnSize
                End If
             Next iCol
