@@ -77,28 +77,31 @@ Partial Public Class OdbcDatabaseApi
                     '---------------------------------------------------------------------
                     ' Get Counter Information
                     '---------------------------------------------------------------------
-                    If SQLFetch(lStmtHandle) = SQL_SUCCESS Then
-                        lStatus =
-                            Attempt(
-                                SQLGetData(lStmtHandle, 1, SQL_CHAR, gsBuff.Value, 256, lDataLen),
-                                "DBTransText SQLGetData", 1)
-                        If lDataLen > 0 Then
-                            sId = Trim(Left(gsBuff.Value, lDataLen))
-                        Else
-                            sId = String.Empty
+                    Try
+                        If SQLFetch(lStmtHandle) = SQL_SUCCESS Then
+                            lStatus =
+                                Attempt(
+                                    SQLGetData(lStmtHandle, 1, SQL_CHAR, gsBuff.Value, 256, lDataLen),
+                                    "DBTransText SQLGetData", 1)
+                            If lDataLen > 0 Then
+                                sId = Trim(Left(gsBuff.Value, lDataLen))
+                            Else
+                                sId = String.Empty
+                            End If
+                            lStatus = DBGetData(lStmtHandle, sSign, 2, 53, Nothing)
+                            lStatus =
+                                Attempt(
+                                    SQLGetData(lStmtHandle, 3, SQL_CHAR, gsBuff.Value, 256, lDataLen),
+                                    "DBTransText SQLGetData", 1)
+                            If lDataLen > 0 Then
+                                cTrans.Timestamp = Trim(Left(gsBuff.Value, lDataLen))
+                            Else
+                                cTrans.Timestamp = String.Empty
+                            End If
                         End If
-                        lStatus = DBGetData(lStmtHandle, sSign, 2, 53, Nothing)
-                        lStatus =
-                            Attempt(
-                                SQLGetData(lStmtHandle, 3, SQL_CHAR, gsBuff.Value, 256, lDataLen),
-                                "DBTransText SQLGetData", 1)
-                        If lDataLen > 0 Then
-                            cTrans.Timestamp = Trim(Left(gsBuff.Value, lDataLen))
-                        Else
-                            cTrans.Timestamp = String.Empty
-                        End If
-                    End If
-                    lStatus = DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBTransText")
+                    Finally
+                        lStatus = DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBTransText")
+                    End Try
                     msBuff = String.Empty
                     If sId <> String.Empty Then
                         oTrans.Text = sId
@@ -234,6 +237,7 @@ Partial Public Class OdbcDatabaseApi
 
             End Select
         Catch
+            lStatus = 0
         Finally
             Monitor.Exit(mobjLock)
         End Try
@@ -345,7 +349,7 @@ Partial Public Class OdbcDatabaseApi
                             DBCounterSharedtTransSelect(cTrans)
                             cTrans.Where = "where counter_type = 'invoice'"
                             mcMisc.Process(DBTransSingle(vTransVars, cTrans, Nothing))
-                            If DBCounterCheckError(cTrans.Rows, "Encounter/Invoice number") Then GoTo ExitHere
+                            If DBCounterCheckError(cTrans.Rows, "Encounter/Invoice number") Then sSql = String.Empty : GoTo ExitHere
                             sSql = cTrans.Vars(1)
                             sSql = CounterSequence(sSql, 16, True, counter, sTable)
                         Case CounterMode.ngCounterModeGetUpdatesSQL
@@ -367,7 +371,7 @@ Partial Public Class OdbcDatabaseApi
                             DBCounterSharedtTransSelect(cTrans)
                             cTrans.Where = "where counter_type = 'med_rec'"
                             mcMisc.Process(DBTransSingle(vTransVars, cTrans, Nothing))
-                            If DBCounterCheckError(cTrans.Rows, "Medical Record number") Then GoTo ExitHere
+                            If DBCounterCheckError(cTrans.Rows, "Medical Record number") Then sSql = String.Empty : GoTo ExitHere
                             sSql = cTrans.Vars(1)
                             sSql = CounterSequence(sSql, 16, True, counter, sTable)
                         Case CounterMode.ngCounterModeGetUpdatesSQL
@@ -395,7 +399,7 @@ Partial Public Class OdbcDatabaseApi
                             DBCounterSharedtTransSelect(cTrans)
                             cTrans.Where = "where counter_type = 'appt_nbr'"
                             mcMisc.Process(DBTransSingle(vTransVars, cTrans, Nothing))
-                            If DBCounterCheckError(cTrans.Rows, "Appt Nbr") Then GoTo ExitHere
+                            If DBCounterCheckError(cTrans.Rows, "Appt Nbr") Then sSql = String.Empty : GoTo ExitHere
                             sSql = cTrans.Vars(1)
                             msApptNbrLastModified = cTrans.Vars(2)
                             sSql = CounterSequence(sSql, 16, False, counter, sTable)
@@ -431,7 +435,7 @@ Partial Public Class OdbcDatabaseApi
                             DBCounterSharedtTransSelect(cTrans)
                             cTrans.Where = "where counter_type = 'account'"
                             mcMisc.Process(DBTransSingle(vTransVars, cTrans, Nothing))
-                            If DBCounterCheckError(cTrans.Rows, "Account number") Then GoTo ExitHere
+                            If DBCounterCheckError(cTrans.Rows, "Account number") Then sSql = String.Empty : GoTo ExitHere
                             sSql = cTrans.Vars(1)
                             sSql = CounterSequence(sSql, 16, True, counter, sTable)
                         Case CounterMode.ngCounterModeGetUpdatesSQL
@@ -453,7 +457,7 @@ Partial Public Class OdbcDatabaseApi
                             DBCounterSharedtTransSelect(cTrans)
                             cTrans.Where = "where counter_type = 'grpctlnbr'"
                             mcMisc.Process(DBTransSingle(vTransVars, cTrans, Nothing))
-                            If DBCounterCheckError(cTrans.Rows, "Group control number") Then GoTo ExitHere
+                            If DBCounterCheckError(cTrans.Rows, "Group control number") Then sSql = String.Empty : GoTo ExitHere
                             sSql = cTrans.Vars(1)
                             sSql = CounterSequence(sSql, 16, False, counter, sTable)
                             sSql = DBFormat(sSql, TransTypeFormat.mmFormatCounterGrpCtlNbr, True)
@@ -476,7 +480,7 @@ Partial Public Class OdbcDatabaseApi
                             DBCounterSharedtTransSelect(cTrans)
                             cTrans.Where = "where counter_type = 'claim_id_nbr'"
                             mcMisc.Process(DBTransSingle(vTransVars, cTrans, Nothing))
-                            If DBCounterCheckError(cTrans.Rows, "claim ID number") Then GoTo ExitHere
+                            If DBCounterCheckError(cTrans.Rows, "claim ID number") Then sSql = String.Empty : GoTo ExitHere
                             sSql = cTrans.Vars(1)
                             sSql = CounterSequence(sSql, 16, False, counter, sTable)
                         Case CounterMode.ngCounterModeGetUpdatesSQL
@@ -499,6 +503,7 @@ ExitHere:
         cTrans = Nothing
         Array.Clear(vTransVars, 0, vTransVars.Length)
         vTransVars = Nothing
+        If DBCounter IsNot Nothing Then sSql = DBCounter
         Return sSql
 
         'Error handling Section
