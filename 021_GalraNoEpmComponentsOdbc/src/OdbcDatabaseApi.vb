@@ -331,9 +331,9 @@ Partial Public Class OdbcDatabaseApi
                 If lComaLoc = 0 Then
                     'This is the last one
                     sValueList = sValueList & Trim(Mid(sRemainString, lEqualSignLoc + 1))
-                    ' The last value has no trailing delimiter. Moving the start past its "="
-                    ' makes the next search for "=" end the loop.
-                    lComaLoc = lEqualSignLoc
+                    ' The last value has no trailing delimiter. Moving the start past the end of
+                    ' the text makes the next search for "=" end the loop.
+                    lComaLoc = CShort(Len(sRemainString))
                 Else
                     'There is more
                     sValueList = sValueList & Trim(Mid(sRemainString, lEqualSignLoc + 1, CShort(lComaLoc - lEqualSignLoc) - 1))
@@ -692,7 +692,15 @@ local_error:
 
     Public ReadOnly Property TimeStampUser() As Boolean Implements IDatabase.TimeStampUser
         Get
-            Return CBool(gsTSUser)
+            Dim bValue As Boolean
+            If Boolean.TryParse(gsTSUser, bValue) Then
+                Return bValue
+            End If
+            Dim dValue As Double
+            If Double.TryParse(gsTSUser, dValue) Then
+                Return dValue <> 0
+            End If
+            Return False
         End Get
     End Property
 
