@@ -477,8 +477,8 @@ Friend Module modODBC
                         sText = "'" & sInput & "'"
                     End If
                 Case TransTypeFormat.mmFormatSSN
-                    sText = "'" & sInput & "'"
-                    If sText = "''" OrElse sText = "'NULL'" Then
+                    sText = sInput
+                    If sText.Length = 0 OrElse sText = "NULL" Then
                         sText = "NULL"
                     Else
                         sText = "'" & sText & "'"
