@@ -142,8 +142,8 @@ Public Class ImageHoverButton
             mimgReg = value
             'This will not work with BackgroundImage proeprty or it will cause recusive, then not working.
             'So use MyBase.BackgroundImage here
+            MyBase.BackgroundImage = value
             If value IsNot Nothing Then
-                MyBase.BackgroundImage = value
                 If AutoSize Then Size = CType(MyBase.BackgroundImage, Bitmap).Size
             End If
         End Set
