@@ -140,6 +140,7 @@ Public Class MITAREXChart
                 ' The colour and the brush are replaced together so they always describe the same
                 ' colour.
                 mclrBrush = Value
+                mBrsh.Dispose()
                 mBrsh = New SolidBrush(Value)
             End Set
         End Property
@@ -353,8 +354,9 @@ Public Class MITAREXChart
         ' visible. With a height of 516 and a 13-pixel link, Top becomes 500.
         Dim dBottom As Integer = Me.Height
         If Me.ParentForm IsNot Nothing Then
-            If Me.ParentForm.ClientRectangle.Bottom < Me.Bottom Then
-                dBottom = Me.ParentForm.ClientRectangle.Bottom
+            Dim iFormBottom As Integer = Me.PointToClient(Me.ParentForm.PointToScreen(New Point(0, Me.ParentForm.ClientRectangle.Bottom))).Y
+            If iFormBottom < Me.Height Then
+                dBottom = iFormBottom
             End If
         End If
         llPrint.Top = dBottom - llPrint.Height - 3
@@ -548,7 +550,7 @@ Public Class MITAREXChart
         End Get
         Set(ByVal Value As Integer)
             miRow = Value
-            Do While mdt.Rows.Count < Value
+            Do While mdt.Rows.Count <= Value
                 Dim dr As DataRow = mdt.NewRow
                 mdt.Rows.Add(dr)
             Loop
@@ -568,6 +570,7 @@ Public Class MITAREXChart
             ' columns, and a larger value keeps them and appends.
             If Value <= mdt.Columns.Count Then
                 mdt.Columns.Clear()
+                Plot.SeriesCollection.Clear()
             End If
 
             miColumnCount = Value
@@ -600,7 +603,7 @@ Public Class MITAREXChart
 
             ' Unlike ColumnCount, this only grows the table and never clears columns. It also
             ' overwrites miColumnCount with the selected column.
-            Do While mdt.Columns.Count < Value
+            Do While mdt.Columns.Count <= Value
                 mdt.Columns.Add(mdt.Columns.Count.ToString, System.Type.GetType("System.Double"))
                 Plot.SeriesCollection.Add(New Series(Me.mChart))
                 For Each s As Series In Plot.SeriesCollection
@@ -675,6 +678,7 @@ Public Class MITAREXChart
             Return mafAxisX
         End Get
         Set(ByVal Value As AxisFormat)
+            mafAxisX = Value
             ' Only Currency changes the X label format. None and Number leave the current format
             ' in place. The format keeps at least two integer digits and up to two decimals, with
             ' grouping, so 1234.5 shows as $1,234.5 and 5 shows as $05.
@@ -690,6 +694,7 @@ Public Class MITAREXChart
             Return mafAxisY
         End Get
         Set(ByVal Value As AxisFormat)
+            mafAxisY = Value
             ' Same rule as FormatAxisX. The designer already gives the Y axis this currency
             ' format, so setting Currency here repeats it.
             If Value = AxisFormat.Currency Then
