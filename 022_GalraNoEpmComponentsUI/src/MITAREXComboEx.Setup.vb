@@ -339,7 +339,7 @@ Public Shadows Property DropDownList() As ComboBoxStyle
 	End Property
 	Public Shadows Property BackColor() As Color
 		Get
-			Return AsCombo.DisplayLayout.Appearance.BackColor
+			Return AsCombo.Appearance.BackColor
 		End Get
 		Set(ByVal Value As Color)
 			Try
