@@ -298,7 +298,7 @@ Partial Public Class MITAREXComboEx
     End Get
     Set(ByVal Value As Boolean)
       'using multi-select, we need to have them checkable
-      If CheckList Then
+      If CheckList AndAlso Not mbMultiSelect Then
         Value = True
       End If
 
@@ -346,11 +346,11 @@ Partial Public Class MITAREXComboEx
     Set(ByVal Value As Boolean)
       AsCombo.DisplayLayout.Bands(0).Columns("CheckBox").Hidden = Not Value
       AsCombo.DisplayLayout.Bands(0).Columns("CheckBox").Width = 12
-      AsCombo.DisplayLayout.Override.SelectTypeRow = SelectType.Extended
+      If Value Then AsCombo.DisplayLayout.Override.SelectTypeRow = SelectType.Extended
 
       mgrid.DisplayLayout.Bands(0).Columns("CheckBox").Hidden = Not Value
       mgrid.DisplayLayout.Bands(0).Columns("CheckBox").Width = 12
-      mgrid.DisplayLayout.Override.SelectTypeRow = SelectType.Extended
+      If Value Then mgrid.DisplayLayout.Override.SelectTypeRow = SelectType.Extended
       mgrid.DisplayLayout.InterBandSpacing = 0
 
       AsCombo.DisplayLayout.Bands(0).Columns("CheckBox").CellAppearance.TextHAlign = HAlign.Right
