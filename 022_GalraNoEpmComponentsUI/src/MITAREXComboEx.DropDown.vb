@@ -99,7 +99,7 @@ Partial Public Class MITAREXComboEx
                                                                             Me.Name.Equals("_cboUDS_6") Or
                                                                             Me.Name.Equals("cboPatientResponses"))) _
                                                                        Or
-                                                                       (Me.ParentForm.Name.Equals("TALBETRAGenderDetails") Or
+                                                                       (Me.ParentForm.Name.Equals("TALBETRAGenderDetails") AndAlso
                                                                         Me.Name.Equals("cboGenderIdentity")))) _
                                                                    Or (Me.ParentForm IsNot Nothing AndAlso (Me.ParentForm.Name.Equals("NGAltPayerCarveOutCriteria") AndAlso
                                                                    (Me.Name.Equals("cboRenderingProvider") Or
@@ -131,7 +131,7 @@ Partial Public Class MITAREXComboEx
                                                                             Me.Name.Equals("_cboUDS_6") Or
                                                                             Me.Name.Equals("cboPatientResponses"))) _
                                                                        Or
-                                                                       (Me.ParentForm.Name.Equals("TALBETRAGenderDetails") Or
+                                                                       (Me.ParentForm.Name.Equals("TALBETRAGenderDetails") AndAlso
                                                                         Me.Name.Equals("cboGenderIdentity")))) _
                                                                    Or (Me.ParentForm IsNot Nothing AndAlso (Me.ParentForm.Name.Equals("NGAltPayerCarveOutCriteria") AndAlso
                                                                    (Me.Name.Equals("cboRenderingProvider") Or
@@ -248,7 +248,7 @@ Partial Public Class MITAREXComboEx
             Return False
         Else
             For i = 0 To _frmList.Length - 1
-                If _frmList(i).Contains(Me.ParentForm.Name) Then
+                If _frmList(i).Equals(Me.ParentForm.Name) Then
                     Return True
                 End If
             Next
