@@ -25,6 +25,7 @@ Partial Public Class MITAREXComboEx
                 ' Tabs are replaced because the MRU text uses tabs as delimiters, as noted above.
                 Me.mcbo.Text = Me.mcbo.Text.Replace(vbTab, " ")
             Catch
+            Finally
                 Me.mbDoingTextChanged = False
             End Try
         End If
@@ -346,12 +347,12 @@ Partial Public Class MITAREXComboEx
                             tmp = False
                             If Not .ActiveRow Is Nothing Then
                                 If Not .ActiveRow.ParentRow Is Nothing Then
-                                    If .ActiveRow.Index + 1 < .ActiveRow.ParentRow.ChildBands(0).Rows.Count - 1 Then
+                                    If .ActiveRow.Index + 1 < .ActiveRow.ParentRow.ChildBands(0).Rows.Count Then
                                         Dim i As Integer
                                         For i = .ActiveRow.ParentRow.Index To mgrid.Rows.Count - 1
                                             Dim z As Integer
-                                            For z = .ActiveRow.Index + 1 To mgrid.Rows(i).ChildBands(0).Rows.Count - 1
-                                                If mgrid.Rows(i).ChildBands(0).Rows(z).Cells("Text").Text Like e.KeyData.ToString & "*" Then
+                                            For z = If(i = .ActiveRow.ParentRow.Index, .ActiveRow.Index + 1, 0) To mgrid.Rows(i).ChildBands(0).Rows.Count - 1
+                                                If mgrid.Rows(i).ChildBands(0).Rows(z).Cells("Text").Text Like Chr(e.KeyCode) & "*" Then
                                                     .ActiveRow = mgrid.Rows(i).ChildBands(0).Rows(z)
                                                     tmp = True
                                                     Exit For
@@ -360,7 +361,7 @@ Partial Public Class MITAREXComboEx
                                             If tmp Then
                                                 Exit For
                                             End If
-                                            If .Rows(i).Cells("Text").Text Like e.KeyData.ToString & "*" Then
+                                            If .Rows(i).Cells("Text").Text Like Chr(e.KeyCode) & "*" Then
                                                 tmp = True
                                                 .ActiveRow = .Rows(i)
                                                 Exit For
@@ -374,7 +375,7 @@ Partial Public Class MITAREXComboEx
                                                 If Not IsNothing(.Rows(i).ChildBands) Then 'If has children, check each child.
                                                     Dim row As UltraGridRow
                                                     For Each row In .Rows(i).ChildBands(0).Rows
-                                                        If row.Cells("Text").Text Like e.KeyData.ToString & "*" Then
+                                                        If row.Cells("Text").Text Like Chr(e.KeyCode) & "*" Then
                                                             .ActiveRow = row
                                                             tmp = True
                                                             Exit For
@@ -384,7 +385,7 @@ Partial Public Class MITAREXComboEx
                                                         Exit For
                                                     End If
                                                 End If
-                                                If .Rows(i).Cells("Text").Text Like e.KeyData.ToString & "*" Then
+                                                If .Rows(i).Cells("Text").Text Like Chr(e.KeyCode) & "*" Then
                                                     .ActiveRow = .Rows(i)
                                                     tmp = True
                                                     Exit For
@@ -401,16 +402,17 @@ Partial Public Class MITAREXComboEx
                                             If Not IsNothing(.Rows(i).ChildBands) Then
                                                 Dim row As UltraGridRow
                                                 For Each row In .Rows(i).ChildBands(0).Rows
-                                                    If row.Cells("Text").Text Like e.KeyData.ToString & "*" Then
+                                                    If row.Cells("Text").Text Like Chr(e.KeyCode) & "*" Then
                                                         .ActiveRow = row
                                                         tmp = True
+                                                        Exit For
                                                     End If
                                                 Next
                                                 If tmp Then
                                                     Exit For
                                                 End If
                                             End If
-                                            If .Rows(i).Cells("Text").Text Like e.KeyData.ToString & "*" Then
+                                            If .Rows(i).Cells("Text").Text Like Chr(e.KeyCode) & "*" Then
                                                 .ActiveRow = .Rows(i)
                                                 tmp = True
                                                 Exit For
@@ -427,7 +429,7 @@ Partial Public Class MITAREXComboEx
                                     If Not IsNothing(row1.ChildBands) Then
                                         Dim row As UltraGridRow
                                         For Each row In row1.ChildBands(0).Rows
-                                            If row.Cells("Text").Text Like e.KeyData.ToString & "*" Then
+                                            If row.Cells("Text").Text Like Chr(e.KeyCode) & "*" Then
                                                 .ActiveRow = row
                                                 tmp = True
                                                 Exit For
@@ -437,7 +439,7 @@ Partial Public Class MITAREXComboEx
                                     If tmp = True Then
                                         Exit For
                                     End If
-                                    If row1.Cells("Text").Text Like e.KeyData.ToString & "*" Then
+                                    If row1.Cells("Text").Text Like Chr(e.KeyCode) & "*" Then
                                         .ActiveRow = row1
                                         Exit For
                                     End If
