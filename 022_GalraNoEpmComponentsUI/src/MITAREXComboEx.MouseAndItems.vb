@@ -238,7 +238,7 @@ Partial Public Class MITAREXComboEx
                     For Each childRow In row.ChildBands(0).Rows
                         If childRow.Activation <> Activation.Disabled Then
                             childRow.Cells("CheckBox").Value = bChecked
-                            SelectCboRow(childRow, True)
+                            SelectCboRow(childRow, bChecked)
                         End If
                     Next
                     ' The parent's box is recomputed from its children, overriding the value set
@@ -340,6 +340,7 @@ Partial Public Class MITAREXComboEx
         Public Overloads Sub Clear()
             mhtItems.Clear()
             miTotalCount = -1
+            MyBase.Clear()
         End Sub
 
 #End Region
@@ -355,7 +356,7 @@ Partial Public Class MITAREXComboEx
 
         ReadOnly Property Count() As Integer
             Get
-                Return mhtItems.Count
+                Return MyBase.Count
             End Get
         End Property
 #End Region
