@@ -240,7 +240,7 @@ Partial Public Class MITAREXComboEx
                 If (Index > -1) Then
                     ' An inserted row is found by its key; an appended row is found by its
                     ' position.
-                    oRow = mcbo.GetRowByKey(miTotalCount.ToString, mcbo.mgrid.DisplayLayout)
+                    oRow = mcbo.GetRowByKey(Index.ToString, mcbo.mgrid.DisplayLayout)
                 Else
                     oRow = mcbo.mgrid.DisplayLayout.Rows.Item(miTotalCount)
                 End If
@@ -326,9 +326,9 @@ Partial Public Class MITAREXComboEx
                         Next
 
                         For j As Integer = iRowIndex To miTotalCount - 1
-                            mhtItems.Item(iRowIndex) = mhtItems.Item(iRowIndex + 1)
-                            mhtItems.Item(iRowIndex).ItemIndex = j
-                            mhtItems.Item(iRowIndex).Index = j
+                            mhtItems.Item(j) = mhtItems.Item(j + 1)
+                            mhtItems.Item(j).ItemIndex = j
+                            mhtItems.Item(j).Index = j
 
                         Next
                         ' After the shift, the highest key holds a duplicate and is dropped.
