@@ -362,7 +362,7 @@ Public Class MITAREXDateCombo
                 mtxtDate.BackColor = Color.FromArgb(255, Value)
                 MyBase.BackColor = mtxtDate.BackColor
             End If
-            mclrEnabled = mtxtDate.BackColor
+            mclrEnabled = Color.FromArgb(255, Value)
         End Set
     End Property
 
@@ -751,7 +751,7 @@ Public Class MITAREXDateCombo
     End Sub
 
     Private Sub mtxtDate_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles mtxtDate.Validated
-        If mtxtDate.Text.Length <= 0 OrElse mtxtDate.Text.Equals("  /  /") Then
+        If mtxtDate.Text.Length <= 0 OrElse mtxtDate.Text.Equals("  /  /") OrElse mtxtDate.Text.Equals("  -  -") Then
             Return
         End If
 
