@@ -82,15 +82,16 @@ Partial Public Class MITAREXFpBtn
     End Property
     ''' <summary>
     ''' The picture is kept as a separate Bitmap, not in the base Image. The base Image only
-    ''' receives it on the base-painting path in OnPaint.
+    ''' receives it on the base-painting path in OnPaint; once it holds it, a new Image replaces it.
     ''' </summary>
     Public Shadows Property Image() As System.Drawing.Image
         Get
             Return moImageBitmap
         End Get
         Set(ByVal Value As System.Drawing.Image)
+            Dim oOldBitmap As Bitmap = moImageBitmap
             If Value Is Nothing Then
-                moImageBitmap = Nothing
+                moImageBitmap = New Bitmap(1, 1)
             Else
                 If Value.Width > Me.Width OrElse Value.Height > Me.Height Then
                     mbImageIsBigger = True
@@ -98,6 +99,12 @@ Partial Public Class MITAREXFpBtn
                     mbImageIsBigger = False
                 End If
                 moImageBitmap = New Drawing.Bitmap(Value)
+            End If
+            If MyBase.Image Is oOldBitmap Then
+                MyBase.Image = moImageBitmap
+            End If
+            If oOldBitmap IsNot Nothing Then
+                oOldBitmap.Dispose()
             End If
         End Set
     End Property
@@ -222,9 +229,8 @@ Partial Public Class MITAREXFpBtn
                 Dim imageSrc As Bitmap = moImageBitmap
                 ' here let me make this pictures transparent
                 Dim sf As System.Drawing.StringFormat = System.Drawing.StringFormat.GenericTypographic
-                Using attr As New System.Drawing.Imaging.ImageAttributes
-                    attr.SetColorKey(imageSrc.GetPixel(0, 0), imageSrc.GetPixel(0, 0))
-                End Using
+                Dim attr As New System.Drawing.Imaging.ImageAttributes
+                attr.SetColorKey(imageSrc.GetPixel(0, 0), imageSrc.GetPixel(0, 0))
                 Dim x As Integer = 2
                 ' x starts at 2. If the measured text plus the image is wider than the button, x
                 ' turns negative. For example, width 80 with 70 of text and a 16 image gives x =
@@ -243,7 +249,8 @@ Partial Public Class MITAREXFpBtn
                 ' drawing the image...
                 Dim imageRect As New Rectangle(x + 1, y, moImageBitmap.Width, moImageBitmap.Height)
                 pe.Graphics.CompositingQuality = Drawing2D.CompositingQuality.HighQuality
-                pe.Graphics.DrawImage(imageSrc, imageRect)
+                pe.Graphics.DrawImage(imageSrc, imageRect, 0, 0, imageSrc.Width, imageSrc.Height, System.Drawing.GraphicsUnit.Pixel, attr)
+                attr.Dispose()
                 If msText.Length > 0 Then
                     ' The text is centered on the font height. With x = 2 and a 16-wide image, it
                     ' starts at 2*2+16 = 20.
@@ -255,6 +262,7 @@ Partial Public Class MITAREXFpBtn
                     Dim rect As New RectangleF(textLeft, t, Me.Width - textLeft, Me.Font.Height)
                     pe.Graphics.DrawString(msText, Me.Font, Brushes.Black, rect, sf)
                 End If
+                sf.Dispose()
             End If
         Catch ex As Exception
 
