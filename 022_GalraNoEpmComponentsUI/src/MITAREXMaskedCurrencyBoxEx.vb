@@ -174,14 +174,16 @@ Public Class MITAREXMaskedCurrencyBoxEx
 
         iDecimalLocation = -1
         mbDoKeyPress = True
-        ' Tab, Delete, Backspace and any Shift or Ctrl combination skip filtering, so editing keys
-        ' and shortcuts keep working.
-        If Not (e.KeyCode = Windows.Forms.Keys.Tab Or e.KeyCode = Windows.Forms.Keys.Delete Or e.KeyCode = Windows.Forms.Keys.Back Or e.Shift Or e.Control) Then
-            If e.KeyCode = Windows.Forms.Keys.OemPeriod OrElse e.KeyCode = Windows.Forms.Keys.Decimal Then
+        ' Tab, Delete, Backspace and any Ctrl combination skip filtering, so editing keys
+        ' and shortcuts keep working. Shifted characters are blocked.
+        If Not (e.KeyCode = Windows.Forms.Keys.Tab Or e.KeyCode = Windows.Forms.Keys.Delete Or e.KeyCode = Windows.Forms.Keys.Back Or e.Control) Then
+            If e.Shift Then
+                mbDoKeyPress = False
+            ElseIf e.KeyCode = Windows.Forms.Keys.OemPeriod OrElse e.KeyCode = Windows.Forms.Keys.Decimal Then
                 iDecimalLocation = Me.Text.IndexOf(".")
                 ' A second decimal point is blocked unless the selection covers the existing '.',
                 ' in which case typing replaces it.
-                If iDecimalLocation >= 0 AndAlso (iDecimalLocation < Me.SelectionStart OrElse iDecimalLocation > Me.SelectionStart + MyBase.SelectionLength) Then
+                If iDecimalLocation >= 0 AndAlso (iDecimalLocation < Me.SelectionStart OrElse iDecimalLocation >= Me.SelectionStart + MyBase.SelectionLength) Then
                     mbDoKeyPress = False
                     Return
                 End If
@@ -243,10 +245,10 @@ Public Class MITAREXMaskedCurrencyBoxEx
 
             ' Text is cut down when more than two characters follow the '.'. For example, "$1.234"
             ' has its '.' at 2, which is below 6 - 3, so it becomes "$1.23". If the stored RawData
-            ' is negative, three characters are kept after the '.'.
+            ' is negative, two characters are kept after the '.' as well.
             If TextLength > 3 AndAlso Text.IndexOf(".") >= 0 AndAlso Text.IndexOf(".") < (TextLength - 3) Then
                 If Val(Me.RawData) < 0 Then
-                    Me.Text = Me.Text.Substring(0, Me.Text.IndexOf(".") + 4)
+                    Me.Text = Me.Text.Substring(0, Me.Text.IndexOf(".") + 3)
                     Me.SelectionStart = Me.TextLength
                 Else
                     Me.Text = Me.Text.Substring(0, Me.Text.IndexOf(".") + 3)
