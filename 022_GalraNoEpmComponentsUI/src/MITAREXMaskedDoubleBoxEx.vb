@@ -156,14 +156,14 @@ Public Class MITAREXMaskedDoubleBoxEx
             ' CDbl throws on text that is not a number, and the catch then empties the box.
             If Text.Trim() = String.Empty Then Text = "0"
 
-            ' Fractions below one are kept as typed, because the CInt test below would round them
+            ' Fractions below one are kept as typed, because the rounding test below would round them
             ' to zero and clear the box.
             If CDbl(Text) >= 0.001 And CDbl(Text) <= 0.999 Then
                 RawData = Text
             Else
                 RawData = Text
-                ' CInt rounds, so values such as 0 or 0.0004 leave an empty box instead of a zero.
-                If RawData.Length = 0 OrElse CInt(RawData) = 0 Then Text = String.Empty
+                ' Math.Round rounds, so values such as 0 or 0.0004 leave an empty box instead of a zero.
+                If RawData.Length = 0 OrElse Math.Round(CDbl(RawData)) = 0 Then Text = String.Empty
             End If
         Catch
             Text = String.Empty
