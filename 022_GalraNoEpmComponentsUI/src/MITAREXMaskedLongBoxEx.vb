@@ -60,7 +60,9 @@ Public Class MITAREXMaskedLongBoxEx
     Public Property Value() As Int32
         Get
             ' Val reads only the leading numeric part, so "12abc" gives 12 and "" gives 0.
-            Return CInt(Val(MyBase.Text))
+            Dim dValue As Double = Val(MyBase.Text)
+            If dValue > Int32.MaxValue OrElse dValue < Int32.MinValue Then Return 0
+            Return CInt(dValue)
         End Get
         Set(ByVal value As Int32)
             MyBase.Text = value.ToString
@@ -174,7 +176,7 @@ Public Class MITAREXMaskedLongBoxEx
             Me.RawData = Me.Text
             ' Any text CInt cannot convert, including values beyond the Int32 range, throws
             ' here and the Catch clears the box.
-            If Me.RawData.Length = 0 OrElse CInt(Me.RawData) = 0 Then
+            If Me.RawData.Length = 0 OrElse (CInt(Me.RawData) = 0 AndAlso Not mbShowZero) Then
                 Me.Text = String.Empty
             End If
         Catch
