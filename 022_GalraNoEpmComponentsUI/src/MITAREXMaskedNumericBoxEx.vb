@@ -475,7 +475,10 @@ IncorrectInput:
             Dim iResult As Integer = 0
 
             If Me.Text.Trim.Length > 0 Then
-                Integer.TryParse(Me.Text, iResult)
+                Dim dResult As Double = 0
+                If Double.TryParse(Me.Text, dResult) AndAlso dResult >= Integer.MinValue AndAlso dResult <= Integer.MaxValue Then
+                    iResult = CInt(Math.Truncate(dResult))
+                End If
                 Return iResult
             End If
 
