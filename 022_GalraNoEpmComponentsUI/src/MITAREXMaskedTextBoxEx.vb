@@ -439,7 +439,7 @@ Public Class MITAREXMaskedTextBoxEx
     Private Sub MITAREXMaskedTextBoxEx_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles MyBase.KeyPress
         ' SMR-7. Re-attaching PifGenRefinementExe_4_7_1 branch to SOM_3_2_0 branch.
         ' RSP - 1322 : 20131_SMR8_0 Method param changed to generic name
-        If Me.Text.Length = miMaxCharacters And Not mbForceProcess Then
+        If Me.Text.Length = miMaxCharacters And Me.SelectionLength = 0 And Not mbForceProcess Then
             e.Handled = True
         Else
             ' The character code is cast to Keys, so handlers get a character code rather than a
@@ -564,7 +564,7 @@ Public Class MITAREXMaskedTextBoxEx
 
     Private Sub Me_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MouseLeave
         ' The tooltip is cleared on leave so stale text is not shown next time.
-        If Text <> String.Empty Then mtxtToolTip.SetToolTip(Me, String.Empty)
+        mtxtToolTip.SetToolTip(Me, String.Empty)
     End Sub
 
 #End Region
