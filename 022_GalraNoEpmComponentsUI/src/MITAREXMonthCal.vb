@@ -63,8 +63,8 @@ Public Class MITAREXMonthCal
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
         calMulti.DrawFilter = New MainDrawFilter(Me)
-        ' Starts the view on 1 January of the active day's year. Month-first parsing applies here
-        ' as well.
+        ' Starts the view on 1 January of the active day's year. The text is parsed with the
+        ' current culture.
         Dim dteTest As Date = Date.Parse("1/1/" & calMulti.CalendarInfo.ActiveDay.Date.Year.ToString)
         calMulti.CalendarInfo.ActiveDay = calMulti.CalendarInfo.GetDay(dteTest, True)
         ' Scroll positions are measured from this designer value, so the initial position shows
@@ -240,12 +240,11 @@ Public Class MITAREXMonthCal
             ' Both ActiveDay assignments raise this handler again. While this flag is set, those
             ' nested calls raise neither InitYear nor SelChange and leave mdPreviousDate as it is.
             mbRefreshingCalendar = True
-            ' These strings are parsed with the current culture, so they expect month-first date
-            ' order. The active day ends on 1 January of the new year after first passing through
+            ' The active day ends on 1 January of the new year after first passing through
             ' 31 December.
-            dteNewDate = Date.Parse("12/31/" & args.Day.Date.Year.ToString)
+            dteNewDate = New Date(args.Day.Date.Year, 12, 31)
             calMulti.CalendarInfo.ActiveDay = calMulti.CalendarInfo.GetDay(dteNewDate, True)
-            dteNewDate = Date.Parse("1/1/" & args.Day.Date.Year.ToString.ToString)
+            dteNewDate = New Date(args.Day.Date.Year, 1, 1)
             calMulti.CalendarInfo.ActiveDay = calMulti.CalendarInfo.GetDay(dteNewDate, True)
             mbRefreshingCalendar = False
             objMonthYearArgs.YearNum = dteNewDate.Year
@@ -257,7 +256,7 @@ Public Class MITAREXMonthCal
             ' 31 December of Y-1. This assignment re-enters the handler with mbRefreshingCalendar
             ' False, so it raises SelChange and updates mdPreviousDate.
             If mdPreviousDate.Year > args.Day.Date.Year Then
-                FocusDate = "12/31/" & args.Day.Date.Year.ToString
+                FocusDate = New Date(args.Day.Date.Year, 12, 31)
             Else
                 FocusDate = "01/01/" & args.Day.Date.Year.ToString
             End If
@@ -308,20 +307,21 @@ Public Class MITAREXMonthCal
 
     Public Function WhereIs(ByVal x As Integer, ByVal y As Integer) As enWhereIs
         Dim pt As New Point(x, y)
-        If Me.lblYear.ClientRectangle.Contains(pt) Then
+        If Me.lblYear.ClientRectangle.Contains(Me.lblYear.PointToClient(Me.PointToScreen(pt))) Then
             Return enWhereIs.ssYearWhereIsBeginYear
         End If
         pt = calMulti.PointToClient(Me.PointToScreen(pt))
         mstrDayOfWeekFromPos = String.Empty
         miMonthFromPos = -1
+        mbFound = False
         CheckFromPos(calMulti.UIElement, pt)
         If Not String.IsNullOrEmpty(mstrDayOfWeekFromPos) Then
             Return enWhereIs.ssYearWhereIsDayofWeek
         End If
 
-        Dim oDay As CalDay = DayFromPos(pt.X, pt.Y)
-        ' DayFromPos adds the day to mhshDaysByDate when it is absent, so this check is true for
-        ' any day under the point.
+        Dim oDay As Infragistics.Win.UltraWinSchedule.Day = calMulti.GetDayFromPoint(pt.X, pt.Y)
+        ' Looks the day up without adding it, so only days already stored in mhshDaysByDate
+        ' count.
         If oDay IsNot Nothing Then
             If mhshDaysByDate.ContainsKey(oDay.Date) Then
                 Return enWhereIs.ssWhereIsSelectedDateButton
@@ -396,6 +396,7 @@ Public Class MITAREXMonthCal
         pt = calMulti.PointToClient(Me.PointToScreen(pt))
         mstrDayOfWeekFromPos = String.Empty
         miMonthFromPos = -1
+        mbFound = False
         CheckFromPos(calMulti.UIElement, pt)
         ' miMonthFromPos stays -1 when no month title is under the point. In that case the
         ' returned CalObject has Month 0.
@@ -439,6 +440,7 @@ Public Class MITAREXMonthCal
         pt = calMulti.PointToClient(Me.PointToScreen(pt))
         mstrDayOfWeekFromPos = String.Empty
         miMonthFromPos = -1
+        mbFound = False
         CheckFromPos(calMulti.UIElement, pt)
         If Not String.IsNullOrEmpty(mstrDayOfWeekFromPos) Then
             Dim oCal As New CalObject
@@ -544,7 +546,7 @@ Public Class MITAREXMonthCal
 
 #Region " CheckFromPos "
     ''' <summary>
-    ''' Returns at once while mbFound is True. Only calMulti_Click resets mbFound to False.
+    ''' Returns at once while mbFound is True. Callers reset mbFound to False before each walk.
     ''' </summary>
     Private Sub CheckFromPos(ByVal elemIn As Infragistics.Win.UIElement, ByVal pt As Drawing.Point)
         If mbFound = True Then
@@ -594,7 +596,8 @@ Public Class MITAREXMonthCal
     End Sub
 
     Private Sub lblYear_MouseDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lblYear.MouseDown
-        RaiseEvent MouseDown(Me, e)
+        Dim pos As System.Drawing.Point = Me.PointToClient(lblYear.PointToScreen(New System.Drawing.Point(e.X, e.Y)))
+        RaiseEvent MouseDown(Me, New System.Windows.Forms.MouseEventArgs(e.Button, e.Clicks, pos.X, pos.Y, e.Delta))
     End Sub
 
 #Region "Overrides"
@@ -643,7 +646,7 @@ Public Class MITAREXMonthCal
             ' Maps the bar position to a year relative to the current system year. With the start
             ' value of 6 and a maximum of 20, the range is Y-6 to Y+14. For example, value 8 gives
             ' Y+2.
-            dteNewDate = Date.Parse("12/31/" & (Date.Now.Year + ((e.NewValue) - miScrollStartVal)).ToString)
+            dteNewDate = New Date(Date.Now.Year + ((e.NewValue) - miScrollStartVal), 12, 31)
             calMulti.CalendarInfo.ActiveDay = calMulti.CalendarInfo.GetDay(dteNewDate, True)
             dteNewDate = Date.Parse("1/1/" & calMulti.CalendarInfo.ActiveDay.Date.Year.ToString)
             calMulti.CalendarInfo.ActiveDay = calMulti.CalendarInfo.GetDay(dteNewDate, True)
@@ -662,7 +665,7 @@ Public Class MITAREXMonthCal
 #Region " Drag Drop Support "
 
     Private Sub calMulti_DragEnter(ByVal sender As Object, ByVal e As System.Windows.Forms.DragEventArgs) Handles calMulti.DragEnter
-        ' Accepts any dragged data; filtering is left to DragDropEvent handlers.
+        ' Accepts any dragged data; only a dragged Control reaches DragDropEvent handlers.
         e.Effect = DragDropEffects.All
     End Sub
 
@@ -683,9 +686,12 @@ Public Class MITAREXMonthCal
         xPos = pos.X
         yPos = pos.Y
 
-        ' Passes the data of the first offered format as the source, which must convert to
+        ' Passes the data of the first offered format as the source, but only when it is a
         ' Control. Changes the handler makes to the ByRef arguments are not used afterwards.
-        RaiseEvent DragDropEvent(e.Data.GetData(e.Data.GetFormats()(0)), xPos, yPos)
+        Dim oSource As Control = TryCast(e.Data.GetData(e.Data.GetFormats()(0)), Control)
+        If oSource IsNot Nothing Then
+            RaiseEvent DragDropEvent(oSource, xPos, yPos)
+        End If
 
     End Sub
 
