@@ -233,6 +233,10 @@ Public Class MITAREXPanel
         End Get
         Set(ByVal Value As Boolean)
             mbPictureAnimationEnabled = Value
+            If mgraphics IsNot Nothing Then
+                mgraphics.Dispose()
+                mgraphics = Nothing
+            End If
             If Value Then
                 mgraphics = Me.CreateGraphics
             End If
@@ -266,6 +270,9 @@ Public Class MITAREXPanel
                 iImageWidth = CType(mimgAnimated.Width / Value, Integer)
 
                 'Clear existing images
+                For Each oldImage As Bitmap In malImages
+                    oldImage.Dispose()
+                Next
                 malImages.Clear()
 
                 ' Each frame is an equal column of the strip. A 400 px strip with 8 frames gives
@@ -322,7 +329,7 @@ Public Class MITAREXPanel
 
             ' Turning the mask off does not restore pixels already made transparent. With
             ' Color.Empty nothing is applied to existing frames.
-            If mclrPictureMaskColor <> Color.Empty AndAlso malImages.Count > 0 Then
+            If mbPictureUseMask AndAlso mclrPictureMaskColor <> Color.Empty AndAlso malImages.Count > 0 Then
                 For Each bitmp As Bitmap In malImages
                     bitmp.MakeTransparent(Me.PictureMaskColor)
                 Next
