@@ -39,13 +39,13 @@ Partial Public Class MITAREXSpread
         Dim args As New SpreadMouseClickArgs
 
         ' In ReadOnly mode the stored position is not updated, so the check below tests the
-        ' previously stored cell instead of the clicked one.
+        ' clicked cell itself.
         If sheet.OperationMode <> FarPoint.Win.Spread.OperationMode.ReadOnly Then
             miCol = e.Column
             miRow = e.Row
         End If
 
-        If miRow >= 0 AndAlso miCol >= 0 AndAlso e.Button <> Windows.Forms.MouseButtons.Right Then
+        If e.Row >= 0 AndAlso e.Column >= 0 AndAlso e.Button <> Windows.Forms.MouseButtons.Right Then
 
             If e.Button = Windows.Forms.MouseButtons.Left Then
                 args.Button = args.Button Or SpreadMouseButtons.LeftButton
