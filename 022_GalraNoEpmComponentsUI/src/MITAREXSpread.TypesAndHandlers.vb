@@ -15,6 +15,21 @@ Partial Public Class MITAREXSpread
     Private WithEvents tmrSetActiveCell As System.Windows.Forms.Timer
 
     Public Property ToolTip As Boolean
+        Get
+            Return mbToolTip
+        End Get
+        Set(ByVal Value As Boolean)
+            mbToolTip = Value
+            If Value AndAlso mbTipPolicyDisabled Then
+                mbTipPolicyDisabled = False
+                spreadCtl.[TextTipPolicy] = meTipPolicy
+            End If
+        End Set
+    End Property
+
+    Private mbToolTip As Boolean
+    Private mbTipPolicyDisabled As Boolean
+    Private meTipPolicy As FarPoint.Win.Spread.TextTipPolicy
 
     ''' <summary>
     ''' Row and Col default to -1, meaning no cell. These args are also used for key-up and change
@@ -531,8 +546,8 @@ Partial Public Class MITAREXSpread
 
     Private Sub spreadCtl_ColumnWidthChanged(ByVal sender As System.Object, ByVal e As FarPoint.Win.Spread.ColumnWidthChangedEventArgs)
         Dim args As New SpreadColWidthChangeArgs()
-        ' Col1 is read from the active column of sheet 0. The event's own column data is not used.
-        args.Col1 = e.View.Sheets(0).ActiveColumn.Index
+        ' Col1 is read from the first column reported by the event.
+        args.Col1 = DirectCast(e.ColumnList(0), FarPoint.Win.Spread.ColumnWidthChangeExtents).FirstColumn
 
         RaiseEvent ColWidthChange(sender, args)
     End Sub
@@ -545,9 +560,9 @@ Partial Public Class MITAREXSpread
             ' saving. Both settings stay changed after the export.
             spreadCtl.ActiveSheet.Protect = False
             spreadCtl.ActiveSheet.ColumnHeaderVisible = True
-            ' The extension test is case-sensitive, so a name ending in ".XLSX" takes the other
+            ' The extension test ignores case, so a name ending in ".XLSX" takes the same
             ' flag set.
-            If sFile.EndsWith(".xlsx") Then
+            If sFile.EndsWith(".xlsx", StringComparison.OrdinalIgnoreCase) Then
 
                 spreadCtl.SaveExcel(outputStream, CType(31, ExcelSaveFlags))
             Else
@@ -581,7 +596,7 @@ Partial Public Class MITAREXSpread
         Else
             intRowCount = Row2 - Row + 1
         End If
-        sheet.AddSelection(Row, 1, intRowCount, 1)
+        sheet.AddSelection(Math.Min(Row, Row2), 1, intRowCount, 1)
     End Sub
 
     Private Sub spreadCtl_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -638,8 +653,12 @@ Partial Public Class MITAREXSpread
             e.ShowTip = True
             e.TipText = Convert.ToString(spreadCtl.ActiveSheet.GetValue(e.Row, e.Column))
         Else
-            ' Once the policy is disabled here, this handler never restores it, even if ToolTip
+            ' The policy in use is kept, and the ToolTip setter restores it when ToolTip
             ' later becomes True.
+            If Not mbTipPolicyDisabled Then
+                meTipPolicy = spreadCtl.[TextTipPolicy]
+                mbTipPolicyDisabled = True
+            End If
             spreadCtl.[TextTipPolicy] = FarPoint.Win.Spread.TextTipPolicy.Disabled
         End If
     End Sub

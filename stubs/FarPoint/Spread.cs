@@ -440,8 +440,15 @@ namespace FarPoint.Win.Spread
 
     public class ColumnWidthChangedEventArgs : EventArgs
     {
-        public ColumnWidthChangedEventArgs(SpreadView view) { View = view; }
+        public ColumnWidthChangedEventArgs(SpreadView view, System.Collections.ArrayList columnList) { View = view; ColumnList = columnList; }
         public SpreadView View { get; }
+        /// <summary>The changed columns, as ColumnWidthChangeExtents.</summary>
+        public System.Collections.ArrayList ColumnList { get; }
+    }
+    public class ColumnWidthChangeExtents
+    {
+        public ColumnWidthChangeExtents(int firstColumn) { FirstColumn = firstColumn; }
+        public int FirstColumn { get; }
     }
     public delegate void ColumnWidthChangedEventHandler(object sender, ColumnWidthChangedEventArgs e);
 
@@ -486,7 +493,7 @@ namespace FarPoint.Win.Spread
             grid.EditingControlShowing += (s, e) => { e.Control.TextChanged -= EditorTextChanged; e.Control.TextChanged += EditorTextChanged; };
             grid.CellLeave += (s, e) => LeaveCell?.Invoke(this, new LeaveCellEventArgs(View, grid.CurrentCellAddress.Y, grid.CurrentCellAddress.X, e.RowIndex, e.ColumnIndex));
             grid.CellEnter += (s, e) => { if (ActiveSheet != null) { ActiveSheet.ActiveRowIndex = e.RowIndex; ActiveSheet.ActiveColumnIndex = e.ColumnIndex; } EnterCell?.Invoke(this, new EnterCellEventArgs(View, e.RowIndex, e.ColumnIndex)); };
-            grid.ColumnWidthChanged += (s, e) => { if (ActiveSheet != null) ActiveSheet.Columns[e.Column.Index].Width = e.Column.Width; ColumnWidthChanged?.Invoke(this, new ColumnWidthChangedEventArgs(View)); };
+            grid.ColumnWidthChanged += (s, e) => { if (ActiveSheet != null) ActiveSheet.Columns[e.Column.Index].Width = e.Column.Width; ColumnWidthChanged?.Invoke(this, new ColumnWidthChangedEventArgs(View, new System.Collections.ArrayList { new ColumnWidthChangeExtents(e.Column.Index) })); };
             grid.Scroll += (s, e) => { if (grid.FirstDisplayedScrollingRowIndex != lastTop) { lastTop = grid.FirstDisplayedScrollingRowIndex; TopChange?.Invoke(this, new TopChangeEventArgs(lastTop)); } };
             grid.SelectionChanged += (s, e) =>
             {
