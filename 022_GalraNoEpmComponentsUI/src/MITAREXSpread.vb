@@ -93,8 +93,8 @@ Partial Public Class MITAREXSpread
             Dim sKey As String = String.Empty
             ' Keys must be removed along with the formatting, or the BackColor getter would keep
             ' returning a colour for a cell whose style was reset.
-            For rowNum As Integer = iRow To iRow2
-                For colNum As Integer = iCol To iCol2
+            For rowNum As Integer = iRow To iRow + iRowCount - 1
+                For colNum As Integer = iCol To iCol + iColCount - 1
                     sKey = GetRowColKey(rowNum, colNum)
                     If (mshCellBackColors.ContainsKey(sKey)) Then
                         mshCellBackColors.Remove(sKey)
@@ -343,17 +343,16 @@ Partial Public Class MITAREXSpread
             If Value Then
                 ' The argument is the mask text itself. A single MaskCellType instance is assigned
                 ' to every selected cell. Setting False leaves the cells unchanged.
-                Using maskType As FarPoint.Win.Spread.CellType.MaskCellType = New FarPoint.Win.Spread.CellType.MaskCellType
-                    maskType.Mask = numChars
-                    ' A blank is shown for mask positions not yet typed.
-                    maskType.MaskChar = " "c
+                Dim maskType As FarPoint.Win.Spread.CellType.MaskCellType = New FarPoint.Win.Spread.CellType.MaskCellType
+                maskType.Mask = numChars
+                ' A blank is shown for mask positions not yet typed.
+                maskType.MaskChar = " "c
 
-                    Dim scel As Cell
-                    ' Loop through all the selected cells to set the cell type.
-                    For Each scel In Me.GetSelectedCells(-2, -2)
-                        scel.CellType = maskType
-                    Next
-                End Using
+                Dim scel As Cell
+                ' Loop through all the selected cells to set the cell type.
+                For Each scel In Me.GetSelectedCells(-2, -2)
+                    scel.CellType = maskType
+                Next
             End If
         End Set
     End Property
