@@ -210,6 +210,8 @@ Partial Public Class MITAREXTabControl
             Select Case Value
                 Case System.Windows.Forms.TabAlignment.Top
                     AsTab.TabOrientation = TabOrientation.TopLeft
+                Case System.Windows.Forms.TabAlignment.Left
+                    AsTab.TabOrientation = TabOrientation.LeftTop
                 Case System.Windows.Forms.TabAlignment.Right
                     AsTab.TabOrientation = TabOrientation.RightTop
 
@@ -440,19 +442,29 @@ System.ComponentModel.Browsable(False)> _
         ''' </summary>
         Public Overloads Sub Add(ByVal tp As Control)
             If TypeOf (tp) Is MITAREXTabPage Then
+                Dim iTabCount As Integer = mtc.mTabControl.Tabs.Count
                 mtc.InternalControls.Add(tp)
 
-                MyBase.Add(DirectCast(tp, MITAREXTabPage))
-                DirectCast(tp, MITAREXTabPage).TCParent = mtc
+                If mtc.mTabControl.Tabs.Count > iTabCount Then
+                    MyBase.Add(DirectCast(tp, MITAREXTabPage))
+                    DirectCast(tp, MITAREXTabPage).TCParent = mtc
+                Else
+                    mtc.InternalControls.Remove(tp)
+                End If
             End If
         End Sub
 
         Public Overloads Sub Add(ByVal tp As MITAREXTabPage)
             If TypeOf (tp) Is MITAREXTabPage Then
+                Dim iTabCount As Integer = mtc.mTabControl.Tabs.Count
                 mtc.InternalControls.Add(tp)
 
-                MyBase.Add(tp)
-                tp.TCParent = mtc
+                If mtc.mTabControl.Tabs.Count > iTabCount Then
+                    MyBase.Add(tp)
+                    tp.TCParent = mtc
+                Else
+                    mtc.InternalControls.Remove(tp)
+                End If
             End If
         End Sub
 
@@ -629,8 +641,10 @@ System.ComponentModel.Browsable(False)> _
 
             AsTab.MaxVisibleTabRows = 9
 
-            Dim miTabWidth As Integer = CType(AsTab.Width / TabsPerPage, Integer)
-            AsTab.MinTabWidth = miTabWidth
+            If TabsPerPage > 0 Then
+                Dim miTabWidth As Integer = CType(AsTab.Width / TabsPerPage, Integer)
+                AsTab.MinTabWidth = miTabWidth
+            End If
             AsTab.TabHeaderAreaAppearance.BorderColor = Color.Black
 
         End If
@@ -916,6 +930,10 @@ System.ComponentModel.Browsable(False)> _
             ' While Processing is True, no Switch is raised and miLastTab keeps its old value. The
             ' next switch therefore reports the tab selected before processing began.
             If Me.Processing Then
+                If moTabEventArgs IsNot Nothing Then
+                    galFireTabSwitch.Remove(moTabEventArgs)
+                    moTabEventArgs = Nothing
+                End If
                 Return
             End If
 

@@ -15,7 +15,7 @@ namespace Infragistics.Win.UltraWinTabs
     public enum TabLayoutStyle { MultiRow = 9 }
     public enum MultiRowSelectionStyle { }
     public enum TabScrollButtons { }
-    public enum TabOrientation { TopLeft, TopRight, BottomLeft, BottomRight, RightTop }
+    public enum TabOrientation { TopLeft, TopRight, BottomLeft, BottomRight, RightTop, LeftTop }
 
     public class TabManager
     {
