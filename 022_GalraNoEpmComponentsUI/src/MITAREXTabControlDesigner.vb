@@ -36,10 +36,10 @@ Public Class MITAREXTabControlDesigner
     End Sub
     Protected Overrides Sub WndProc(ByRef m As Message)
         MyBase.WndProc(m)
+        If mbProcessing Then Exit Sub
         Try
             ' Guards against re-entry while SetTabForPos runs; Finally clears the flag even when
             ' the call throws.
-            If mbProcessing Then Exit Sub
             mbProcessing = True
             Const WM_LBUTTONDOWN As Integer = 513 'Message number for a left mouse button down
             Dim lngX As Integer
