@@ -135,41 +135,42 @@ Public Class MITAREXToolButton
 
             Using ia As New System.Drawing.Imaging.ImageAttributes()
                 ia.SetColorKey(moImageBitmap.GetPixel(0, 0), moImageBitmap.GetPixel(0, 0))
-            End Using
 
-            ' CInt rounds halves to even. For example, Width 41 with a 32-pixel image gives
-            ' 4.5, which rounds to 4.
-            Dim iLeft As Integer = CInt((Me.Width - moImageBitmap.Width) / 2)
-            Dim iTop As Integer = CInt((Me.Height - moImageBitmap.Height) / 2)
+                ' CInt rounds halves to even. For example, Width 41 with a 32-pixel image gives
+                ' 4.5, which rounds to 4.
+                Dim iLeft As Integer = CInt((Me.Width - moImageBitmap.Width) / 2)
+                Dim iTop As Integer = CInt((Me.Height - moImageBitmap.Height) / 2)
 
-            ' Images wider than 20 pixels count as large. They are centred, moved 5 pixels up
-            ' when there is a caption, and get the white highlight on hover.
-            bIsLarge = moImageBitmap.Width > 20
+                ' Images wider than 20 pixels count as large. They are centred, moved 5 pixels up
+                ' when there is a caption, and get the white highlight on hover.
+                bIsLarge = moImageBitmap.Width > 20
 
-            Dim rLocation As Rectangle
-            If Me.Text.Length > 0 Then
+                Dim rLocation As Rectangle
+                If Me.Text.Length > 0 Then
+                    If bIsLarge Then
+                        iTop -= 5
+                    End If
+
+                End If
                 If bIsLarge Then
-                    iTop -= 5
+                    rLocation = New Rectangle(iLeft, iTop, moImageBitmap.Width, moImageBitmap.Height)
+                Else
+                    rLocation = New Rectangle(-4, -4, moImageBitmap.Width, moImageBitmap.Height)
                 End If
 
-            End If
-            If bIsLarge Then
-                rLocation = New Rectangle(iLeft, iTop, moImageBitmap.Width, moImageBitmap.Height)
-            Else
-                rLocation = New Rectangle(-4, -4, moImageBitmap.Width, moImageBitmap.Height)
-            End If
-
-            pe.Graphics.CompositingQuality = System.Drawing.Drawing2D.CompositingQuality.HighQuality
-            pe.Graphics.DrawImage(Me.Picture, rLocation)
+                pe.Graphics.CompositingQuality = System.Drawing.Drawing2D.CompositingQuality.HighQuality
+                pe.Graphics.DrawImage(Me.Picture, rLocation, 0, 0, moImageBitmap.Width, moImageBitmap.Height, System.Drawing.GraphicsUnit.Pixel, ia)
+            End Using
 
             If Me.Text.Length > 0 Then
                 ' The caption sits in a 12-pixel strip that starts 15 pixels above the bottom.
                 ' For example, Height 50 gives y 35 to 47.
                 Dim flLocation As Integer = Me.Height - 15
-                Dim strFormat As System.Drawing.StringFormat = System.Drawing.StringFormat.GenericTypographic
-                strFormat.Alignment = StringAlignment.Center
-                Dim rTextLocation As RectangleF = New RectangleF(0, flLocation, Me.Width, 12)
-                pe.Graphics.DrawString(Me.Text, Me.Font, Brushes.Black, rTextLocation, strFormat)
+                Using strFormat As System.Drawing.StringFormat = System.Drawing.StringFormat.GenericTypographic
+                    strFormat.Alignment = StringAlignment.Center
+                    Dim rTextLocation As RectangleF = New RectangleF(0, flLocation, Me.Width, 12)
+                    pe.Graphics.DrawString(Me.Text, Me.Font, Brushes.Black, rTextLocation, strFormat)
+                End Using
             End If
 
             ' Pressed draws gray top and left edges. Hover draws gray right and bottom edges,
@@ -285,12 +286,15 @@ Public Class MITAREXToolButton
             Return moImageBitmap
         End Get
         Set(ByVal Value As System.Drawing.Image)
+            Dim oldImage As Bitmap = moImageBitmap
             If Value Is Nothing Then
                 moImageBitmap = Nothing
             Else
                 moImageBitmap = New Bitmap(Value)
+                If moEnabledImageBitmap IsNot Nothing AndAlso moEnabledImageBitmap IsNot moPictureDisabled Then moEnabledImageBitmap.Dispose()
                 moEnabledImageBitmap = CType(moImageBitmap.Clone, Bitmap)
             End If
+            If oldImage IsNot Nothing AndAlso oldImage IsNot moEnabledImageBitmap AndAlso oldImage IsNot moPictureDisabled Then oldImage.Dispose()
         End Set
     End Property
 
