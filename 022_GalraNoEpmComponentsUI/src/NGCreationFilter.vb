@@ -85,9 +85,9 @@ Public Class NGCreationFilter
                         If (Not cbo Is Nothing) Then
 
 
-                            ' The form is placed 2 pixels left of the requested position. With
-                            ' miLeft at 100, Left becomes 98.
-                            cbo.Left = miLeft - 2
+                            ' The form is placed at the requested position. With
+                            ' miLeft at 100, Left becomes 100.
+                            cbo.Left = miLeft
 
                             mbGotOrigLeft = True
 
