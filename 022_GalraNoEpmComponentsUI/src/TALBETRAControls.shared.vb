@@ -139,6 +139,7 @@ Public Class MITAREXGradientLabel
         Using brush As New SolidBrush(ForeColor)
             e.Graphics.DrawString(Text, Font, brush, ClientRectangle, sf)
         End Using
+        sf.Dispose()
 
     End Sub
 
