@@ -149,6 +149,7 @@ Partial Public Class TALBETRADateComboQuickLink
         Set(ByVal Value As Boolean)
             ' Read-only is done by disabling the whole control, which also disables the drop-down
             ' button.
+            mtxtDate.ReadOnly = Value
             Enabled = (Not Value)
         End Set
     End Property
@@ -260,7 +261,7 @@ Partial Public Class TALBETRADateComboQuickLink
             End If
             ' The color is remembered even while disabled, so CtlEnabled can restore it on
             ' re-enable.
-            mclrEnabled = mtxtDate.BackColor
+            mclrEnabled = Color.FromArgb(255, Value)
         End Set
     End Property
 
@@ -295,7 +296,7 @@ Partial Public Class TALBETRADateComboQuickLink
             Return mtxtDate.ForeColor
         End Get
         Set(ByVal Value As System.Drawing.Color)
-            mtxtDate.ForeColor = Color.Black
+            mtxtDate.ForeColor = Value
         End Set
     End Property
 
@@ -432,12 +433,12 @@ Partial Public Class TALBETRADateComboQuickLink
     End Sub
 
     Private Sub mtxtDate_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles mtxtDate.Validated
-        If (mtxtDate.Text.Length > 0 AndAlso Not mtxtDate.Text.Equals("  /  /")) Then
+        If (mtxtDate.Text.Length > 0 AndAlso Not mtxtDate.Text.Equals("  /  /") AndAlso Not mtxtDate.Text.Equals("  -  -")) Then
             ' Validated only runs when Validating was not cancelled, so mdtValue holds the date
             ' parsed there and the text is rewritten in MM/dd/yyyy form.
             mtxtDate.Text = mdtValue.ToString(DATE_FORMAT)
             Dim dtDate As Date
-            If Date.TryParse(mtxtDate.Text, dtDate) Then
+            If Date.TryParseExact(mtxtDate.Text, DATE_FORMAT, System.Globalization.CultureInfo.CurrentCulture, System.Globalization.DateTimeStyles.None, dtDate) Then
                 ' Setting ContextDate writes the text again and raises ContextDateChange.
                 ContextDate = dtDate
             End If
