@@ -75,6 +75,7 @@ Public Class TALBETRAHelp
         iHeight = Height
         ' The bitmap takes the control's size at this moment, so resizing after Go leaves the old
         ' drawing stretched or tiled.
+        Dim pOldPic As Image = pPic
         pPic = New Bitmap(iWidth, iHeight)
         With pPic
 
@@ -134,6 +135,7 @@ Public Class TALBETRAHelp
         End With
 
         pnlNote.BackgroundImage = pPic
+        If pOldPic IsNot Nothing Then pOldPic.Dispose()
 
 
     End Sub
