@@ -51,6 +51,10 @@ Public Class TALBETRAInfoIcon
         SetupIcon()
     End Sub
 
+    Private Sub TALBETRAInfoIcon_Disposed(sender As Object, e As EventArgs) Handles MyBase.Disposed
+        _toolTipFont.Dispose()
+    End Sub
+
     Private Sub imgIcon_MouseHover(sender As Object, e As EventArgs) Handles imgIcon.MouseHover
         If Not Focused Then
             Focus()
