@@ -23,7 +23,7 @@ Public Class TALBETRAMonthDropDown
 
     Public Sub New(ByVal owner As MaskedTextBox)
         dtOwner = owner
-        Dim pos As Point = owner.PointToScreen(owner.Location)
+        Dim pos As Point = owner.PointToScreen(New Point(0, 0))
 
         mnthCal.Location = New System.Drawing.Point(0, 0)
         mnthCal.Name = "mnthCal"
@@ -60,9 +60,14 @@ Public Class TALBETRAMonthDropDown
         Controls.Add(mnthCal)
 
 
-        ' Text that IsDate accepts preselects that day; anything else, including an empty mask,
-        ' falls back to today. Both ends get the same day because only one day can be selected.
-        If IsDate(dtOwner.Text) Then
+        ' Text in the MM/dd/yyyy form written below, or otherwise accepted by IsDate, preselects that
+        ' day; anything else, including an empty mask, falls back to today. Both ends get the same
+        ' day because only one day can be selected.
+        Dim picked As DateTime
+        If DateTime.TryParseExact(dtOwner.Text, DATE_FORMAT, System.Globalization.CultureInfo.CurrentCulture, System.Globalization.DateTimeStyles.None, picked) Then
+            Me.mnthCal.SelectionStart = picked
+            Me.mnthCal.SelectionEnd = picked
+        ElseIf IsDate(dtOwner.Text) Then
             Me.mnthCal.SelectionStart = Convert.ToDateTime(dtOwner.Text)
             Me.mnthCal.SelectionEnd = Convert.ToDateTime(dtOwner.Text)
         Else
