@@ -94,15 +94,15 @@ Public Class TALBETRAMonthDropDownQuickLink
     Private Sub mnthCal_TwoWksLinkClicked(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles mnthCal.TwoWksLinkClicked
         ' Quick links step from the current selection, not from today. The string round trip drops
         ' any time of day. AddMonths clamps the day, so 01/31 plus 3 months gives 04/30.
-        mnthCal.SetDate = DateTime.Parse(mnthCal.SelectionStart.AddDays(14.0).ToString(DATE_FORMAT))
+        mnthCal.SetDate = DateTime.ParseExact(mnthCal.SelectionStart.AddDays(14.0).ToString(DATE_FORMAT, System.Globalization.CultureInfo.InvariantCulture), DATE_FORMAT, System.Globalization.CultureInfo.InvariantCulture)
     End Sub
 
     Private Sub mnthCal_ThreeMosLinkClicked(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles mnthCal.ThreeMosLinkClicked
-        mnthCal.SetDate = DateTime.Parse(mnthCal.SelectionStart.AddMonths(3).ToString(DATE_FORMAT))
+        mnthCal.SetDate = DateTime.ParseExact(mnthCal.SelectionStart.AddMonths(3).ToString(DATE_FORMAT, System.Globalization.CultureInfo.InvariantCulture), DATE_FORMAT, System.Globalization.CultureInfo.InvariantCulture)
     End Sub
 
     Private Sub mnthCal_SixMosLinkClicked(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles mnthCal.SixMosLinkClicked
-        mnthCal.SetDate = DateTime.Parse(mnthCal.SelectionStart.AddMonths(6).ToString(DATE_FORMAT))
+        mnthCal.SetDate = DateTime.ParseExact(mnthCal.SelectionStart.AddMonths(6).ToString(DATE_FORMAT, System.Globalization.CultureInfo.InvariantCulture), DATE_FORMAT, System.Globalization.CultureInfo.InvariantCulture)
     End Sub
 
 End Class
