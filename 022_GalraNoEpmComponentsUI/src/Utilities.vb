@@ -29,7 +29,6 @@ Public Module Utilities
             ' before this one is locked.
             LockWindowUpdate(0)
             LockWindowUpdate(hwndLock)
-            miLockWindowCount = 0
             miLockWindowCount = miLockWindowCount + 1
         End If
     End Sub
