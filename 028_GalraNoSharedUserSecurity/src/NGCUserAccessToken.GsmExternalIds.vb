@@ -54,12 +54,13 @@ Partial Public Class NGCUserAccessToken
             ' A found external_gsm_id means the user is resolved through the GSM session mapping;
             ' otherwise the child external user ID is matched directly.
             If intExtSystemID <> Nothing Then  'Search for UserID based on the GSMUserID and sGSMExternalUserID
+                msGSMNGUserID = String.Empty
                 If Not String.IsNullOrEmpty(mlSessionHandleChild) AndAlso Not String.IsNullOrEmpty(msGSMIDChild) Then
                     GsmGetUserMapping(mlSessionHandleChild, msGSMIDChild, intExtSystemID, strExtUsrID)
                     SqlParams.Add(New SmartParam("@GSMSessionUserID", strExtUsrID))
                     SqlParams.Add(New SmartParam("@UserIDExternalSystem", msUserIDExternalSystem))
 
-                    ' An empty mapping result skips the query and leaves msGSMNGUserID as it was.
+                    ' An empty mapping result skips the query and leaves msGSMNGUserID empty.
                     If Not String.IsNullOrEmpty(strExtUsrID) Then
                         strSQLQuery.Append("SELECT i.internal_rec_id NGUserID FROM external_user_xref i ")
                         strSQLQuery.Append("INNER JOIN user_mstr u ON i.internal_rec_id = u.user_id ")
