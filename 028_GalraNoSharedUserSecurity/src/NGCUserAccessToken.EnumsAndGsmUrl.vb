@@ -339,7 +339,7 @@ Partial Public Class NGCUserAccessToken
         sSQL.Append("WHERE internal_rec_id = @internal_rec_id ")
         sSQL.Append("and external_system_id = @external_system_id ")
 
-        Using oDB As Object = UserSecurityDBClient.GetDatabaseClient
+        Using oDB As DatabaseClient = UserSecurityDBClient.GetDatabaseClient
             msGSMExternalUserIDParent = oDB.ExecuteSmartValue(sSQL.ToString, oParams.ToArray).GetString
         End Using
 
