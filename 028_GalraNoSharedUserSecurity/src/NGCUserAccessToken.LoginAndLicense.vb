@@ -75,6 +75,7 @@ Partial Public Class NGCUserAccessToken
         ' Cleared before the lookup so permissions from a previous user never carry into this one.
         ClearPermissions()
 
+        oParams.Clear()
         oParams.Add(New SmartParam("@practice_id", msPracticeID, ParameterDirection.Input))
         oParams.Add(New SmartParam("@user_id", msUserID, ParameterDirection.Input))
 
