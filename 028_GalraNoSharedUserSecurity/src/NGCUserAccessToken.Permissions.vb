@@ -248,6 +248,9 @@ Partial Public Class NGCUserAccessToken
             ' location-checked access methods look items up by this key, so it must stay in
             ' step with their "sType & nPermPos" keys.
             mcolSecurityItems.Add(retSecurityItem.ItemType & Convert.ToString(retSecurityItem.PermissionPosition).Trim(), retSecurityItem)
+            If colSecurityItems IsNot mcolSecurityItems Then
+                colSecurityItems.Add(retSecurityItem.ItemType & Convert.ToString(retSecurityItem.PermissionPosition).Trim(), retSecurityItem)
+            End If
         End If
 
         tempSecurityItem = retSecurityItem
