@@ -51,6 +51,9 @@ Partial Public Class NGCUserAccessToken
 
         ' last_logon_date is read as yyyyMMdd. Characters 5-6 become the month, 7-8 the day and
         ' 1-4 the year, giving MM/dd/yyyy for the CDate below.
+        If Trim(lastUserLogon) = "" Then
+            lastUserLogon = DateTime.Now.ToString("yyyyMMdd")
+        End If
         lastUserLogon = Mid(lastUserLogon, 5, 2) & "/" & Mid(lastUserLogon, 7, 2) & "/" & Mid(lastUserLogon, 1, 4)
 
         ' The account counts as inactive only when the threshold is above zero and more whole days
@@ -529,7 +532,7 @@ errOut:
             End If
         End If
 
-        If (Not authOnly) And (bFound) Then
+        If (Not authOnly) And (bFound) And (retCode = USER_VALIDATION_ERROR_CODES.VALIDATION_SUCCESSFUL) Then
             LoadSecurityAndPermissions()
         End If
 
