@@ -64,7 +64,7 @@ Partial Public Class NGCUserAccessToken
                 ' "WS01:2". Below 6, the console gives "WS01" and any other session name is
                 ' appended after "WS01:".
                 If majorid < 6 Then
-                    If [String].IsNullOrEmpty(tWinStation) Or tWinStation.ToUpper().Trim() = "Console".ToUpper() Then
+                    If [String].IsNullOrEmpty(tWinStation) OrElse tWinStation.ToUpper().Trim() = "Console".ToUpper() Then
                         sStationID = tStationId
                     Else
                         sStationID = tStationId & ":" & tWinStation.ToString()
@@ -194,7 +194,7 @@ Partial Public Class NGCUserAccessToken
         ' Shell throw instead of returning 0.
         iProcess = Shell(sExeName, AppWinStyle.MinimizedFocus)
         If iProcess = 0 Then
-            Throw New ApplicationException("Failed to start " & sPath & sExeName)
+            Throw New ApplicationException("Failed to start " & sExeName)
         End If
 
     End Sub
