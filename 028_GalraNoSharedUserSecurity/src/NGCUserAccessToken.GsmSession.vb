@@ -315,6 +315,11 @@ ErrorHandler:
                     ' URL and encrypt a hand-off string.
                     Case 2
                         lRet = GsmDecryptData(mlSessionHandleCrypto, msEncryptedCommandLine, msUnencryptedCommandLine)
+                        If lRet <> 0 Then
+                            GSMErrorMsg = lRet
+                            GSMCrypto = False
+                        End If
+                        GsmTerminateCryptography(mlSessionHandleCrypto)
 
                     Case Else  'mbGSMModeAccept
                         If msExtSystemSetupURL <> vbNullString Then
@@ -334,10 +339,11 @@ ErrorHandler:
                             '6/7/02 added so that error values were actually assigned/returned
                             GSMErrorMsg = lRet
                             GSMCrypto = False
+                            GsmTerminateCryptography(mlSessionHandleCrypto)
                             Exit Function
                         End If
 
-                        ' Cryptography is ended only on this path, after encryption has succeeded.
+                        ' On this path, cryptography is ended after encryption has succeeded.
                         lRet = GsmTerminateCryptography(mlSessionHandleCrypto)
 
                 End Select
@@ -472,7 +478,7 @@ ErrorHandler:
             listParam.Add(New SmartParam("@function_type", msTypeOfFunction, ParameterDirection.Input))
             listParam.Add(New SmartParam("@jsession_id", msSamlToken, ParameterDirection.Input))
             'Add tag for active stations table
-            listParam.Add(New SmartParam("@tag", NGIni, ParameterDirection.Input))
+            listParam.Add(New SmartParam("@tag", NGIni.Value, ParameterDirection.Input))
 
             sbSql.Append("INSERT INTO active_stations ( ")
             sbSql.Append("station_id, enterprise_id, practice_id, person_id, ")
