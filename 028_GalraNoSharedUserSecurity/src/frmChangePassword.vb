@@ -406,7 +406,7 @@ Friend Class frmChangePassword
     Private Function fCheckIfAlphabetical(ByRef sValue As String) As Boolean
         Dim iCount As Short
         For iCount = 1 To CShort(Len(sValue))
-            If Mid(sValue, iCount, 1) Like "[a-z A-Z]" Then
+            If Mid(sValue, iCount, 1) Like "[a-zA-Z]" Then
                 fCheckIfAlphabetical = True
                 Exit Function
             End If
@@ -655,7 +655,7 @@ Conclusion:
                     If Not VerifyOldPwds() Then
                         Exit Sub
                     End If
-                    If Not (fCheckPassword(txtPwdArray(PWD_ED_ARRAY.nNewPassword).Text) AndAlso InformationValid() AndAlso SaveInformation()) Then
+                    If Not (fCheckPassword(txtPwdArray(PWD_ED_ARRAY.nNewPassword).Text) AndAlso InformationValid() AndAlso (mbPinDirty OrElse SaveInformation())) Then
                         Exit Sub
                     End If
                 End If
@@ -1162,7 +1162,7 @@ Conclusion:
             End If
 
             'add the new pwd to the archive list
-            UpdatePasswordArchive()
+            If mbPwdDirty = True Then UpdatePasswordArchive()
 
             '-----------------------
             'pin stuff
