@@ -51,6 +51,7 @@ Friend Class frmDisclaimer
         imgCancelFly.Image = MITAREXImages.LoadImageBitmap(MITAREXImages.BitmapType.CancelFly)
 
         imgChecked.Image = MITAREXImages.LoadImageBitmap(MITAREXImages.BitmapType.Checked)
+        imgUnchecked.Image = MITAREXImages.LoadImageBitmap(MITAREXImages.BitmapType.Unchecked)
 
         imgCancelStatic.Image = imgCancelReg.Image
         ' The static images keep the resting picture so MouseMove can tell rest from hover by
