@@ -372,7 +372,9 @@ Partial Friend Class frmLogonSecure
         Try
             ' GetCurrentDomain throws when the user's domain cannot be found or reached; the
             ' IP domain name is used then, which can be empty on a computer outside a domain.
-            cDomainName = Domain.GetCurrentDomain.Name
+            Using oDomain As Domain = Domain.GetCurrentDomain
+                cDomainName = oDomain.Name
+            End Using
         Catch ex As Exception
             cDomainName = IPGlobalProperties.GetIPGlobalProperties.DomainName
         End Try
@@ -489,21 +491,23 @@ Partial Friend Class frmLogonSecure
             searcher = New PrincipalSearcher
             searcher.QueryFilter = pcComputer
 
-            Dim srch = searcher.FindAll
-            ' Exactly one computer account must match the machine name; no match or several
-            ' matches return False.
-            If srch.Count = 1 Then
-                Dim oCompClass = CType(srch.First, ComputerPrincipal)
-                Dim grps = oCompClass.GetGroups()
+            Using srch = searcher.FindAll
+                ' Exactly one computer account must match the machine name; no match or several
+                ' matches return False.
+                If srch.Count = 1 Then
+                    Dim oCompClass = CType(srch.First, ComputerPrincipal)
+                    Using grps = oCompClass.GetGroups()
 
-                ' Only each group's Name is compared with sGroupName.
-                For Each grp As GroupPrincipal In grps
-                    'compare group names
-                    If grp.Name = sGroupName Then
-                        Return True
-                    End If
-                Next
-            End If
+                        ' Only each group's Name is compared with sGroupName.
+                        For Each grp As GroupPrincipal In grps
+                            'compare group names
+                            If grp.Name = sGroupName Then
+                                Return True
+                            End If
+                        Next
+                    End Using
+                End If
+            End Using
 
         Catch ex As Exception
         Finally
