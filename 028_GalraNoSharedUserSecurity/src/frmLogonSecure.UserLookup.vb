@@ -127,7 +127,7 @@ Partial Friend Class frmLogonSecure
                                                     sResponse &= "The account password has expired." & Environment.NewLine
                                                     bValid = False
                                                 ElseIf iDaysToExpire < 10 Then
-                                                    sResponse &= "The account password will expire in " & (iDaysToExpire - 1).ToString & " days." & Environment.NewLine
+                                                    sResponse &= "The account password will expire in " & iDaysToExpire.ToString & " days." & Environment.NewLine
                                                 End If
                                             End If
                                         End If
@@ -161,11 +161,11 @@ Partial Friend Class frmLogonSecure
                 If mbAuthMode = AuthenticationMode.WindowsIntegrated Then
                     bValid = True
                 Else
-                    Dim ad As New DirectoryEntry("LDAP://" + sDomain, sDomain & "\" & sUsername, sPassword, AuthenticationTypes.Secure)
-                    Dim native As Object = ad.NativeObject
-                    bValid = True
-                    ad.Close()
-                    ad.Dispose()
+                    Using ad As New DirectoryEntry("LDAP://" + sDomain, sDomain & "\" & sUsername, sPassword, AuthenticationTypes.Secure)
+                        Dim native As Object = ad.NativeObject
+                        bValid = True
+                        ad.Close()
+                    End Using
                 End If
 
             Catch ex As Exception
@@ -371,7 +371,9 @@ Partial Friend Class frmLogonSecure
                 sResults = rdr.GetString
             End If
         Finally
-            oDBCommand.Dispose()
+            If oDBCommand IsNot Nothing Then
+                oDBCommand.Dispose()
+            End If
         End Try
         Return sResults
     End Function
@@ -409,8 +411,8 @@ Partial Friend Class frmLogonSecure
         ' get the global defaults regardless for comparision
         If bGlobablMultiLogon = True Then
             sGlobalThresh = GetPreferenceValue(PrefApplicationConcurrentStationsAllowed)
-            If sGlobalThresh = "NULL" Then
-                'No global found so us only defaults
+            If sGlobalThresh = "NULL" AndAlso sUserThresh = "NULL" Then
+                'No global or user limit found so us only defaults
                 Return False
             End If
         End If
@@ -448,7 +450,7 @@ Partial Friend Class frmLogonSecure
                 Return False
             End If
             ' if logged onto # of stations >= to multi log on limit prevent log on
-            If iNumStationsLoggedInto <= CDbl(sGlobalThresh) Then
+            If iNumStationsLoggedInto < CDbl(sGlobalThresh) Then
                 Return False
             End If
             MsgBox("You have hit the threshold for maximum workstation/session logons.  Please log off from on of the other workstations or sessions.", CType(MsgBoxStyle.Critical + MsgBoxStyle.OkCancel, MsgBoxStyle), "Multiple station logon error")
