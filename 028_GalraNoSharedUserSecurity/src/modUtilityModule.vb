@@ -281,6 +281,7 @@ Module modUtilityModule
         iFileNum = FreeFile()
         iNumOfAttempts = 0
         Do
+            Err.Clear()
             FileOpen(iFileNum, LoginLogPath & "GalraNoLoginLog.txt", OpenMode.Append, OpenAccess.Write, OpenShare.LockWrite, -1)
             iError = Err.Number
             If iError = 0 Then
