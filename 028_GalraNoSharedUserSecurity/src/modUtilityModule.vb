@@ -210,6 +210,7 @@ Module modUtilityModule
         Dim iError As Short
 
         Do
+            Err.Clear()
             FileOpen(iFileNum, sFileName, OpenMode.Append, OpenAccess.Write, OpenShare.LockWrite, -1)
             iError = Err.Number
             If iError = 0 Then
