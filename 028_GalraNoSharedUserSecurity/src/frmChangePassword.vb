@@ -1237,7 +1237,7 @@ Conclusion:
             End If
         Finally
             oSHA1 = Nothing
-            oDB.Dispose()
+            If oDB IsNot Nothing Then oDB.Dispose()
         End Try
 
         'END pin stuff
