@@ -257,7 +257,7 @@ Partial Public Class NGCUserAccessToken
         Finally
             ' Releases the database client on every return path, including the early returns
             ' above.
-            hDBClient.Dispose()
+            If hDBClient IsNot Nothing Then hDBClient.Dispose()
             WriteToLoginLogFile("Returning NGCUserAccessToken.GetPracticeList iUserID=" & CStr(iUserID) & " sEnterpriseID=" & sEntID & " sPracticeID=" & sPractID)
         End Try
     End Function
