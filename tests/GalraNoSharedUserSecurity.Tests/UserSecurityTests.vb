@@ -73,6 +73,22 @@ Public Class UserSecurityTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub TheLoginLogGetsTheLine()
+        Dim sDir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(sDir)
+        Try
+            modUtilityModule.IsLoginLogMode = True
+            modUtilityModule.LoginLogPath = sDir & Path.DirectorySeparatorChar
+            Assert.Equal(-1S, modUtilityModule.WriteToLoginLogFile("Entering frmLogonSecure"))
+            Assert.Contains("Entering frmLogonSecure", File.ReadAllText(Path.Combine(sDir, "GalraNoLoginLog.txt")))
+        Finally
+            modUtilityModule.IsLoginLogMode = False
+            modUtilityModule.LoginLogPath = String.Empty
+            Directory.Delete(sDir, True)
+        End Try
+    End Sub
+
     Private Shared Function Sha1Base64(ByVal sText As String) As String
         Using oSha As SHA1 = SHA1.Create()
             Return Convert.ToBase64String(oSha.ComputeHash(Encoding.UTF8.GetBytes(sText)))
