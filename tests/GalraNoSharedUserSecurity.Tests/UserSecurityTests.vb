@@ -89,6 +89,16 @@ Public Class UserSecurityTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub UntickingTheDisclaimerBoxShowsTheUntickedBox()
+        Using frm As New frmDisclaimer()
+            frm.Show()
+            Click(frm.imgChecked)
+            Assert.True(frm.imgUnchecked.Visible)
+            Assert.NotNull(frm.imgUnchecked.Image)
+        End Using
+    End Sub
+
     Private Shared Function Sha1Base64(ByVal sText As String) As String
         Using oSha As SHA1 = SHA1.Create()
             Return Convert.ToBase64String(oSha.ComputeHash(Encoding.UTF8.GetBytes(sText)))
