@@ -16,6 +16,12 @@ Public Class MITAREXMiscTests
         Assert.Equal("01/14/2024", oMisc.GetWeekofYear(4, "202403"))
     End Sub
 
+    ' 12000 minutes after 08:00 is hour 208, minute 0.
+    <Fact>
+    Public Sub EndTimeOfALongIntervalKeepsAThreeDigitHour()
+        Assert.Equal("20800", New MITAREXMisc().ComputeEndTime30DayIntervalHack("0800", 12000))
+    End Sub
+
     ' The error log comes from ENVIRONMENT, else from ODBC_API (copied into ENVIRONMENT), else
     ' from LocalDirectory.
     <Theory>
