@@ -22,6 +22,12 @@ Public Class MITAREXMiscTests
         Assert.Equal("20800", New MITAREXMisc().ComputeEndTime30DayIntervalHack("0800", 12000))
     End Sub
 
+    ' A field range past the last field stops at the last field.
+    <Fact>
+    Public Sub StringParseRangePastTheLastFieldStopsThere()
+        Assert.Equal("a|b|", New MITAREXMisc().StringParse("a|b", "|", 1, 3))
+    End Sub
+
     ' The error log comes from ENVIRONMENT, else from ODBC_API (copied into ENVIRONMENT), else
     ' from LocalDirectory.
     <Theory>
