@@ -51,6 +51,15 @@ Public Class MITAREXMiscTests
         End Try
     End Sub
 
+    ' An error log name without a folder sends the exception log to LocalDirectory.
+    <Fact>
+    Public Sub ExceptionLogfileWithoutAnErrorLogFolderUsesLocalDirectory()
+        Dim oMisc As New MITAREXMisc()
+        oMisc.ErrorLogfile = "err.log"
+        oMisc.LocalDirectory = "C:\EPM"
+        Assert.Equal("C:\EPM\NGExceptions.log", oMisc.ExceptionLogfile)
+    End Sub
+
     ' MessageBox results come back as the MsgBoxResult numbers; a suppressed box returns 0.
     <Theory>
     <InlineData(MsgBoxStyle.YesNo, DialogResult.Yes, 6)>
