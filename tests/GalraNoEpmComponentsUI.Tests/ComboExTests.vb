@@ -52,4 +52,17 @@ Public Class ComboExTests
             Assert.False(cbo.IsDroppedDown)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub RemovingAnItemKeepsTheItemsAfterItInOrder()
+        Using cbo As New MITAREXComboEx()
+            For Each s In {"Alpha", "Beta", "Gamma", "Delta"}
+                cbo.AddItem(s)
+            Next
+
+            cbo.ListItems.Remove(0)
+
+            Assert.Equal({"Beta", "Gamma", "Delta"}, Enumerable.Range(0, 3).Select(Function(i) cbo.ListItems.Item(i).Text))
+        End Using
+    End Sub
 End Class
