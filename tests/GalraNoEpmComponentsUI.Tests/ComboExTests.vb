@@ -65,4 +65,15 @@ Public Class ComboExTests
             Assert.Equal({"Beta", "Gamma", "Delta"}, Enumerable.Range(0, 3).Select(Function(i) cbo.ListItems.Item(i).Text))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub MultiSelectCanBeSwitchedOffAgain()
+        Using cbo As New MITAREXComboEx()
+            cbo.MultiSelect = True
+            cbo.MultiSelect = False
+
+            Assert.False(cbo.MultiSelect)
+            Assert.False(cbo.CheckList)
+        End Using
+    End Sub
 End Class
