@@ -76,4 +76,18 @@ Public Class ComboExTests
             Assert.False(cbo.CheckList)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub EveryTextChangeOfAnMruComboRaisesChange()
+        Using cbo As New MITAREXComboEx()
+            cbo.ComboStyle = MITAREXComboEx.NGComboBoxStyle.MRUDropDownCombo
+            Dim changes As Integer = 0
+            AddHandler cbo.Change, Sub(sender, e) changes += 1
+
+            cbo.Text = "first"
+            cbo.Text = "second"
+
+            Assert.Equal(2, changes)
+        End Using
+    End Sub
 End Class
