@@ -230,8 +230,8 @@ Public Class MITAREXDateCombo
             Return Me.mtxtDate.ReadOnly
         End Get
         Set(ByVal Value As Boolean)
-            ' Setting ReadOnly disables the whole control instead of making the text box
-            ' read-only.
+            ' Setting ReadOnly also disables the whole control.
+            Me.mtxtDate.ReadOnly = Value
             Me.Enabled = Not Value
         End Set
     End Property
