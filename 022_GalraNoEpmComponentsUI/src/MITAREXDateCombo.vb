@@ -422,8 +422,7 @@ Public Class MITAREXDateCombo
             Return Me.mtxtDate.ForeColor
         End Get
         Set(ByVal Value As System.Drawing.Color)
-            ' The text is reset to black whatever Value is.
-            Me.mtxtDate.ForeColor = Color.Black
+            Me.mtxtDate.ForeColor = Value
         End Set
     End Property
 
