@@ -759,7 +759,7 @@ Public Class MITAREXDateCombo
         mtxtDate.Text = mdtValue.ToString(DATE_FORMAT)
         Dim dtTmp As Date
 
-        If Date.TryParse(mtxtDate.Text, dtTmp) Then
+        If Date.TryParseExact(mtxtDate.Text, DATE_FORMAT, System.Globalization.CultureInfo.CurrentCulture, System.Globalization.DateTimeStyles.None, dtTmp) Then
             Me.ContextDate = dtTmp
         End If
 
