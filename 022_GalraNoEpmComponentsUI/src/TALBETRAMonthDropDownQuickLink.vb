@@ -42,7 +42,11 @@ Public Class TALBETRAMonthDropDownQuickLink
         Controls.Add(mnthCal)
 
         ' Text that does not parse as a date starts the calendar on today.
-        If IsDate(dtOwner.Text) Then
+        Dim picked As DateTime
+        If DateTime.TryParseExact(dtOwner.Text, DATE_FORMAT, System.Globalization.CultureInfo.CurrentCulture, System.Globalization.DateTimeStyles.None, picked) Then
+            mnthCal.SelectionStart = picked
+            mnthCal.SelectionEnd = picked
+        ElseIf IsDate(dtOwner.Text) Then
             mnthCal.SelectionStart = Convert.ToDateTime(dtOwner.Text)
             mnthCal.SelectionEnd = Convert.ToDateTime(dtOwner.Text)
         Else
