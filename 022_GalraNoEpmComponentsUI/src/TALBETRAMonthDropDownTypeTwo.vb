@@ -56,7 +56,11 @@ Public Class TALBETRAMonthDropDownTypeTwo
         Me.BringToFront()
 
         ' Same preselection rule as the pop-up form: a valid date in the field, otherwise today.
-        If IsDate(dtOwner.Text) Then
+        Dim picked As DateTime
+        If DateTime.TryParseExact(dtOwner.Text, DATE_FORMAT, System.Globalization.CultureInfo.CurrentCulture, System.Globalization.DateTimeStyles.None, picked) Then
+            Me.mnthCal.SelectionStart = picked
+            Me.mnthCal.SelectionEnd = picked
+        ElseIf IsDate(dtOwner.Text) Then
             Me.mnthCal.SelectionStart = Convert.ToDateTime(dtOwner.Text)
             Me.mnthCal.SelectionEnd = Convert.ToDateTime(dtOwner.Text)
         Else
