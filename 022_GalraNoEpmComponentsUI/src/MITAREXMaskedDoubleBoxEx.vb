@@ -186,7 +186,7 @@ Public Class MITAREXMaskedDoubleBoxEx
             iDecPos = Text.IndexOf(".")
             If iDecPos >= 0 Then ' If there is a decimal point already in the Text
                 ' If the decimal point is NOT in the selected text do not allow entry of another one
-                If iDecPos < SelectionStart OrElse iDecPos > (SelectionStart + SelectionLength) Then
+                If iDecPos < SelectionStart OrElse iDecPos >= (SelectionStart + SelectionLength) Then
                     mbDoKeyPress = False
                 End If
             End If
