@@ -864,6 +864,7 @@ Public Class MITAREXMonthCal
                         Using oBrush As New SolidBrush(oCalDay.ForeColor)
                             drawParams.Graphics.DrawString(oDayUIElement.Text, drawParams.Font, oBrush, drawParams.Element.ClipRect, oSF)
                         End Using
+                        oSF.Dispose()
                         Return True
                     End If
                 ElseIf TypeOf drawParams.Element Is Infragistics.Win.UltraWinSchedule.MonthViewMulti.MonthHeaderAreaUIElement Then
