@@ -7,6 +7,17 @@ Public Class DateTests
         GetType(MonthCalendar).GetMethod("OnDateSelected", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(cal, {New DateRangeEventArgs(day, day)})
     End Sub
 
+    ''' <summary>Runs a check under a culture that puts the day before the month.</summary>
+    Private Shared Sub WithDayFirstCulture(check As Action)
+        Dim before = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        Try
+            check()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = before
+        End Try
+    End Sub
+
     <Fact>
     Public Sub MonthDropDownWritesThePickedDayIntoItsOwner()
         Using frm As New Form(), owner As New MaskedTextBox()
@@ -18,6 +29,54 @@ Public Class DateTests
                 Assert.Equal("03/09/2022", owner.Text)
             End Using
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub MonthDropDownReopensOnThePickedDayUnderADayFirstCulture()
+        WithDayFirstCulture(
+            Sub()
+                Using frm As New Form(), owner As New MaskedTextBox()
+                    frm.Controls.Add(owner)
+                    Using dropDown As New TALBETRAMonthDropDown(owner)
+                        PickDay(dropDown.Calendar, #3/9/2022#)
+                    End Using
+                    Using dropDown As New TALBETRAMonthDropDown(owner)
+                        Assert.Equal(#3/9/2022#, dropDown.Calendar.SelectionStart)
+                    End Using
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub QuickLinkStepsTwoWeeksUnderADayFirstCulture()
+        WithDayFirstCulture(
+            Sub()
+                Using frm As New Form(), owner As New MaskedTextBox()
+                    frm.Controls.Add(owner)
+                    Using dropDown As New TALBETRAMonthDropDownQuickLink(owner)
+                        dropDown.Calendar.SetDate = #1/5/2020#
+                        Dim link = dropDown.Calendar.Controls.Find("link2wks", True).OfType(Of LinkLabel)().Single()
+                        GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
+                        Assert.Equal(#1/19/2020#, dropDown.Calendar.SelectionStart)
+                    End Using
+                End Using
+            End Sub)
+    End Sub
+
+    <Theory>
+    <InlineData(GetType(TALBETRADateComboQuickLink))>
+    <InlineData(GetType(MITAREXDateCombo))>
+    Public Sub TypedDateKeepsDayAndMonthUnderADayFirstCulture(comboType As Type)
+        WithDayFirstCulture(
+            Sub()
+                Using combo = CType(Activator.CreateInstance(comboType), Control)
+                    Dim box = combo.Controls("mtxtDate")
+                    box.Text = "05/01/2020"
+                    GetType(Control).GetMethod("OnValidating", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(box, {New ComponentModel.CancelEventArgs()})
+                    GetType(Control).GetMethod("OnValidated", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(box, {EventArgs.Empty})
+                    Assert.Equal(#1/5/2020#, CDate(CallByName(combo, "ContextDate", CallType.Get)))
+                End Using
+            End Sub)
     End Sub
 
     <Fact>
