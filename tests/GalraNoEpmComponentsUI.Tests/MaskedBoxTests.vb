@@ -1,3 +1,5 @@
+Imports System.Reflection
+
 Public Class MaskedBoxTests
     <Theory>
     <InlineData("1234.5", "$1,234.50", 1234.5)>
@@ -21,6 +23,33 @@ Public Class MaskedBoxTests
             box.RawData = raw
             Assert.Equal(shown, box.Text)
             Assert.Equal(CDbl(shown), box.Value)
+        End Using
+    End Sub
+
+    Private Shared Sub Raise(box As Control, handler As String, args As EventArgs)
+        GetType(Control).GetMethod(handler, BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(box, {args})
+    End Sub
+
+    <Theory>
+    <InlineData(GetType(MITAREXMaskedCurrencyBoxEx))>
+    <InlineData(GetType(MITAREXMaskedDoubleBoxEx))>
+    Public Sub DecimalPointTypedJustBeforeTheFirstIsRefused(boxType As Type)
+        Using box = CType(Activator.CreateInstance(boxType), TextBoxBase)
+            box.Text = "12.50"
+            box.Select(box.Text.IndexOf("."), 0)
+            Raise(box, "OnKeyDown", New KeyEventArgs(Keys.OemPeriod))
+            Dim press As New KeyPressEventArgs("."c)
+            Raise(box, "OnKeyPress", press)
+            Assert.True(press.Handled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DoubleBoxKeepsAnElevenDigitAmountOnLeave()
+        Using box As New MITAREXMaskedDoubleBoxEx()
+            box.Text = "12345678901"
+            Raise(box, "OnLeave", EventArgs.Empty)
+            Assert.Equal(12345678901.0, box.Value)
         End Using
     End Sub
 
