@@ -73,12 +73,12 @@ Partial Public Class OdbcDatabase
 				Case CounterMode.ngCounterModeGetUpdatesSQL
 					If sUpdateValue = "" Then
 						mcMisc.ShowMessageBox("NGEPMODBC::NGEPMCDB::DBCounter - Update Value is required for Update SQL Mode.", MsgBoxStyle.Exclamation, "")
-						DBCounter = ""
+						sCounter = ""
 						GoTo CleanUp
 					End If
 				Case CounterMode.ngCounterModeDatabase, CounterMode.ngCounterModeDisplay, CounterMode.ngCounterModePrint
 					If sUpdateValue = "" Then
-						DBCounter = ""
+						sCounter = ""
 						GoTo CleanUp
 					End If
 			End Select
