@@ -1,5 +1,6 @@
 Imports GalraNo.Epm.Components.Misc
 Imports GalraNo.Epm.Components.Odbc
+Imports System.Threading.Tasks
 
 ' NGEPMCDB is the facade 010 and 028 use; the calls below go through it to OdbcDatabase. With
 ' GenSQL set the transaction is only built (cTrans.Sql), so no server is needed.
@@ -51,6 +52,18 @@ Public Class DatabaseTests
 
         Assert.Equal(-1, oDB.DBTransSingle(New Object() {Nothing, txtNote}, cTrans))
         Assert.Equal("INSERT INTO notes(note_id,amount,sign_ind,note_text,created_by,create_timestamp,modified_by,modify_timestamp) values ('O''Hara',12.50,'Y','it''s due',7,getdate(),7,getdate())", cTrans.Sql)
+    End Sub
+
+    ' A transaction that fails leaves the database free for the next caller, on any thread.
+    <Fact>
+    Public Sub TransSingleThatFailsReleasesTheDatabase()
+        Dim oDB As NGEPMCDB = NewDatabase()
+        Assert.Throws(Of ArgumentOutOfRangeException)(Function() oDB.DBTransSingle(Nothing, New MITAREXTransType()))
+
+        Dim cDelete As New MITAREXTransType() With {.Trans = "DELETE", .Table = "notes", .GenSQL = 1}
+        Dim oOther As Task(Of Short) = Task.Run(Function() oDB.DBTransSingle(Nothing, cDelete))
+        Assert.True(oOther.Wait(5000))
+        Assert.Equal(-1S, oOther.Result)
     End Sub
 
     <Fact>
