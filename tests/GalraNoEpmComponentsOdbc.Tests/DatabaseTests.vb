@@ -102,6 +102,7 @@ Public Class DatabaseTests
     <Theory>
     <InlineData("abc", TransTypeFormat.mmFormatAlphaNumChar35, "'abc'")>
     <InlineData("", 4000 + TransTypeFormat.mmFormatAlphaNumChar35, "NULL")>
+    <InlineData("123456789", 4000 + TransTypeFormat.mmFormatSSN, "'123456789'")>
     <InlineData("12.5", TransTypeFormat.mmFormatDecimalChar9, "12.5")>
     <InlineData("", TransTypeFormat.mmFormatDecimalChar9, "NULL")>
     Public Sub FormatQuotesWritesSqlLiterals(ByVal sValue As String, ByVal iFormat As Integer, ByVal sExpected As String)
