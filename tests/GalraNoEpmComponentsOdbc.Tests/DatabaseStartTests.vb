@@ -1,5 +1,6 @@
 Imports GalraNo.Epm.Components.Misc
 Imports GalraNo.Epm.Components.Odbc
+Imports System.Collections.Generic
 
 ' The database start against TdsResponder on 127.0.0.1, with the INI the start reads: it names the error
 ' log and the data source (the server itself, with its login). The INI sits in the application folder,
@@ -35,5 +36,32 @@ Public Class DatabaseStartTests
     <Fact>
     Public Sub DBInitDSNGoesOnPastTheConnectToTheTempFolder()
         Assert.Equal(-1S, moDB.DBInitDSN(moServer.Server, "sa", "pw"))
+    End Sub
+
+    ' The members DBLoadMulti calls on a list box.
+    Public Class ListBox
+        Public ReadOnly Items As New List(Of String)
+        Public Columns As Integer
+        Public BulkUpdate As Boolean
+        Public ListIndex As Integer
+
+        Public Sub Clear()
+            Items.Clear()
+        End Sub
+
+        Public Sub AddItem(ByVal sItem As String)
+            Items.Add(sItem)
+        End Sub
+    End Class
+
+    ' BlankCol 1 puts one empty field before the row's columns.
+    <Fact>
+    Public Sub ListBoxLoadPutsTheBlankColumnFirst()
+        Assert.Equal(-1S, moDB.DBInitDSN(moServer.Server, "sa", "pw"))
+        Dim oList As New ListBox()
+        Dim cTrans As New MITAREXTransType() With {.GenSQL = 2, .Sql = "SELECT @@SERVERNAME", .BlankCol = 1}
+
+        Assert.Equal(-1S, moDB.DBLoadMulti(oList, cTrans, 0, 0))
+        Assert.Equal({vbTab & "STANDIN"}, oList.Items)
     End Sub
 End Class
