@@ -295,6 +295,7 @@ Partial Public Class OdbcDatabaseApi
                   If LCase(masMasterLists(1, i)) <> LCase(sTemp) Then
                      Count = Count + 1
                      If Count > UBound(matMLIndex) Then
+                        Count = Count - 1
                         mcMisc.ShowMessageBox("NGEPMODBC::NGEPMCDB::DBRefreshMasters - Code Tables or Master Lists have exceeded their capacity." & vbNewLine & vbNewLine & mcMisc.ErrorContactMsg, MsgBoxStyle.Exclamation, "")
                         Exit For
                      End If
