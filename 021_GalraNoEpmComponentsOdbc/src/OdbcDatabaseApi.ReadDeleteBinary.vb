@@ -539,7 +539,7 @@ DBDeleteBinary_Exit:
 		Exit Function
 
 DBDeleteBinary_Error:
-		If meImageStorage = ImageStorageType.ngImageStorageAlternateDSN Then meConnectionID = ConnectionType.ngConnectionPrimary
+		If meImageStorage = ImageStorageType.ngImageStorageAlternateDSN Or iImageStorageType = ImageStorageType.ngImageStorageAlternateDSN Then meConnectionID = ConnectionType.ngConnectionPrimary
 		oTrans = Nothing
 		Array.Clear(vData, 0, vData.Length)
 		RaiseError(Err)
