@@ -66,11 +66,12 @@ Partial Public Class OdbcDatabaseApi
         End If
         If cTrans.Subset AndAlso cTrans.SubsetInc <= cTrans.PreCountRows Then lMaxRows = cTrans.SubsetInc
 
+        Dim lHstmt As Integer = 0
         Monitor.Enter(mobjLock)
         Try
             iStatus = DBStartTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBLoadArray", sSQL, iNumCols)
             If iStatus <> -1 Then Return iStatus
-            Dim lHstmt As Integer = macConstants(meConnectionID).Hstmt
+            lHstmt = macConstants(meConnectionID).Hstmt
             iFetch = SQLFetch(lHstmt)
             While (iFetch = SQL_SUCCESS OrElse iFetch = SQL_SUCCESS_WITH_INFO) AndAlso (lMaxRows < 0 OrElse colRows.Count < lMaxRows)
                 Dim asRow(iNumCols) As String
@@ -90,8 +91,8 @@ Partial Public Class OdbcDatabaseApi
             asSQLData = RowsToArray(colRows, iNumCols)
             cTrans.Rows = lNumRows
             If cTrans.Subset Then cTrans.SubsetLast = (iFetch = SQL_NO_DATA)
-            DBEndTrans(macConstants(meConnectionID).Hdbc, lHstmt, "DBLoadArray")
         Finally
+            If lHstmt <> 0 Then DBEndTrans(macConstants(meConnectionID).Hdbc, lHstmt, "DBLoadArray")
             Monitor.Exit(mobjLock)
         End Try
         Return iStatus
