@@ -516,7 +516,7 @@ ErrHandler:
 		DBReadBinaryUNC = True
 
 		If oCopyUNC.CopyFile(sRemoteFile, sFile) <> 0 Then
-			mcMisc.ShowMessageBox("NGEPMODBC::NGEPMCDB::" & "DBReadBinaryUNC - Cannot retrieve file via UNC path: " & msUNCPath & "." & vbNewLine & vbNewLine & mcMisc.ErrorContactMsg, vbExclamation)
+			mcMisc.ShowMessageBox("NGEPMODBC::NGEPMCDB::" & "DBReadBinaryUNC - Cannot retrieve file via UNC path: " & sRemoteFile & "." & vbNewLine & vbNewLine & mcMisc.ErrorContactMsg, vbExclamation)
 			DBReadBinaryUNC = False
 		End If
 	End Function
@@ -620,7 +620,7 @@ ErrHandler:
 		' Errors are trapped so Err.Number can be checked just below.
 		Kill(sRemoteFile)
 		If Err.Number <> 0 Then
-			mcMisc.ShowMessageBox("NGEPMODBC::NGEPMCDB::" & "DBDeleteBinaryUNC - Cannot delete file via UNC path: " & msUNCPath & "." & vbNewLine & vbNewLine & mcMisc.ErrorContactMsg, vbExclamation)
+			mcMisc.ShowMessageBox("NGEPMODBC::NGEPMCDB::" & "DBDeleteBinaryUNC - Cannot delete file via UNC path: " & sRemoteFile & "." & vbNewLine & vbNewLine & mcMisc.ErrorContactMsg, vbExclamation)
 			DBDeleteBinaryUNC = False
 		End If
 		On Error GoTo 0
