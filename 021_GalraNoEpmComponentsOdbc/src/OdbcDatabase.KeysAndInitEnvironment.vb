@@ -51,8 +51,8 @@ Partial Public Class OdbcDatabase
 
                 Do
                     ' Each 3-digit group becomes two characters. Its value \ 36 (0 to 27 for 0
-                    ' to 999) maps 0-9 to '0'-'9' and 10-27 to 'A'-'R'. Its value Mod 35 maps
-                    ' to '0'-'9' or 'A'-'Y'. For example, 123 gives 3 and 18, so "3I".
+                    ' to 999) maps 0-9 to '0'-'9' and 10-27 to 'A'-'R'. Its value Mod 36 maps
+                    ' to '0'-'9' or 'A'-'Z'. For example, 123 gives 3 and 15, so "3F".
                     iFirstValue = Val(Mid(sID, 1 + (iCtr * 3), 3)) \ 36
                     If iFirstValue <= 9 Then
                         iFirstValue = iFirstValue + 48
@@ -60,7 +60,7 @@ Partial Public Class OdbcDatabase
                         iFirstValue = iFirstValue + 55
                     End If
 
-                    iSecondValue = Val(Mid(sID, 1 + (iCtr * 3), 3)) Mod 35
+                    iSecondValue = Val(Mid(sID, 1 + (iCtr * 3), 3)) Mod 36
                     If iSecondValue <= 9 Then
                         iSecondValue = iSecondValue + 48
                     Else
