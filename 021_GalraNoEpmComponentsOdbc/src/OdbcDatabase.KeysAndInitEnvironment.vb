@@ -281,7 +281,7 @@ Partial Public Class OdbcDatabase
                         cSQLTrans.Columns = "MAX(" & sTSTable & ".row_timestamp),COUNT(*)"
                 End Select
 
-            Case "USER"
+            Case "USER", "ALL"
                 ' USER mode leaves DBSys unset and formats column 1 as a timestamp, so its
                 ' text can be matched against Timestamp below.
                 cSQLTrans.FormatCol(1) = TransTypeFormat.mmFormatTimeStamp
@@ -341,7 +341,7 @@ Partial Public Class OdbcDatabase
                     End If
                 End If
 
-            Case "USER"
+            Case "USER", "ALL"
                 ' for a USER query, load the latest modify TS and the modified_by 
                 ' valued matched up with that time stamp.
                 If cSQLTrans.Timestamp > cTransTS.Timestamp Then
