@@ -44,7 +44,7 @@ Partial Public Class OdbcDatabase
          Case "CT"
             ' Timer counts seconds since midnight. Code tables are checked at most every 120
             ' seconds across all instances, master lists every 30.
-            If Timer - mlCTTimer > 120 Then
+            If Timer - mlCTTimer > 120 OrElse Timer < mlCTTimer - 1 Then
                mlCTTimer = CInt(Timer)
             Else
                DBRefreshMasters = -1
@@ -81,7 +81,7 @@ Partial Public Class OdbcDatabase
 
                'system would come to function RefreshMasterLists when sTableType is ML_NOW which is called at the successful retval of function UpdateTimeStamp.
                If sTableType = "ML" Then
-                  If Timer - mlMLTimer > 30 Then
+                  If Timer - mlMLTimer > 30 OrElse Timer < mlMLTimer - 1 Then
                      mlMLTimer = CInt(Timer)
                   Else
                      DBRefreshMasters = -1
