@@ -198,6 +198,7 @@ Partial Public Class OdbcDatabase
                   If LCase$(MasterLists(1, l)) <> LCase$(sCurrentMstrListType) Then
                      i = i + 1
                      If i > UBound(matMLIndex) Then
+                        i = i - 1
                         mcMisc.ShowMessageBox("NGEPMODBC::NGEPMCDB::DBRefreshMasters - Code Tables or Master Lists have exceeded their capacity." & vbNewLine & vbNewLine & mcMisc.ErrorContactMsg(), MsgBoxStyle.Exclamation, "")
                         Exit For
                      End If
@@ -274,6 +275,7 @@ Partial Public Class OdbcDatabase
                If CodeTables(1, l) <> sCurrentCodeType Then
                   i = CShort(i + 1)
                   If i > UBound(matCTIndex) Then
+                     i = CShort(i - 1)
                      mcMisc.ShowMessageBox("NGEPMODBC::NGEPMCDB::DBRefreshMasters - Code Tables or Master Lists have exceeded their capacity." & vbNewLine & vbNewLine & mcMisc.ErrorContactMsg(), MsgBoxStyle.Exclamation, "")
                      Exit For
                   End If
