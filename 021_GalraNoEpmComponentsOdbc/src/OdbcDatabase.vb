@@ -323,10 +323,10 @@ Partial Public Class OdbcDatabase
                 End If
                 iDelim = InStr(iEqual, sSetClause, sDelimit)
                 ' When no delimiter is left, the rest of the clause is the last value. iDelim is
-                ' set to iEqual so the next search starts after this "=".
+                ' set to the end of the clause so the next search for "=" ends the loop.
                 If iDelim = 0 Then
                     sValues &= Trim(Mid(sSetClause, iEqual + 1))
-                    iDelim = iEqual
+                    iDelim = Len(sSetClause)
                 Else
                     sValues &= Trim(Mid(sSetClause, iEqual + 1, iDelim - iEqual - 1))
                 End If
