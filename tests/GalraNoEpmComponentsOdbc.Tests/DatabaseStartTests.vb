@@ -38,6 +38,23 @@ Public Class DatabaseStartTests
         Assert.Equal(-1S, moDB.DBInitDSN(moServer.Server, "sa", "pw"))
     End Sub
 
+    ' Two workstations that take a key 35 seconds apart: the keys already differ before their last,
+    ' random character.
+    <Fact>
+    Public Sub KeysOfDistinctServerTimesDiffer()
+        Dim oOther As New NGEPMCDB()
+        oOther.MMMisc = New MITAREXMisc() With {.IniFileName = msIni, .SuppressMessageBox = True}
+        Assert.Equal(-1S, moDB.DBInitDSN(moServer.Server, "sa", "pw"))
+        Assert.Equal(-1S, oOther.DBInitDSN(moServer.Server, "sa", "pw"))
+        moServer.Times.Enqueue("2024/01/01 10:00:00.000")
+        moServer.Times.Enqueue("2024/01/01 10:00:35.000")
+
+        Dim sFirst As String = moDB.DBGetKey2("K")
+        Dim sSecond As String = oOther.DBGetKey2("K")
+        Assert.Equal("K6", Left(sSecond, 2))
+        Assert.NotEqual(Left(sFirst, 10), Left(sSecond, 10))
+    End Sub
+
     ' The members DBLoadMulti calls on a list box.
     Public Class ListBox
         Public ReadOnly Items As New List(Of String)

@@ -1,3 +1,4 @@
+Imports System.Collections.Concurrent
 Imports System.Linq
 Imports System.Net
 Imports System.Net.Sockets
@@ -5,12 +6,16 @@ Imports System.Text
 Imports System.Threading
 
 ' Plays SQL Server's part on 127.0.0.1 for the SqlClient connection 021 opens (TDS 7.4, no TLS, any SQL
-' login): the server-name query gets one row, a transaction request its answer, and every other statement
-' the error of a missing table, as a core database that holds none of the start's tables answers.
+' login): the server-name query gets one row, GETDATE() one row with the next of Times, a transaction
+' request its answer, and every other statement the error of a missing table, as a core database that
+' holds none of the start's tables answers.
 Friend NotInheritable Class TdsResponder
     Implements IDisposable
 
     Private ReadOnly moListener As New TcpListener(IPAddress.Loopback, 0)
+
+    ''' <summary>The server times GETDATE() answers in turn, as "yyyy/MM/dd HH:mm:ss.fff".</summary>
+    Public ReadOnly Times As New ConcurrentQueue(Of String)
 
     Public Sub New()
         moListener.Start()
@@ -39,7 +44,7 @@ Friend NotInheritable Class TdsResponder
         End Try
     End Sub
 
-    Private Shared Sub Serve(ByVal oClient As TcpClient)
+    Private Sub Serve(ByVal oClient As TcpClient)
         Using oClient
             Try
                 Dim oStream As NetworkStream = oClient.GetStream()
@@ -62,9 +67,13 @@ Friend NotInheritable Class TdsResponder
                             Token(oReply, &HE3, If(iRequest = 5, New Byte() {8, 8, 1, 0, 0, 0, 0, 0, 0, 0, 0}, New Byte() {CByte(If(iRequest = 7, 9, 10)), 0, 8, 1, 0, 0, 0, 0, 0, 0, 0}))
                             Done(oReply, 0, 0)
                         Case 1 ' SQL batch
-                            If Encoding.Unicode.GetString(abMessage, iHeaders, abMessage.Length - iHeaders).Contains("@@SERVERNAME") Then
+                            Dim sBatch As String = Encoding.Unicode.GetString(abMessage, iHeaders, abMessage.Length - iHeaders)
+                            Dim sValue As String = If(sBatch.Contains("@@SERVERNAME"), "STANDIN", Nothing)
+                            If sBatch.Contains("GETDATE()") Then Times.TryDequeue(sValue)
+                            If sValue IsNot Nothing Then
                                 ' One nvarchar column without a name, one row.
-                                oReply.Write(Bytes(New Byte() {&H81, 1, 0, 0, 0, 0, 0, 1, 0, &HE7, &H40, &H1F, 9, 4, &HD0, 0, &H34}, BVar(""), New Byte() {&HD1, 14, 0}, Encoding.Unicode.GetBytes("STANDIN")), 0, 35)
+                                Dim abValue As Byte() = Encoding.Unicode.GetBytes(sValue)
+                                oReply.Write(Bytes(New Byte() {&H81, 1, 0, 0, 0, 0, 0, 1, 0, &HE7, &H40, &H1F, 9, 4, &HD0, 0, &H34}, BVar(""), New Byte() {&HD1}, BitConverter.GetBytes(CUShort(abValue.Length)), abValue), 0, 21 + abValue.Length)
                                 Done(oReply, &H10, 1)
                             Else
                                 Dim sText As String = "Invalid object name."
