@@ -68,8 +68,8 @@ Partial Public Class MITAREXComboEx
 
 
             Dim oItem As New NGComboExItem(mcbo, Index, Key, Text, img, SelImage, Indentation, Selected, Enabled, TagVariant, ItemData)
-            ' The count is raised before it is used. When appending, the new item's dictionary key
-            ' and row key equal the new count, so a third append stores its item under key 3.
+            ' The count starts at -1 and is raised before it is used. When appending, the new item's
+            ' dictionary key and row key equal the raised count, so a third append stores its item under key 2.
             miTotalCount += 1
             'Will add row to combo grid data, to grid data, and sort id.
 
