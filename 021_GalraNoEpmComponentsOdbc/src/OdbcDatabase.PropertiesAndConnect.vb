@@ -191,15 +191,7 @@ Partial Public Class OdbcDatabase
 
     Public ReadOnly Property TimeStampUser As Boolean Implements IDatabase.TimeStampUser
         Get
-            Dim bValue As Boolean
-            If Boolean.TryParse(gsTSUser, bValue) Then
-                Return bValue
-            End If
-            Dim dValue As Double
-            If Double.TryParse(gsTSUser, dValue) Then
-                Return dValue <> 0
-            End If
-            Return False
+            Return TimeStampUserFlag(gsTSUser)
         End Get
     End Property
 

@@ -1392,4 +1392,20 @@ Friend Module modODBC
         If sItem = ":: A" Or sItem = ":: P" Then sItem = vbNullString
     End Sub
 
+    ''' <summary>
+    ''' TimeStampUser's flag, read from the stored timestamp user text: True or False as written,
+    ''' or a number other than 0. Any other text gives False.
+    ''' </summary>
+    Public Function TimeStampUserFlag(ByVal sTSUser As String) As Boolean
+        Dim bValue As Boolean
+        If Boolean.TryParse(sTSUser, bValue) Then
+            Return bValue
+        End If
+        Dim dValue As Double
+        If Double.TryParse(sTSUser, dValue) Then
+            Return dValue <> 0
+        End If
+        Return False
+    End Function
+
 End Module ' end of modODBC
