@@ -419,16 +419,11 @@ Partial Public Class OdbcDatabase
             If Not bInProgress Then
                 Call OpenConnection()
                 mDbCommand.CommandText = sSQL
-                lRet = -1
-            Else
-                lRet = -1
             End If
 
-            If lRet = -1 Then
-                sSQL = DBCheckSQL(sSQL)
-                sTmp = "DBExecOneAsync SQlExecDirect sSQL = " & sSQL
-                lRet = DBExecDirectAsync(bInProgress, macConstants(meConnectionID).Hstmt, sSQL, sTmp)
-            End If
+            sSQL = DBCheckSQL(sSQL)
+            sTmp = "DBExecOneAsync SQlExecDirect sSQL = " & sSQL
+            lRet = DBExecDirectAsync(bInProgress, macConstants(meConnectionID).Hstmt, sSQL, sTmp)
 
             If lRet = -1 Then
                 ' Get the number of rows affected by this statement
