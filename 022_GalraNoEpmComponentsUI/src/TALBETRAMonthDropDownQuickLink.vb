@@ -96,17 +96,17 @@ Public Class TALBETRAMonthDropDownQuickLink
     End Sub
 
     Private Sub mnthCal_TwoWksLinkClicked(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles mnthCal.TwoWksLinkClicked
-        ' Quick links step from the current selection, not from today. The string round trip drops
-        ' any time of day. AddMonths clamps the day, so 01/31 plus 3 months gives 04/30.
-        mnthCal.SetDate = DateTime.ParseExact(mnthCal.SelectionStart.AddDays(14.0).ToString(DATE_FORMAT, System.Globalization.CultureInfo.InvariantCulture), DATE_FORMAT, System.Globalization.CultureInfo.InvariantCulture)
+        ' Quick links step from the current selection, not from today. Date drops any time of
+        ' day. AddMonths clamps the day, so 01/31 plus 3 months gives 04/30.
+        mnthCal.SetDate = mnthCal.SelectionStart.AddDays(14.0).Date
     End Sub
 
     Private Sub mnthCal_ThreeMosLinkClicked(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles mnthCal.ThreeMosLinkClicked
-        mnthCal.SetDate = DateTime.ParseExact(mnthCal.SelectionStart.AddMonths(3).ToString(DATE_FORMAT, System.Globalization.CultureInfo.InvariantCulture), DATE_FORMAT, System.Globalization.CultureInfo.InvariantCulture)
+        mnthCal.SetDate = mnthCal.SelectionStart.AddMonths(3).Date
     End Sub
 
     Private Sub mnthCal_SixMosLinkClicked(ByVal eventSender As Object, ByVal eventArgs As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles mnthCal.SixMosLinkClicked
-        mnthCal.SetDate = DateTime.ParseExact(mnthCal.SelectionStart.AddMonths(6).ToString(DATE_FORMAT, System.Globalization.CultureInfo.InvariantCulture), DATE_FORMAT, System.Globalization.CultureInfo.InvariantCulture)
+        mnthCal.SetDate = mnthCal.SelectionStart.AddMonths(6).Date
     End Sub
 
 End Class
