@@ -5,7 +5,7 @@ namespace GalraNo.DomainModel
     /// <summary>
     /// The PayerType property holds the payer name column.
     /// </summary>
-    [TableName("payer_name")]
+    [TableName("payer_mstr")]
     [PrimaryKey("payer_id", AutoIncrement = false)]
     public class PayerTypeMaster
     {

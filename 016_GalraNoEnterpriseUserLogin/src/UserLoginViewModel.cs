@@ -397,10 +397,10 @@ namespace GalraNo.Enterprise.UserLogin
         }
 
         /// <summary>
-        /// Returns false only when the limit is exceeded, deactivation is requested and the user
-        /// name resolves to a user code; that user is marked inactive first. A maxLoginAttempts of
+        /// Returns false once the limit is exceeded; when deactivation is requested and the user
+        /// name resolves to a user code, that user is marked inactive first. A maxLoginAttempts of
         /// 0 or less disables the limit. With a max of 3, attempts 1 to 3 return true and the 4th
-        /// may deactivate.
+        /// returns false.
         /// </summary>
         private async Task<bool> ValidateLoginAttempts(int loginAttempts, int maxLoginAttempts, string userName, bool deactivateAfterInvalidAttempts)
         {
@@ -418,7 +418,7 @@ namespace GalraNo.Enterprise.UserLogin
                     return false;
                 }
             }
-            return true;
+            return false;
         }
 
         private void Exit()

@@ -37,6 +37,18 @@ namespace GalraNoAuditReportTool.Tests
             Assert.Equal(accepted, user != null);
         }
 
+        [Fact]
+        public async Task AuthorizationFilter_RefusesARightlySignedLoginTimeAnHourOld()
+        {
+            Init();
+            Users.User = new GalraNo.AuditReportTool.Model.Login.ApiUser { Id = 3, Password = "PW" };
+            var hash = Microsoft.Practices.Unity.UnityContainerExtensions.Resolve<GalraNo.AuditReportTool.Model.Common.Cryptography.IHashProvider>(GalraNo.AuditReportTool.BootStrapper.BootStrapper.Container);
+            string loginTime = DateTime.UtcNow.AddHours(-1).ToString("o");
+            string signature = hash.HmacHash(System.Text.Encoding.UTF8.GetBytes("tester" + loginTime + "ARTGET" + hash.Md5("Authentication").ToUpper()), System.Text.Encoding.UTF8.GetBytes("PW"));
+
+            Assert.Null(await new AuthorizationFilter().AuthenticateUser("Tester", signature, null, null, loginTime));
+        }
+
         [Theory]
         [InlineData(true, false)]
         [InlineData(false, true)]

@@ -37,6 +37,22 @@ namespace GalraNo.DomainModel.Tests
             }
         }
 
+        [Fact]
+        public void PayerTypesAreReadFromThePayerTable()
+        {
+            using (var connection = new SqliteConnection("Data Source=:memory:"))
+            {
+                connection.Open();
+                using (var db = new Database(connection, DatabaseType.SQLite))
+                {
+                    db.Execute("CREATE TABLE payer_mstr (payer_id TEXT, payer_name TEXT, delete_ind TEXT, city TEXT)");
+                    db.Execute("INSERT INTO payer_mstr VALUES ('3f2504e0-4f89-11d3-9a0c-0305e82c3301', 'Medicare', 'N', 'Austin')");
+
+                    Assert.Equal("Medicare", Assert.Single(db.Fetch<PayerTypeMaster>()).PayerType);
+                }
+            }
+        }
+
         [Theory]
         [InlineData("=", 5, true)]
         [InlineData("<", 6, true)]

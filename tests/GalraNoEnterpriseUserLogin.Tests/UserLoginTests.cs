@@ -72,11 +72,21 @@ namespace GalraNo.Enterprise.UserLogin.Tests
         }
 
         [Fact]
-        public void WrongPasswordCountsTheAttempt()
+        public async Task WrongPasswordCountsTheAttempt_AndTheFourthClosesTheLogin()
         {
+            var exits = 0;
+            _events.GetEvent<ExitEvent>().Subscribe(() => exits++);
             Assert.False(Login("JDoe", "guess"));
             Assert.Equal("Invalid login attempt. Please try again.", _viewModel.Exceptions.Single().Exception.Message);
             Assert.Equal(1, typeof(UserLoginViewModel).GetField("_loginAttempts", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(_viewModel));
+
+            var login = typeof(UserLoginViewModel).GetMethod("Login", BindingFlags.NonPublic | BindingFlags.Instance);
+            for (var attempt = 2; attempt <= 4; attempt++)
+            {
+                Assert.Equal(0, exits);
+                await (Task)login.Invoke(_viewModel, null);
+            }
+            Assert.Equal(1, exits);
         }
 
         [Fact]

@@ -5,6 +5,7 @@ using GalraNo.AuditReportTool.Model.Context;
 using GalraNo.AuditReportTool.Model.Login;
 using GalraNo.AuditReportTool.Model.Security;
 using System;
+using System.Globalization;
 using System.Text;
 using System.Threading.Tasks;
 
@@ -111,7 +112,9 @@ namespace GalraNo.AuditReportTool.Service
 
             var myHash = cryptoProvider.HmacHash(Encoding.UTF8.GetBytes(builder.ToString()), Encoding.UTF8.GetBytes(password));
 
-            if (myHash != requestHash)
+            DateTime sentAt;
+            if (myHash != requestHash || !DateTime.TryParse(loginTime, CultureInfo.InvariantCulture, DateTimeStyles.RoundtripKind, out sentAt)
+                || Math.Abs((DateTime.UtcNow - sentAt.ToUniversalTime()).TotalMinutes) > 5)
             {
                 ErrorMessage = "Unauthorized access. Invalid access token.";
                 return null;
