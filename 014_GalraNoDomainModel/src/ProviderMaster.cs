@@ -5,10 +5,10 @@ using System;
 namespace GalraNo.DomainModel
 {
     /// <summary>
-    /// Maps provider_mastr, keyed by a Guid provider_id; UserMaster.ProviderId and
+    /// Maps provider_mstr, keyed by a Guid provider_id; UserMaster.ProviderId and
     /// ActiveStations.ProviderId hold the same kind of Guid.
     /// </summary>
-    [TableName("provider_mastr")]
+    [TableName("provider_mstr")]
     [PrimaryKey("provider_id", AutoIncrement = false)]
     public class ProviderMaster : BaseAudit
     {

@@ -38,7 +38,7 @@ namespace GalraNo.DomainModel.Tests
         }
 
         [Fact]
-        public void PayerTypesAreReadFromThePayerTable()
+        public void PayerTypesAndProvidersAreReadFromTheirMasterTables()
         {
             using (var connection = new SqliteConnection("Data Source=:memory:"))
             {
@@ -48,7 +48,12 @@ namespace GalraNo.DomainModel.Tests
                     db.Execute("CREATE TABLE payer_mstr (payer_id TEXT, payer_name TEXT, delete_ind TEXT, city TEXT)");
                     db.Execute("INSERT INTO payer_mstr VALUES ('3f2504e0-4f89-11d3-9a0c-0305e82c3301', 'Medicare', 'N', 'Austin')");
 
+                    db.Execute("CREATE TABLE provider_mstr (provider_id TEXT, first_name TEXT, last_name TEXT, middle_name TEXT, delete_ind TEXT, national_provider_id TEXT, " +
+                        "create_timestamp TEXT, created_by INTEGER, modify_timestamp TEXT, modified_by INTEGER, row_timestamp BLOB)");
+                    db.Execute("INSERT INTO provider_mstr VALUES ('3f2504e0-4f89-11d3-9a0c-0305e82c3302', 'Ann', 'Lee', NULL, 'N', '1234567893', '2024-01-02 03:04:05', 1, '2024-01-02 03:04:05', 1, NULL)");
+
                     Assert.Equal("Medicare", Assert.Single(db.Fetch<PayerTypeMaster>()).PayerType);
+                    Assert.Equal("Lee", Assert.Single(db.Fetch<ProviderMaster>()).LastName);
                 }
             }
         }
