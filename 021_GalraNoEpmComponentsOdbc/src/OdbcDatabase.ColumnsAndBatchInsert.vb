@@ -420,7 +420,7 @@ ErrorHandler:
                                 If Val(String_parse(sBatchInsertFormats, ",", iColCount, iColCount)) \ 100 = 1 Then
                                     sInsertValues = sInsertValues & "'" & RTrim(DBCheckSingleQuotes(String_parse(sOneLine, sDelimiter, iColCount, iColCount))) & "',"
                                 Else
-                                    sInsertValues = sInsertValues & "'" & RTrim(String_parse(sOneLine, sDelimiter, iColCount, iColCount)) & "',"
+                                    sInsertValues = sInsertValues & "'" & RTrim(DBCheckSingleQuotes(String_parse(sOneLine, sDelimiter, iColCount, iColCount))) & "',"
                                 End If
                             Case 1
                                 sInsertColumns = sInsertColumns & String_parse(sBatchInsertColumns, ",", iColCount, iColCount) & ","
@@ -437,12 +437,15 @@ ErrorHandler:
                                     End If
                                 End If
 
+                                ' A value that is not a number goes in as quoted text, which the server refuses rather than runs.
+                                If Not IsNumeric(sInsertColumnValue) And sInsertColumnValue <> ngStoredProcedureNullParm Then sInsertColumnValue = "'" & DBCheckSingleQuotes(sInsertColumnValue) & "'"
                                 sInsertValues = sInsertValues & sInsertColumnValue & ","
 
                             Case 2
                                 sInsertColumns = sInsertColumns & String_parse(sBatchInsertColumns, ",", iColCount, iColCount) & ","
                                 sInsertColumnValue = String_parse(sOneLine, sDelimiter, iColCount, iColCount)
                                 If sInsertColumnValue = vbNullString Then : sInsertColumnValue = ngStoredProcedureNullParm : End If
+                                If sInsertColumnValue Like "*[!0-9A-Fa-f]*" And sInsertColumnValue <> ngStoredProcedureNullParm Then sInsertColumnValue = "'" & DBCheckSingleQuotes(sInsertColumnValue) & "'"
                                 sInsertValues = sInsertValues & "0x" & sInsertColumnValue & ","
                             Case Else
                         End Select

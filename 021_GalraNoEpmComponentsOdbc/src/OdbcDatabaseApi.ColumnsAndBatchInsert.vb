@@ -491,7 +491,7 @@ Partial Public Class OdbcDatabaseApi
 									If CDbl(String_parse(sBatchInsertFormats, ",", iLoopColumns, iLoopColumns)) \ 100 = 1 Then
 										sData = sData & "'" & RTrim(DBCheckSingleQuotes(String_parse(sBuffer, sDelimiter, iLoopColumns, iLoopColumns))) & "',"
 									Else
-										sData = sData & "'" & RTrim(String_parse(sBuffer, sDelimiter, iLoopColumns, iLoopColumns)) & "',"
+										sData = sData & "'" & RTrim(DBCheckSingleQuotes(String_parse(sBuffer, sDelimiter, iLoopColumns, iLoopColumns))) & "',"
 									End If
 								Case 1
 									sColumns = sColumns & String_parse(sBatchInsertColumns, ",", iLoopColumns, iLoopColumns) & ","
@@ -501,6 +501,8 @@ Partial Public Class OdbcDatabaseApi
 									If sData2Byte = String.Empty Then
 										sData2Byte = ngStoredProcedureNullParm
 									End If
+									' A value that is not a number goes in as quoted text, which the server refuses rather than runs.
+									If Not IsNumeric(sData2Byte) And sData2Byte <> ngStoredProcedureNullParm Then sData2Byte = "'" & DBCheckSingleQuotes(sData2Byte) & "'"
 									sData = sData & sData2Byte & ","
 								Case 2
 									sColumns = sColumns & String_parse(sBatchInsertColumns, ",", iLoopColumns, iLoopColumns) & ","
@@ -510,6 +512,7 @@ Partial Public Class OdbcDatabaseApi
                                     If sData2Byte = String.Empty Then
                                         sData2Byte = ngStoredProcedureNullParm
                                     End If
+                                    If sData2Byte Like "*[!0-9A-Fa-f]*" And sData2Byte <> ngStoredProcedureNullParm Then sData2Byte = "'" & DBCheckSingleQuotes(sData2Byte) & "'"
                                     sData = sData & "0x" & sData2Byte & ","
 								Case Else
 							End Select

@@ -55,6 +55,17 @@ Public Class DatabaseStartTests
         Assert.NotEqual(Left(sFirst, 10), Left(sSecond, 10))
     End Sub
 
+    ' An import file's fields stay values: a quote in a name is text, and text in a number column goes
+    ' in quoted, so the server refuses it.
+    <Fact>
+    Public Sub BatchInsertKeepsTheFieldsOfTheFileValues()
+        Assert.Equal(-1S, moDB.DBInitDSN(moServer.Server, "sa", "pw"))
+        File.WriteAllText(Path.Combine(msDir, "rows.txt"), "O'Hara|n/a|0A" & vbNewLine)
+
+        moDB.DBBatchInsert("notes", Path.Combine(msDir, "rows.txt"), "name,amount,data", "0,1,2", "10", "|", False)
+        Assert.Contains("INSERT INTO notes (name,amount,data) VALUES ('O''Hara','n/a',0x0A)" & vbNewLine, moServer.Batches)
+    End Sub
+
     ' The members DBLoadMulti calls on a list box.
     Public Class ListBox
         Public ReadOnly Items As New List(Of String)

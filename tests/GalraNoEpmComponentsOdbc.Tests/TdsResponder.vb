@@ -17,6 +17,9 @@ Friend NotInheritable Class TdsResponder
     ''' <summary>The server times GETDATE() answers in turn, as "yyyy/MM/dd HH:mm:ss.fff".</summary>
     Public ReadOnly Times As New ConcurrentQueue(Of String)
 
+    ''' <summary>The text of every SQL batch sent, in order.</summary>
+    Public ReadOnly Batches As New ConcurrentQueue(Of String)
+
     Public Sub New()
         moListener.Start()
         Call New Thread(AddressOf Accept) With {.IsBackground = True}.Start()
@@ -68,6 +71,7 @@ Friend NotInheritable Class TdsResponder
                             Done(oReply, 0, 0)
                         Case 1 ' SQL batch
                             Dim sBatch As String = Encoding.Unicode.GetString(abMessage, iHeaders, abMessage.Length - iHeaders)
+                            Batches.Enqueue(sBatch)
                             Dim sValue As String = If(sBatch.Contains("@@SERVERNAME"), "STANDIN", Nothing)
                             If sBatch.Contains("GETDATE()") Then Times.TryDequeue(sValue)
                             If sValue IsNot Nothing Then
