@@ -364,12 +364,12 @@ ErrorHandler:
         DBMousePointer((True), iMousePointer)
         ' open sql file
         aDataSheet = Nothing
-        ReDim udtTrans(0)
+        ReDim udtTrans(1)
 
-        udtTrans(0) = New MITAREXTransTSType
+        udtTrans(1) = New MITAREXTransTSType
 
         If (bTruncateTable) Then
-            udtTrans(0).Sql = "DELETE FROM " & sBatchInsertTable
+            udtTrans(1).Sql = "DELETE FROM " & sBatchInsertTable
             iStatus = DBExecManyTS(udtTrans, False, False)
             If iStatus <> NG_SUCCESS Then
                 DBMousePointer((False), iMousePointer)

@@ -443,10 +443,10 @@ Partial Public Class OdbcDatabaseApi
 		DBMousePointer(True, Cursor)
 
 		mavSQLArr = Nothing
-		ngSQLTrans(0) = New MITAREXTransTSType
+		ngSQLTrans(1) = New MITAREXTransTSType
 		
 		If bTruncateTable Then
-			ngSQLTrans(0).Sql = "DELETE FROM " & sBatchInsertTable
+			ngSQLTrans(1).Sql = "DELETE FROM " & sBatchInsertTable
 			iRetCode = DBExecManyTS(ngSQLTrans, False, False)
 		End If
 		

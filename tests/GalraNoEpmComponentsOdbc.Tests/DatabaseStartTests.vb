@@ -66,6 +66,16 @@ Public Class DatabaseStartTests
         Assert.Contains("INSERT INTO notes (name,amount,data) VALUES ('O''Hara','n/a',0x0A)" & vbNewLine, moServer.Batches)
     End Sub
 
+    ' Asked to empty the table first, the import sends the delete before any row.
+    <Fact>
+    Public Sub BatchInsertEmptiesTheTableFirst()
+        Assert.Equal(-1S, moDB.DBInitDSN(moServer.Server, "sa", "pw"))
+        File.WriteAllText(Path.Combine(msDir, "rows.txt"), "Smith" & vbNewLine)
+
+        moDB.DBBatchInsert("notes", Path.Combine(msDir, "rows.txt"), "name", "0", "10", "|", True)
+        Assert.Contains("DELETE FROM notes", moServer.Batches)
+    End Sub
+
     ' The members DBLoadMulti calls on a list box.
     Public Class ListBox
         Public ReadOnly Items As New List(Of String)
