@@ -446,7 +446,7 @@ ErrorHandler:
                                 sInsertColumnValue = String_parse(sOneLine, sDelimiter, iColCount, iColCount)
                                 If sInsertColumnValue = vbNullString Then : sInsertColumnValue = ngStoredProcedureNullParm : End If
                                 If sInsertColumnValue Like "*[!0-9A-Fa-f]*" And sInsertColumnValue <> ngStoredProcedureNullParm Then sInsertColumnValue = "'" & DBCheckSingleQuotes(sInsertColumnValue) & "'"
-                                sInsertValues = sInsertValues & "0x" & sInsertColumnValue & ","
+                                sInsertValues = sInsertValues & If(sInsertColumnValue = ngStoredProcedureNullParm, "", "0x") & sInsertColumnValue & ","
                             Case Else
                         End Select
                     Next iColCount

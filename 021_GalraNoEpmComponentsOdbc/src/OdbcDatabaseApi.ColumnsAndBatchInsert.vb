@@ -513,7 +513,7 @@ Partial Public Class OdbcDatabaseApi
                                         sData2Byte = ngStoredProcedureNullParm
                                     End If
                                     If sData2Byte Like "*[!0-9A-Fa-f]*" And sData2Byte <> ngStoredProcedureNullParm Then sData2Byte = "'" & DBCheckSingleQuotes(sData2Byte) & "'"
-                                    sData = sData & "0x" & sData2Byte & ","
+                                    sData = sData & If(sData2Byte = ngStoredProcedureNullParm, "", "0x") & sData2Byte & ","
 								Case Else
 							End Select
 							

@@ -64,6 +64,11 @@ Public Class DatabaseStartTests
 
         moDB.DBBatchInsert("notes", Path.Combine(msDir, "rows.txt"), "name,amount,data", "0,1,2", "10", "|", False)
         Assert.Contains("INSERT INTO notes (name,amount,data) VALUES ('O''Hara','n/a',0x0A)" & vbNewLine, moServer.Batches)
+
+        ' Empty number and hex fields go in as NULL.
+        File.WriteAllText(Path.Combine(msDir, "rows.txt"), "Smith||" & vbNewLine)
+        moDB.DBBatchInsert("notes", Path.Combine(msDir, "rows.txt"), "name,amount,data", "0,1,2", "10", "|", False)
+        Assert.Contains("INSERT INTO notes (name,amount,data) VALUES ('Smith',NULL,NULL)" & vbNewLine, moServer.Batches)
     End Sub
 
     ' Asked to empty the table first, the import sends the delete before any row.
