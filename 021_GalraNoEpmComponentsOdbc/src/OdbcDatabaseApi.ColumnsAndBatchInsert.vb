@@ -532,6 +532,7 @@ Partial Public Class OdbcDatabaseApi
 						ngSQLTrans(1).Sql = sSqlTemp
 						iRetCode = DBExecManyTS(ngSQLTrans, False, False)
 						sSqlTemp = ""
+						If iRetCode <> -1 Then Exit For
 					End If
 					
 					If EOF(iFile) Then
