@@ -563,6 +563,8 @@ Partial Public Class OdbcDatabaseApi
 					End If
 				End If
 			End If
+		Else
+			iRetCode = 0
 		End If
 		
 		cTrans = Nothing
