@@ -570,9 +570,9 @@ ErrHandler:
 		sUNCPath = oTrans.Vars(2)
 
 		'---Use oTransTS to delete entry from images table.
-		oTransTS(0) = New MITAREXTransTSType
-		oTransTS(0).Init()
-		oTransTS(0).Sql = "DELETE FROM images WHERE image_id = '" & Replace(sImageID, "'", "''") & "'"
+		oTransTS(1) = New MITAREXTransTSType
+		oTransTS(1).Init()
+		oTransTS(1).Sql = "DELETE FROM images WHERE image_id = '" & Replace(sImageID, "'", "''") & "'"
 		' The primary images row is always deleted first. The alternate row and the UNC file are
 		' removed only after it.
 		iReturn = mcMisc.Process(DBExecManyTS(oTransTS))
@@ -587,11 +587,11 @@ ErrHandler:
 				End If
 				meConnectionID = ConnectionType.ngConnectionImages
 				'---Use oTransTS to delete entry from images table.
-				oTransTS(0) = New MITAREXTransTSType
+				oTransTS(1) = New MITAREXTransTSType
 				' The same row is deleted again on the image connection. The return value is taken
 				' from this delete.
-				oTransTS(0).Init()
-				oTransTS(0).Sql = "DELETE FROM images WHERE image_id = '" & Replace(sImageID, "'", "''") & "'"
+				oTransTS(1).Init()
+				oTransTS(1).Sql = "DELETE FROM images WHERE image_id = '" & Replace(sImageID, "'", "''") & "'"
 				iReturn = mcMisc.Process(DBExecManyTS(oTransTS))
 
 				meConnectionID = ConnectionType.ngConnectionPrimary

@@ -506,9 +506,9 @@ DBReadBinary_Error:
 		sUNCPath = oTrans.Vars(2)
 
 		' Delete the image from the images table
-		TransArray(0) = New MITAREXTransTSType
-		TransArray(0).Init()
-		TransArray(0).Sql = "DELETE FROM images WHERE image_id = '" & Replace(sImageID, "'", "''") & "'"
+		TransArray(1) = New MITAREXTransTSType
+		TransArray(1).Init()
+		TransArray(1).Sql = "DELETE FROM images WHERE image_id = '" & Replace(sImageID, "'", "''") & "'"
 		' The primary row is always deleted first, whatever the storage type.
 		iRet = mcMisc.Process(DBExecManyTS(TransArray, False, False))
 
@@ -519,9 +519,9 @@ DBReadBinary_Error:
 				If macConstants(1).Hdbc = 0 And Not mbAltDSNFailed Then iRet = ConnectToAlternateDSN(Nothing)
 				meConnectionID = ConnectionType.ngConnectionImages
 				' Delete the image from the images table
-				TransArray(0) = New MITAREXTransTSType
-				TransArray(0).Init()
-				TransArray(0).Sql = "DELETE FROM images WHERE image_id = '" & Replace(sImageID, "'", "''") & "'"
+				TransArray(1) = New MITAREXTransTSType
+				TransArray(1).Init()
+				TransArray(1).Sql = "DELETE FROM images WHERE image_id = '" & Replace(sImageID, "'", "''") & "'"
 				iRet = mcMisc.Process(DBExecManyTS(TransArray, False, False))
 				meConnectionID = ConnectionType.ngConnectionPrimary
 

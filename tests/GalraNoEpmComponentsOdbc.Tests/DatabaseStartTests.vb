@@ -71,14 +71,18 @@ Public Class DatabaseStartTests
         Assert.Contains("INSERT INTO notes (name,amount,data) VALUES ('Smith',NULL,NULL)" & vbNewLine, moServer.Batches)
     End Sub
 
-    ' Asked to empty the table first, the import sends the delete before any row.
+    ' The deletes DBExecManyTS runs reach the server: asked to empty the table first, the import sends
+    ' the delete before any row, and an image's row is deleted.
     <Fact>
-    Public Sub BatchInsertEmptiesTheTableFirst()
+    Public Sub DeletesReachTheServer()
         Assert.Equal(-1S, moDB.DBInitDSN(moServer.Server, "sa", "pw"))
         File.WriteAllText(Path.Combine(msDir, "rows.txt"), "Smith" & vbNewLine)
 
         moDB.DBBatchInsert("notes", Path.Combine(msDir, "rows.txt"), "name", "0", "10", "|", True)
         Assert.Contains("DELETE FROM notes", moServer.Batches)
+        moServer.Empty.Add(" from images ")
+        moDB.DBDeleteBinary("IMG1")
+        Assert.Contains("DELETE FROM images WHERE image_id = 'IMG1'", moServer.Batches)
     End Sub
 
     ' The members DBLoadMulti calls on a list box.

@@ -7,8 +7,8 @@ Imports System.Threading
 
 ' Plays SQL Server's part on 127.0.0.1 for the SqlClient connection 021 opens (TDS 7.4, no TLS, any SQL
 ' login): the server-name query gets one row, GETDATE() one row with the next of Times, a transaction
-' request its answer, and every other statement the error of a missing table, as a core database that
-' holds none of the start's tables answers.
+' request its answer, a batch that holds a text of Empty one column and no row, and every other statement
+' the error of a missing table, as a core database that holds none of the start's tables answers.
 Friend NotInheritable Class TdsResponder
     Implements IDisposable
 
@@ -16,6 +16,9 @@ Friend NotInheritable Class TdsResponder
 
     ''' <summary>The server times GETDATE() answers in turn, as "yyyy/MM/dd HH:mm:ss.fff".</summary>
     Public ReadOnly Times As New ConcurrentQueue(Of String)
+
+    ''' <summary>Text that makes a batch that holds it a select of one column and no row.</summary>
+    Public ReadOnly Empty As New ConcurrentBag(Of String)
 
     ''' <summary>The text of every SQL batch sent, in order.</summary>
     Public ReadOnly Batches As New ConcurrentQueue(Of String)
@@ -79,6 +82,9 @@ Friend NotInheritable Class TdsResponder
                                 Dim abValue As Byte() = Encoding.Unicode.GetBytes(sValue)
                                 oReply.Write(Bytes(New Byte() {&H81, 1, 0, 0, 0, 0, 0, 1, 0, &HE7, &H40, &H1F, 9, 4, &HD0, 0, &H34}, BVar(""), New Byte() {&HD1}, BitConverter.GetBytes(CUShort(abValue.Length)), abValue), 0, 21 + abValue.Length)
                                 Done(oReply, &H10, 1)
+                            ElseIf Empty.Any(Function(sText) sBatch.Contains(sText)) Then
+                                oReply.Write(Bytes(New Byte() {&H81, 1, 0, 0, 0, 0, 0, 1, 0, &HE7, &H40, &H1F, 9, 4, &HD0, 0, &H34}, BVar("")), 0, 18)
+                                Done(oReply, &H10, 0)
                             Else
                                 Dim sText As String = "Invalid object name."
                                 Token(oReply, &HAA, Bytes(BitConverter.GetBytes(208), New Byte() {1, 16}, BitConverter.GetBytes(CUShort(sText.Length)), Encoding.Unicode.GetBytes(sText), BVar("STANDIN"), BVar(""), BitConverter.GetBytes(1)))
