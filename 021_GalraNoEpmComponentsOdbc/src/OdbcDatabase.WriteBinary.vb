@@ -366,9 +366,9 @@ Partial Public Class OdbcDatabase
             End If
 
             'Update the images table with the remote file pointer (images.image_file_name)
-            aMySqlTrans(0) = New MITAREXTransTSType
-            aMySqlTrans(0).Init()
-            aMySqlTrans(0).Sql = sSQL
+            aMySqlTrans(1) = New MITAREXTransTSType
+            aMySqlTrans(1).Init()
+            aMySqlTrans(1).Sql = sSQL
             ' -1 means the pointer row was written.
             iRetcode = mcMisc.Process(DBExecManyTS(aMySqlTrans, False, False))
             If iRetcode <> -1 Then

@@ -252,9 +252,9 @@ DBWriteBinaryEndTrans:
                 GoTo DBWriteBinaryExit
             End If
 
-            aZipTrans(0) = New MITAREXTransTSType
-            aZipTrans(0).Init()
-            aZipTrans(0).Sql = sSQL
+            aZipTrans(1) = New MITAREXTransTSType
+            aZipTrans(1).Init()
+            aZipTrans(1).Sql = sSQL
 
             siResult = mcMisc.Process(DBExecManyTS(aZipTrans, False, False))
 
