@@ -423,14 +423,14 @@ Partial Public Class OdbcDatabase
 
                 If Not String.IsNullOrEmpty(sTableName) Then
 
-                    colSQL(0) = New MITAREXTransTSType
                     colSQL(1) = New MITAREXTransTSType
+                    colSQL(2) = New MITAREXTransTSType
 
 
                     If DatabaseKind = DBMSList.ngOracle Then
-                        colSQL(0).Sql = "TRUNCATE TABLE " & sTableName
+                        colSQL(1).Sql = "TRUNCATE TABLE " & sTableName
                     End If
-                    colSQL(1).Sql = "DROP TABLE " & sTableName
+                    colSQL(2).Sql = "DROP TABLE " & sTableName
 
                     mcMisc.Process(DBExecManyTS(colSQL, False, True))
 

@@ -495,13 +495,13 @@ DBWriteBinaryExit:
         On Error GoTo DBDropTempTableError
         Dim aTrans(2) As MITAREXTransTSType
         If sTableName <> vbNullString Then
-            aTrans(0) = New MITAREXTransTSType
             aTrans(1) = New MITAREXTransTSType
+            aTrans(2) = New MITAREXTransTSType
 
             If DatabaseType = DBMSList.ngOracle Then
-                aTrans(0).Sql = "TRUNCATE TABLE " & sTableName
+                aTrans(1).Sql = "TRUNCATE TABLE " & sTableName
             End If
-            aTrans(1).Sql = "DROP TABLE " & sTableName
+            aTrans(2).Sql = "DROP TABLE " & sTableName
 
             DBDropTempTable = mcMisc.Process(DBExecManyTS(aTrans, False, False))
         End If
