@@ -656,12 +656,15 @@ Partial Public Class MITAREXComboEx
         cboRow = GetRowByKey(key, mcbo.DisplayLayout)
 
         If cboRow IsNot Nothing Then
+            ' mcbo's RowSelected handler runs for this row; the caller's guard is then restored.
+            Dim bProcessing As Boolean = mbProcessing
             mbProcessing = False
             If Me.CheckList Then
                 cboRow.Cells("CheckBox").Value = bVal
             Else
                 cboRow.Selected = bVal
             End If
+            mbProcessing = bProcessing
         End If
 
     End Sub

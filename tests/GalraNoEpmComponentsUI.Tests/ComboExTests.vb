@@ -90,4 +90,24 @@ Public Class ComboExTests
             Assert.Equal(2, changes)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub CheckingAnItemInTheListChecksItOnce()
+        Using cbo As New MITAREXComboEx()
+            cbo.MultiSelect = True
+            For Each s In {"Alpha", "Beta", "Gamma"}
+                cbo.AddItem(s)
+            Next
+            ' The list's check box cell is active, as after a click on it.
+            Dim grid = CType(GetType(MITAREXComboEx).GetProperty("mgrid", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(cbo), Infragistics.Win.UltraWinGrid.UltraGrid)
+            grid.EventManager.AllEventsEnabled = False
+            grid.ActiveCell = grid.Rows(1).Cells("CheckBox")
+            grid.EventManager.AllEventsEnabled = True
+
+            GetType(MITAREXComboEx).GetMethod("ProcessSelected", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(cbo, Nothing)
+
+            Assert.True(CBool(grid.Rows(1).Cells("CheckBox").Value))
+            Assert.True(cbo.ListItems.Item(1).Selected)
+        End Using
+    End Sub
 End Class
