@@ -192,11 +192,11 @@ Public Class MITAREXControlArray(Of T)
                     CType(ctlTemplateObject, MITAREXTabPage).TCParent.Controls.Remove(CType(objRemoveObject, MITAREXTabPage))
                 ElseIf ctlTemplateObject.Parent IsNot Nothing Then
                     ctlTemplateObject.Parent.Controls.Remove(CType(objRemoveObject, Control))
-                    ' Clean arrays mapping structures.
-                    If moKeysToObjectsHashtable.ContainsKey(iIndex) Then moKeysToObjectsHashtable.Remove(iIndex)
-                    If moObjectsToKeysHashtable.ContainsKey(objRemoveObject) Then moObjectsToKeysHashtable.Remove(objRemoveObject)
                 End If
             End If
+            ' Clean arrays mapping structures.
+            If moKeysToObjectsHashtable.ContainsKey(iIndex) Then moKeysToObjectsHashtable.Remove(iIndex)
+            If moObjectsToKeysHashtable.ContainsKey(objRemoveObject) Then moObjectsToKeysHashtable.Remove(objRemoveObject)
             ' List.Remove drops the first matching element and shifts later ones down, but the key
             ' table keeps its keys. After removing index 2 of members 0 to 4, Count is 4 and
             ' UBound is 3. Item(4) still returns the last control through the key table, yet
