@@ -155,7 +155,7 @@ Partial Public Class NGCUserAccessToken
                 sSQL.Append("JOIN user_group_xref ugx ON sg.group_id = ugx.group_id ")
                 sSQL.Append("WHERE ugx.user_id = @user_id and sg.practice_id = @practice_id and sg.enterprise_id = @enterprise_id ")
             Else
-                If Not String.IsNullOrEmpty(CStr(iUserID)) Then
+                If iUserID <> 0 Then
                     spList.Add(New SmartParam("@user_id", Convert.ToInt32(iUserID), ParameterDirection.Input))
                     ' Distinct keeps a practice reached through several groups from counting
                     ' twice, which would otherwise force the selection form for a user with only

@@ -74,6 +74,19 @@ Public Class UserSecurityTests
     End Sub
 
     <Fact>
+    Public Sub PracticeListWithoutAUserIdLooksUpTheTokensOwnUser()
+        UserSecurityDBClient.ConnectionString = "Data Source=127.0.0.1,1;Initial Catalog=NGProd;Connect Timeout=1"
+        Try
+            Dim oToken As New NGCUserAccessToken()
+            GetType(NGCUserAccessToken).GetField("msGSMNGUserID", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(oToken, "42")
+            Dim oError As Exception = Record.Exception(Sub() oToken.GetPracticeList())
+            Assert.Contains("[SELECT sg.enterprise_id, sg.practice_id FROM security_groups sg JOIN", oError.Message)
+        Finally
+            UserSecurityDBClient.ConnectionString = Nothing
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub TheLoginLogGetsTheLine()
         Dim sDir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(sDir)
