@@ -995,7 +995,7 @@ Partial Public Class NGCUserAccessToken
 
 
     Private Function CreateGalraNoGatewaySSOClient() As GalraNoGatewaySSOClient
-        Dim codeBinding As Binding = New BasicHttpBinding(BasicHttpSecurityMode.None)
+        Dim codeBinding As Binding = New BasicHttpBinding(If(SSOUrl.StartsWith("https://", StringComparison.OrdinalIgnoreCase), BasicHttpSecurityMode.Transport, BasicHttpSecurityMode.None))
         Dim codeEndPointAddress As EndpointAddress = New EndpointAddress(SSOUrl)
         Return New GalraNoGatewaySSOClient(codeBinding, codeEndPointAddress)
     End Function

@@ -86,6 +86,15 @@ Public Class UserSecurityTests
         End Try
     End Sub
 
+    <Theory>
+    <InlineData("http://sso.example/GatewaySSO.svc")>
+    <InlineData("https://sso.example/GatewaySSO.svc")>
+    Public Sub TheSsoClientBindsTheSchemeOfTheStoredAddress(ByVal sUrl As String)
+        Dim oToken As New NGCUserAccessToken() With {.SSOUrl = sUrl}
+        Dim oClient As Object = GetType(NGCUserAccessToken).GetMethod("CreateGalraNoGatewaySSOClient", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(oToken, Nothing)
+        Assert.Equal(New Uri(sUrl).Scheme, oClient.Endpoint.Binding.Scheme)
+    End Sub
+
     <Fact>
     Public Sub TheLoginLogGetsTheLine()
         Dim sDir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
