@@ -6,8 +6,8 @@ Partial Public Class NGCUserAccessToken
 
     ''' <summary>
     ''' Resolves the enterprise and practice from the encounter first, then the patient, then the
-    ''' user's security groups. It returns False only when the user lacks access to the patient's
-    ''' single practice or cancels the selection.
+    ''' user's security groups. It returns False only when the user lacks access to the encounter's
+    ''' practice or the patient's single practice, or cancels the selection.
     ''' </summary>
     Public Function GetPracticeList(Optional sEnterpriseIDIn As String = Nothing, Optional sPracticeIDIn As String = Nothing, Optional iUserID As Integer = Nothing) As Boolean
         Dim sSQL As New Text.StringBuilder
@@ -37,8 +37,9 @@ Partial Public Class NGCUserAccessToken
             End If
 
             ' A 36-character value is a GUID in its hyphenated text form. An encounter found here
-            ' takes precedence over the patient and the user's groups and returns at once without
-            ' a security group check; if no row matches, the lookup falls through to the patient.
+            ' takes precedence over the patient and the user's groups, and its practice must be in
+            ' one of the user's security groups as a patient's single practice must; if no row
+            ' matches, the lookup falls through to the patient.
             If msNGEncounterID.Length = 36 Then
                 spList.Add(New SmartParam("@enc_id", New Guid(msNGEncounterID), ParameterDirection.Input))
                 sSQL.Append("SELECT enterprise_id, practice_id ")
@@ -49,9 +50,24 @@ Partial Public Class NGCUserAccessToken
                     If rdrServers.Read Then
                         msGSMEnterpriseID = CType(rdrServers("enterprise_id"), Core.NGValue).GetString
                         msGSMPracticeID = CType(rdrServers("practice_id"), Core.NGValue).GetString
-                        Return True
+                        iCount = 1
                     End If
                 End Using
+                If iCount = 1 Then
+                    spList.Clear()
+                    spList.Add(New SmartParam("@user_id", msGSMNGUserID, ParameterDirection.Input))
+                    spList.Add(New SmartParam("@practice_id", msGSMPracticeID, ParameterDirection.Input))
+                    spList.Add(New SmartParam("@enterprise_id", msGSMEnterpriseID, ParameterDirection.Input))
+                    sSQL = sSQL.Clear
+                    sSQL.Append("SELECT sg.enterprise_id, sg.practice_id ")
+                    sSQL.Append("FROM security_groups sg join user_group_xref ugx on sg.group_id = ugx.group_id ")
+                    sSQL.Append("where ugx.user_id = @user_id and sg.enterprise_id  = @enterprise_id and sg.practice_id = @practice_id")
+                    If DirectCast(hDBClient.ExecuteSmartValue(sSQL.ToString, spList.ToArray), Core.NGValue).IsNullOrEmpty Then
+                        msErrorMsg = "." & vbCrLf & "User is not authorized in the practice where the patient's chart exists.  Please grant user access to proper practice(s)."
+                        Return False
+                    End If
+                    Return True
+                End If
             End If
 
             If msNGPersonID <> Nothing Then
