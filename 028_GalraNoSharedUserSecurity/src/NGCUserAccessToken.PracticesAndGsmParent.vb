@@ -210,7 +210,7 @@ Partial Public Class NGCUserAccessToken
                             sSQL.Append("JOIN user_group_xref ugx ON sg.group_id = ugx.group_id ")
                             sSQL.Append("WHERE ugx.user_id = @user_id ")
 
-                            Using rdrServers_second As New SmartDataReader(sSQL.ToString, hDBClient, spList.ToArray)
+                            Using hDBClientSecond = UserSecurityDBClient.GetDatabaseClient(), rdrServers_second As New SmartDataReader(sSQL.ToString, hDBClientSecond, spList.ToArray)
                                 Do While rdrServers_second.Read
                                     iCount = iCount + 1
                                     If Not String.IsNullOrEmpty(sEnterpriseID) Then
