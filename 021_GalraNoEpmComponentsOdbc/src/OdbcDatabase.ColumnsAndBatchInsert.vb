@@ -417,11 +417,7 @@ ErrorHandler:
                         Select Case Val(String_parse(sBatchInsertFormats, ",", iColCount, iColCount)) Mod 100
                             Case 0
                                 sInsertColumns = sInsertColumns & String_parse(sBatchInsertColumns, ",", iColCount, iColCount) & ","
-                                If Val(String_parse(sBatchInsertFormats, ",", iColCount, iColCount)) \ 100 = 1 Then
-                                    sInsertValues = sInsertValues & "'" & RTrim(DBCheckSingleQuotes(String_parse(sOneLine, sDelimiter, iColCount, iColCount))) & "',"
-                                Else
-                                    sInsertValues = sInsertValues & "'" & RTrim(DBCheckSingleQuotes(String_parse(sOneLine, sDelimiter, iColCount, iColCount))) & "',"
-                                End If
+                                sInsertValues = sInsertValues & "'" & RTrim(DBCheckSingleQuotes(String_parse(sOneLine, sDelimiter, iColCount, iColCount))) & "',"
                             Case 1
                                 sInsertColumns = sInsertColumns & String_parse(sBatchInsertColumns, ",", iColCount, iColCount) & ","
                                 sInsertColumnValue = String_parse(sOneLine, sDelimiter, iColCount, iColCount)

@@ -488,11 +488,7 @@ Partial Public Class OdbcDatabaseApi
 									sColumns = sColumns & String_parse(sBatchInsertColumns, ",", iLoopColumns, iLoopColumns) & ","
 
 									'TTP 52625
-									If CDbl(String_parse(sBatchInsertFormats, ",", iLoopColumns, iLoopColumns)) \ 100 = 1 Then
-										sData = sData & "'" & RTrim(DBCheckSingleQuotes(String_parse(sBuffer, sDelimiter, iLoopColumns, iLoopColumns))) & "',"
-									Else
-										sData = sData & "'" & RTrim(DBCheckSingleQuotes(String_parse(sBuffer, sDelimiter, iLoopColumns, iLoopColumns))) & "',"
-									End If
+									sData = sData & "'" & RTrim(DBCheckSingleQuotes(String_parse(sBuffer, sDelimiter, iLoopColumns, iLoopColumns))) & "',"
 								Case 1
 									sColumns = sColumns & String_parse(sBatchInsertColumns, ",", iLoopColumns, iLoopColumns) & ","
 
