@@ -1145,6 +1145,10 @@ namespace GalraNo.AuditReportTool.Report
 
             var myExcelObj = new Microsoft.Office.Interop.Excel.Application();
             version = myExcelObj.Version;
+            // This second Excel is only asked its version: it is quit and released at once, as the
+            // export's own Excel is in its finally block.
+            myExcelObj.Quit();
+            Marshal.ReleaseComObject(myExcelObj);
 
             decimal number;
             if (decimal.TryParse(version, out number) && number > 11)
