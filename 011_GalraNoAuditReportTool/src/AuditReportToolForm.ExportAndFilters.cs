@@ -678,7 +678,7 @@ namespace GalraNo.AuditReportTool
                 foreach (TreeNode category in treeViewActions.Nodes)
                 {
                     if (category.Checked && category.Text != null)
-                        selectedCategories.Add(category.Text);
+                        selectedCategories.Add(Enum.Parse(typeof(AuditCategory), category.Text));
                 }
 
                 if (selectedCategories.Count == 0)

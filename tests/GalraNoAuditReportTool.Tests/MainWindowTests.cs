@@ -36,6 +36,7 @@ namespace GalraNoAuditReportTool.Tests
                 var tree = Field<TreeView>(form, "treeViewActions");
                 Field<Button>(form, "btnSelectAllNodes").PerformClick();
                 Assert.True(tree.Nodes.Count > 0 && tree.Nodes.Cast<TreeNode>().All(n => n.Checked));
+                Assert.Contains(AuditCategory.System, form.FilterCategories);
 
                 form.SearchButton.PerformClick();
                 Assert.True(PumpUntil(() => Field<object>(form, "_results") != null));
