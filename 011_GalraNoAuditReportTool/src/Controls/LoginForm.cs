@@ -708,17 +708,25 @@ namespace GalraNo.AuditReportTool.Controls
                 // is shown.
                 if (await AuditServiceHelper.Instance.SetEnterpriseAndPractice(this.SelectedEnterpriseId, this.SelectedPracticeId))
                 {
-                    // CASAuthentication is async void, so this handler does not wait for the token
-                    // and does not receive the exceptions it rethrows. LoginSuccessful is set and
-                    // the form hidden while the token request may still be running.
-                    CASAuthentication();
+                    // LoginSuccessful is set and the form hidden only once the token request has
+                    // ended; an exception that CASAuthentication rethrows fails the login with a
+                    // message and the form stays open.
+                    try
+                    {
+                        await CASAuthentication();
+                    }
+                    catch (Exception ex)
+                    {
+                        MessageBox.Show(ex.Message, "Login Failed..", MessageBoxButtons.OK);
+                        return;
+                    }
                     this.LoginSuccessful = true;
                     this.Hide();  // Hide the login form to run the main form                    
                 }
             }
         }
 
-        private async void CASAuthentication()
+        private async Task CASAuthentication()
         {
             try
             {
