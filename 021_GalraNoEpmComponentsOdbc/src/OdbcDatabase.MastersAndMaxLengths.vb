@@ -24,8 +24,9 @@ Partial Public Class OdbcDatabase
 
       Select Case sTableType
          Case "INIT_CT"
-            ' Resets only when the server or database differs from the one the shared caches were
-            ' built for.
+            ' Resets only when the server or database differs from the one the shared code tables
+            ' were built for. Master lists keep their own record, so INIT_ML after INIT_CT still
+            ' sees the switch.
             If Not (gsServer.Equals(msDBServer) AndAlso gsDBName.Equals(msDBName)) Then
                ' A sentinel that forces a mismatch on the next timestamp check. The zero timer
                ' also lets that check pass the throttle.
@@ -35,11 +36,11 @@ Partial Public Class OdbcDatabase
                gsDBName = msDBName
             End If
          Case "INIT_ML"
-            If Not (gsServer.Equals(msDBServer) AndAlso gsDBName.Equals(msDBName)) Then
+            If Not (gsMLServer.Equals(msDBServer) AndAlso gsMLDBName.Equals(msDBName)) Then
                msSaveTSML = TIMESTAMP_INIT
                mlMLTimer = 0
-               gsServer = msDBServer
-               gsDBName = msDBName
+               gsMLServer = msDBServer
+               gsMLDBName = msDBName
             End If
          Case "CT"
             ' Timer counts seconds since midnight. Code tables are checked at most every 120

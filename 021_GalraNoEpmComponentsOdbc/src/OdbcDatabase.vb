@@ -107,6 +107,8 @@ Partial Public Class OdbcDatabase
 
     Private Shared gsServer As String = String.Empty
     Private Shared gsDBName As String = String.Empty
+    Private Shared gsMLServer As String = String.Empty
+    Private Shared gsMLDBName As String = String.Empty
 
 
     Dim CloseOnDisconnect As Boolean = False

@@ -85,6 +85,27 @@ Public Class DatabaseStartTests
         Assert.Contains("DELETE FROM images WHERE image_id = 'IMG1'", moServer.Batches)
     End Sub
 
+    ' After a switch to another server, the start's INIT_CT and then INIT_ML each reset their cache, so
+    ' the master lists are read from the new server at once, not up to 30 seconds after the last read
+    ' of the old one.
+    <Fact>
+    Public Sub MasterListsAreReadAtOnceFromTheServerSwitchedTo()
+        Assert.Equal(-1S, moDB.DBInitDSN(moServer.Server, "sa", "pw"))
+        moDB.DBRefreshMasters("INIT_CT")
+        moDB.DBRefreshMasters("INIT_ML")
+        moDB.DBRefreshMasters("ML")
+
+        Using oServer As New TdsResponder() With {.Name = "OTHER"}
+            Dim oOther As New NGEPMCDB()
+            oOther.MMMisc = New MITAREXMisc() With {.IniFileName = msIni, .SuppressMessageBox = True}
+            Assert.Equal(-1S, oOther.DBInitDSN(oServer.Server, "sa", "pw"))
+            oOther.DBRefreshMasters("INIT_CT")
+            oOther.DBRefreshMasters("INIT_ML")
+            oOther.DBRefreshMasters("ML")
+            Assert.Contains(oServer.Batches, Function(sBatch) sBatch.Contains("mstr_lists"))
+        End Using
+    End Sub
+
     ' The members DBLoadMulti calls on a list box.
     Public Class ListBox
         Public ReadOnly Items As New List(Of String)

@@ -6,13 +6,17 @@ Imports System.Text
 Imports System.Threading
 
 ' Plays SQL Server's part on 127.0.0.1 for the SqlClient connection 021 opens (TDS 7.4, no TLS, any SQL
-' login): the server-name query gets one row, GETDATE() one row with the next of Times, a transaction
-' request its answer, a batch that holds a text of Empty one column and no row, and every other statement
-' the error of a missing table, as a core database that holds none of the start's tables answers.
+' login): the server-name query gets one row with Name, GETDATE() one row with the next of Times, a
+' transaction request its answer, a batch that holds a text of Empty one column and no row, and every
+' other statement the error of a missing table, as a core database that holds none of the start's tables
+' answers.
 Friend NotInheritable Class TdsResponder
     Implements IDisposable
 
     Private ReadOnly moListener As New TcpListener(IPAddress.Loopback, 0)
+
+    ''' <summary>The server name @@SERVERNAME answers.</summary>
+    Public Name As String = "STANDIN"
 
     ''' <summary>The server times GETDATE() answers in turn, as "yyyy/MM/dd HH:mm:ss.fff".</summary>
     Public ReadOnly Times As New ConcurrentQueue(Of String)
@@ -75,7 +79,7 @@ Friend NotInheritable Class TdsResponder
                         Case 1 ' SQL batch
                             Dim sBatch As String = Encoding.Unicode.GetString(abMessage, iHeaders, abMessage.Length - iHeaders)
                             Batches.Enqueue(sBatch)
-                            Dim sValue As String = If(sBatch.Contains("@@SERVERNAME"), "STANDIN", Nothing)
+                            Dim sValue As String = If(sBatch.Contains("@@SERVERNAME"), Name, Nothing)
                             If sBatch.Contains("GETDATE()") Then Times.TryDequeue(sValue)
                             If sValue IsNot Nothing Then
                                 ' One nvarchar column without a name, one row.
