@@ -1,6 +1,7 @@
 Imports GalraNo.Epm.Components.Misc
 Imports GalraNo.Epm.Components.Odbc
 Imports System.Collections.Generic
+Imports System.Threading.Tasks
 
 ' The database start against TdsResponder on 127.0.0.1, with the INI the start reads: it names the error
 ' log and the data source (the server itself, with its login). The INI sits in the application folder,
@@ -104,6 +105,18 @@ Public Class DatabaseStartTests
             oOther.DBRefreshMasters("ML")
             Assert.Contains(oServer.Batches, Function(sBatch) sBatch.Contains("mstr_lists"))
         End Using
+    End Sub
+
+    ' A procedure the server does not know leaves the database free for the next caller, on any thread.
+    <Fact>
+    Public Sub UnknownProcedureReleasesTheDatabase()
+        Assert.Equal(-1S, moDB.DBInitDSN(moServer.Server, "sa", "pw"))
+        Assert.Throws(Of InvalidOperationException)(Function() moDB.DBLoadProcedureParms("ng_missing"))
+
+        Dim cDelete As New MITAREXTransType() With {.Trans = "DELETE", .Table = "notes", .GenSQL = 1}
+        Dim oOther As Task(Of Short) = Task.Run(Function() moDB.DBTransSingle(Nothing, cDelete))
+        Assert.True(oOther.Wait(5000))
+        Assert.Equal(-1S, oOther.Result)
     End Sub
 
     ' The members DBLoadMulti calls on a list box.
