@@ -108,6 +108,7 @@ Partial Public Class MITAREXComboEx
                             'it is not removed twice
                             aryDropDownData.Remove(i)
                             bRemove = True
+                            Exit For
                         End If
                     Else
 

@@ -110,4 +110,26 @@ Public Class ComboExTests
             Assert.True(cbo.ListItems.Item(1).Selected)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub LeavingAGrandeListDropsTheUncheckedEntryFromTheText()
+        Using frm As New Form(), cbo As New MITAREXComboEx()
+            frm.Controls.Add(cbo)
+            cbo.MultiSelect = True
+            cbo.GrandeItemList = True
+            For Each s In {"Alpha", "Beta", "Gamma"}
+                cbo.AddItem(s)
+            Next
+            ' The user has just unchecked Alpha, the first of three entries in the text.
+            Dim combo = CType(GetType(MITAREXComboEx).GetProperty("mcbo", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(cbo), Infragistics.Win.UltraWinGrid.UltraCombo)
+            combo.EventManager.AllEventsEnabled = False
+            combo.Text = "Alpha;Beta;Gamma"
+            combo.ActiveRow = combo.Rows(0)
+            combo.EventManager.AllEventsEnabled = True
+
+            GetType(MITAREXComboEx).GetMethod("MITAREXComboEx_Leave", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(cbo, {combo, EventArgs.Empty})
+
+            Assert.Equal("Beta;Gamma", combo.Text)
+        End Using
+    End Sub
 End Class
