@@ -483,7 +483,7 @@ Partial Public Class MITAREXComboEx
                                 If mcbo.Text.Length > 0 Then
                                     mcbo.Text += Me.msSeparator
                                 End If
-                                tmp.Add(mgrid.ActiveRow.Cells("Text").Text, tmp.Count)
+                                tmp.Add(mgrid.ActiveRow.Cells("Text").Text)
                             End If
                         End If
 
@@ -546,7 +546,7 @@ Partial Public Class MITAREXComboEx
 
                                     'if selected data is not duplicate in "tmp", add selection to tmp
                                     If Not bPreventDuplicates Then
-                                        tmp.Add(childRow.Cells("Text").Text, tmp.Count)
+                                        tmp.Add(childRow.Cells("Text").Text)
                                     End If
 
                                 End If

@@ -132,4 +132,48 @@ Public Class ComboExTests
             Assert.Equal("Beta;Gamma", combo.Text)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ACheckedEntryIsAddedToAGrandeListText()
+        Dim gridOf = Function(c As MITAREXComboEx) CType(GetType(MITAREXComboEx).GetProperty("mgrid", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(c), Infragistics.Win.UltraWinGrid.UltraGrid)
+        Dim comboOf = Function(c As MITAREXComboEx) CType(GetType(MITAREXComboEx).GetProperty("mcbo", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(c), Infragistics.Win.UltraWinGrid.UltraCombo)
+        Dim process = GetType(MITAREXComboEx).GetMethod("ProcessActiveSelected", BindingFlags.Instance Or BindingFlags.NonPublic)
+
+        ' Gamma is checked while the text holds an empty segment.
+        Using cbo As New MITAREXComboEx()
+            cbo.MultiSelect = True
+            For Each s In {"Alpha", "Beta", "Gamma"}
+                cbo.AddItem(s)
+            Next
+            Dim grid = gridOf(cbo)
+            grid.EventManager.AllEventsEnabled = False
+            comboOf(cbo).Text = "Alpha;;Beta"
+            grid.Rows(2).Cells("CheckBox").Value = True
+            grid.ActiveRow = grid.Rows(2)
+            grid.EventManager.AllEventsEnabled = True
+
+            process.Invoke(cbo, Nothing)
+
+            Assert.Equal("Alpha;Beta;Gamma", comboOf(cbo).Text)
+        End Using
+
+        ' Under the active parent, Child1 is unchecked and Child2 is checked.
+        Using cbo As New MITAREXComboEx()
+            cbo.MultiSelect = True
+            cbo.ListItems.Add(, , "Other")
+            cbo.ListItems.Add(, , "Parent")
+            cbo.ListItems.Add(, , "Child1", , , 1)
+            cbo.ListItems.Add(, , "Child2", , , 1)
+            Dim grid = gridOf(cbo)
+            grid.EventManager.AllEventsEnabled = False
+            comboOf(cbo).Text = "Child1;Other"
+            grid.Rows(1).ChildBands(0).Rows(1).Cells("CheckBox").Value = True
+            grid.ActiveRow = grid.Rows(1)
+            grid.EventManager.AllEventsEnabled = True
+
+            process.Invoke(cbo, Nothing)
+
+            Assert.Equal("Other;Child2", comboOf(cbo).Text)
+        End Using
+    End Sub
 End Class
