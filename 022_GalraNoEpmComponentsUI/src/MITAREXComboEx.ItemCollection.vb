@@ -238,11 +238,11 @@ Partial Public Class MITAREXComboEx
                 Dim oRow As UltraGridRow = Nothing
 
                 If (Index > -1) Then
-                    ' An inserted row is found by its key; an appended row is found by its
-                    ' position.
+                    ' An inserted row is found by its key Index; an appended row by its key,
+                    ' the raised count.
                     oRow = mcbo.GetRowByKey(Index.ToString, mcbo.mgrid.DisplayLayout)
                 Else
-                    oRow = mcbo.mgrid.DisplayLayout.Rows.Item(miTotalCount)
+                    oRow = mcbo.GetRowByKey(miTotalCount.ToString, mcbo.mgrid.DisplayLayout)
                 End If
                 If (Not oRow Is Nothing) Then
                     oRow.Appearance.Image = img

@@ -176,4 +176,18 @@ Public Class ComboExTests
             Assert.Equal("Other;Child2", comboOf(cbo).Text)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AnAppendedItemsImageGoesOnItsOwnRow()
+        Using cbo As New MITAREXComboEx(), pic As New Bitmap(4, 4)
+            cbo.Images.Add(, "pic", pic)
+            cbo.ListItems.Add(, , "Parent")
+            cbo.ListItems.Add(, , "Child", , , 1)
+            cbo.ListItems.Add(, , "Appended", "pic")
+
+            Dim grid = CType(GetType(MITAREXComboEx).GetProperty("mgrid", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(cbo), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Assert.Equal({"Parent", "Appended"}, grid.Rows.Select(Function(r) r.Cells("Text").Text))
+            Assert.Equal({False, True}, grid.Rows.Select(Function(r) r.Appearance.Image Is pic))
+        End Using
+    End Sub
 End Class
