@@ -322,7 +322,6 @@ Public Class MITAREXControlArray(Of T)
         ' Control handlers and stop the later type tests.
         If TypeOf oItemToAdd Is ComboBox Then
             Dim cmbCtl As ComboBox = DirectCast(objOject, ComboBox)
-            AddHandler cmbCtl.Click, AddressOf Me.OnClickEvent
             AddHandler cmbCtl.KeyDown, AddressOf Me.OnKeyDown
             AddHandler cmbCtl.DropDown, AddressOf Me.OnDropDown
             AddHandler cmbCtl.TextChanged, AddressOf Me.OnChange
