@@ -190,4 +190,33 @@ Public Class ComboExTests
             Assert.Equal({False, True}, grid.Rows.Select(Function(r) r.Appearance.Image Is pic))
         End Using
     End Sub
+
+    <Fact>
+    Public Sub AnInsertedItemsImageGoesOnItsOwnRow()
+        Using cbo As New MITAREXComboEx(), pic As New Bitmap(4, 4)
+            cbo.Images.Add(, "pic", pic)
+            For Each s In {"Alpha", "Beta", "Gamma"}
+                cbo.AddItem(s)
+            Next
+            cbo.ListItems.Add(0, , "Inserted", "pic")
+
+            Dim grid = CType(GetType(MITAREXComboEx).GetProperty("mgrid", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(cbo), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Assert.Equal({"Inserted", "Alpha", "Beta", "Gamma"}, grid.Rows.Select(Function(r) r.Cells("Text").Text))
+            Assert.Equal({True, False, False, False}, grid.Rows.Select(Function(r) r.Appearance.Image Is pic))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ImagesAreCountedAndClearedAway()
+        Using cbo As New MITAREXComboEx(), pic As New Bitmap(4, 4)
+            cbo.Images.Add(, "one", pic)
+            cbo.Images.Add(, "two", pic)
+            Assert.Equal(2, cbo.Images.Count)
+
+            cbo.Images.Clear()
+
+            Assert.Equal(0, cbo.Images.Count)
+            Assert.Null(cbo.Images.Item("one"))
+        End Using
+    End Sub
 End Class
