@@ -7,7 +7,8 @@ Partial Public Class NGCUserAccessToken
     ''' <summary>
     ''' Resolves the enterprise and practice from the encounter first, then the patient, then the
     ''' user's security groups. It returns False only when the user lacks access to the encounter's
-    ''' practice or the patient's single practice, or cancels the selection.
+    ''' practice, the patient's single practice or the given practice that holds the patient's
+    ''' chart, or cancels the selection.
     ''' </summary>
     Public Function GetPracticeList(Optional sEnterpriseIDIn As String = Nothing, Optional sPracticeIDIn As String = Nothing, Optional iUserID As Integer = Nothing) As Boolean
         Dim sSQL As New Text.StringBuilder
@@ -72,9 +73,10 @@ Partial Public Class NGCUserAccessToken
 
             If msNGPersonID <> Nothing Then
                 If msNGPersonID.Length = 36 Then
-                    ' With both IDs supplied, this only confirms that the patient has a chart in
-                    ' that practice. A count of zero falls through to the security group lookup
-                    ' below instead of failing.
+                    ' With both IDs supplied, a chart of the patient in that practice makes them the
+                    ' stored IDs, and the practice must be in one of the user's security groups as
+                    ' the patient's single practice must. A count of zero falls through to the
+                    ' security group lookup below instead of failing.
                     If sEnterpriseIDIn.Length = 36 AndAlso sPracticeIDIn.Length = 36 Then 'user passes in specific enterprise ID and practice ID
                         iCount = 0
                         spList.Clear()
@@ -88,6 +90,21 @@ Partial Public Class NGCUserAccessToken
 
                         Dim iReturnCount As Integer = CType(hDBClient.ExecuteSmartValue(sSQL.ToString, spList.ToArray), Core.NGValue).GetInt32Safe
                         If iReturnCount > 0 Then
+                            msGSMEnterpriseID = sEnterpriseIDIn
+                            msGSMPracticeID = sPracticeIDIn
+
+                            spList.Clear()
+                            spList.Add(New SmartParam("@user_id", msGSMNGUserID, ParameterDirection.Input))
+                            spList.Add(New SmartParam("@practice_id", msGSMPracticeID, ParameterDirection.Input))
+                            spList.Add(New SmartParam("@enterprise_id", msGSMEnterpriseID, ParameterDirection.Input))
+                            sSQL = sSQL.Clear
+                            sSQL.Append("SELECT sg.enterprise_id, sg.practice_id ")
+                            sSQL.Append("FROM security_groups sg join user_group_xref ugx on sg.group_id = ugx.group_id ")
+                            sSQL.Append("where ugx.user_id = @user_id and sg.enterprise_id  = @enterprise_id and sg.practice_id = @practice_id")
+                            If DirectCast(hDBClient.ExecuteSmartValue(sSQL.ToString, spList.ToArray), Core.NGValue).IsNullOrEmpty Then
+                                msErrorMsg = "." & vbCrLf & "User is not authorized in the practice where the patient's chart exists.  Please grant user access to proper practice(s)."
+                                Return False
+                            End If
                             Return True
                         End If
                     Else

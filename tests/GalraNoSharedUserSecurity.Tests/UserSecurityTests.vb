@@ -87,6 +87,29 @@ Public Class UserSecurityTests
     End Sub
 
     <Theory>
+    <InlineData(True)>
+    <InlineData(False)>
+    Public Sub PracticeListTakesThePracticeGivenForThePatientsChartOnlyWhereTheUserHasAGroupThere(ByVal bInGroup As Boolean)
+        Dim sEnterpriseID As String = Guid.NewGuid().ToString()
+        Dim sPracticeID As String = Guid.NewGuid().ToString()
+        Using oServer As New TdsResponder()
+            oServer.Values("FROM patient WHERE") = "1"
+            If bInGroup Then oServer.Values("FROM security_groups sg join user_group_xref") = sEnterpriseID
+            UserSecurityDBClient.ConnectionString = oServer.ConnectionString
+            Try
+                Dim oToken As New NGCUserAccessToken() With {.GSMNGPersonID = Guid.NewGuid().ToString()}
+                GetType(NGCUserAccessToken).GetField("msGSMNGUserID", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(oToken, "42")
+
+                Assert.Equal(bInGroup, oToken.GetPracticeList(sEnterpriseID, sPracticeID, 42))
+                Assert.Equal(sEnterpriseID, oToken.GSMEnterpriseID)
+                Assert.Equal(sPracticeID, oToken.GSMPracticeID)
+            Finally
+                UserSecurityDBClient.ConnectionString = Nothing
+            End Try
+        End Using
+    End Sub
+
+    <Theory>
     <InlineData("http://sso.example/GatewaySSO.svc")>
     <InlineData("https://sso.example/GatewaySSO.svc")>
     Public Sub TheSsoClientBindsTheSchemeOfTheStoredAddress(ByVal sUrl As String)
