@@ -21,8 +21,7 @@ Partial Public Class NGCUserAccessToken
         Try
 
             ' A user id that is not numeric throws here. Like any other failure in this
-            ' method, it is caught below and only shown in a message box, so
-            ' moLocationOverrides may be left unset.
+            ' method, it is shown in a message box below and thrown on to the caller.
             params.Add(New SmartParam("@user_id", Convert.ToInt32(msUserID), ParameterDirection.Input))
             params.Add(New SmartParam("@practice_id", msPracticeID, ParameterDirection.Input))
 
@@ -149,9 +148,9 @@ Partial Public Class NGCUserAccessToken
             moLocationOverrides.AllPreferredLocations = allPrefLocs
 
         Catch ex As Exception
-            ' Errors are not rethrown. Callers continue with whatever overrides were assigned
-            ' before the failure.
+            ' The error is rethrown, so no caller goes on with overrides left unset or partial.
             MessageBox.Show(ex.Message)
+            Throw
         End Try
 
     End Sub

@@ -2,6 +2,7 @@ Imports System.Reflection
 Imports System.Security.Cryptography
 Imports System.Text
 Imports GalraNo.Core.Logging
+Imports GalraNo.Data
 Imports GalraNo.Shared.PermissionSets
 Imports GalraNo.Shared.UserSecurity
 
@@ -107,6 +108,26 @@ Public Class UserSecurityTests
                 UserSecurityDBClient.ConnectionString = Nothing
             End Try
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub LocationOverridesThatCannotBeReadFailTheLoad()
+        UserSecurityDBClient.ConnectionString = "Data Source=127.0.0.1,1;Initial Catalog=NGProd;Connect Timeout=1"
+        Try
+            Dim oToken As New NGCUserAccessToken() With {.UserID = "42"}
+            Using oTimer As New Timer() With {.Interval = 100}
+                AddHandler oTimer.Tick, Sub()
+                                            For Each f As Form In Application.OpenForms
+                                                f.Close()
+                                                Exit For
+                                            Next
+                                        End Sub
+                oTimer.Start()
+                Assert.IsType(Of SmartDBException)(Record.Exception(Sub() oToken.LoadLocationOverrides()))
+            End Using
+        Finally
+            UserSecurityDBClient.ConnectionString = Nothing
+        End Try
     End Sub
 
     <Theory>
