@@ -118,6 +118,10 @@ Module modUtilityModule
         oMisc.EnterpriseID = sEnterpriseID
         oMisc.PracticeID = sPracticeID
 
+        ' Without a token the event is written for no user, through the database settings that
+        ' every token passes to UserSecurityDBClient.
+        If oUserAccessToken Is Nothing Then oUserAccessToken = New NGCUserAccessToken With {.DBConnectionString = UserSecurityDBClient.ConnectionString, .DSN = UserSecurityDBClient.DbDsn, .DBUser = UserSecurityDBClient.DbUser, .DBPwd = UserSecurityDBClient.DbPwd}
+
         If oUserAccessToken.UserID = Nothing Then
             If sPostMod = Nothing Then
                 sUserFullName = GetUserLastNameFirstName(sPreMod, "GET_USERNAME_FROM_PIN")

@@ -3,6 +3,8 @@ Imports System.Security.Cryptography
 Imports System.Text
 Imports GalraNo.Core.Logging
 Imports GalraNo.Data
+Imports GalraNo.Epm.Components.Odbc
+Imports GalraNo.Epm.Components.SignificantEvents
 Imports GalraNo.Shared.PermissionSets
 Imports GalraNo.Shared.UserSecurity
 
@@ -153,6 +155,23 @@ Public Class UserSecurityTests
             modUtilityModule.LoginLogPath = String.Empty
             Directory.Delete(sDir, True)
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub ASignificantEventLoggedWithoutATokenIsWritten()
+        Using oServer As New TdsResponder()
+            UserSecurityDBClient.ConnectionString = oServer.ConnectionString
+            AppDomain.CurrentDomain.SetData("gcODBC", New NGEPMCDB())
+            Try
+                modUtilityModule.LogSigEvents(EventIDConstants.ConcurrentLogonError, "1234", Nothing, "0001", "00001")
+
+                Assert.Contains(oServer.Statements, Function(sStatement) sStatement.StartsWith("INSERT INTO sig_events "))
+            Finally
+                AppDomain.CurrentDomain.SetData("gcODBC", Nothing)
+                AppDomain.CurrentDomain.SetData("gcMisc", Nothing)
+                UserSecurityDBClient.ConnectionString = Nothing
+            End Try
+        End Using
     End Sub
 
     <Fact>
