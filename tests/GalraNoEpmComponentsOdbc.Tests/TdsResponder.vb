@@ -5,9 +5,10 @@ Imports System.Net.Sockets
 Imports System.Text
 Imports System.Threading
 
-' Plays SQL Server's part on 127.0.0.1 for the SqlClient connection 021 opens (TDS 7.4, no TLS, any SQL
-' login): the server-name query gets one row with Name, GETDATE() one row with the next of Times, a
-' transaction request its answer, a batch that holds a text of Empty one column and no row, and every
+' Plays SQL Server's part on 127.0.0.1 for the SqlClient connections 021 and 028 open (TDS 7.4, no TLS,
+' any SQL login): the server-name query gets one row with Name, GETDATE() one row with the next of Times,
+' a statement (a batch or an sp_executesql call) that holds a text of Values one row with its value, a
+' transaction request its answer, a statement that holds a text of Empty one column and no row, and every
 ' other statement the error of a missing table, as a core database that holds none of the start's tables
 ' answers.
 Friend NotInheritable Class TdsResponder
@@ -21,10 +22,13 @@ Friend NotInheritable Class TdsResponder
     ''' <summary>The server times GETDATE() answers in turn, as "yyyy/MM/dd HH:mm:ss.fff".</summary>
     Public ReadOnly Times As New ConcurrentQueue(Of String)
 
-    ''' <summary>Text that makes a batch that holds it a select of one column and no row.</summary>
+    ''' <summary>Text that makes a statement that holds it a select of one row with the value.</summary>
+    Public ReadOnly Values As New ConcurrentDictionary(Of String, String)
+
+    ''' <summary>Text that makes a statement that holds it a select of one column and no row.</summary>
     Public ReadOnly Empty As New ConcurrentBag(Of String)
 
-    ''' <summary>The text of every SQL batch sent, in order.</summary>
+    ''' <summary>The text of every statement sent, in order.</summary>
     Public ReadOnly Batches As New ConcurrentQueue(Of String)
 
     Public Sub New()
@@ -63,7 +67,8 @@ Friend NotInheritable Class TdsResponder
                 While abMessage IsNot Nothing
                     Dim oReply As New MemoryStream()
                     Dim iHeaders As Integer = If(abMessage.Length >= 4, BitConverter.ToInt32(abMessage, 0), 0)
-                    Select Case bType
+                    ' A remote procedure call other than sp_executesql (0xFFFF, procedure 10) is answered as done.
+                    Select Case If(bType = 3 AndAlso BitConverter.ToUInt32(abMessage, iHeaders) <> &HAFFFF, CByte(0), bType)
                         Case &H12 ' pre-login: version 15.0.2000, encryption not supported
                             oReply.Write(New Byte() {0, 0, 21, 0, 6, 1, 0, 27, 0, 1, 2, 0, 28, 0, 1, 4, 0, 29, 0, 1, &HFF, 15, 0, 7, &HD0, 0, 0, 2, 0, 0}, 0, 30)
                         Case &H10 ' login: database, collation and packet size, then the acknowledgement
@@ -76,10 +81,11 @@ Friend NotInheritable Class TdsResponder
                             Dim iRequest As Integer = BitConverter.ToUInt16(abMessage, iHeaders)
                             Token(oReply, &HE3, If(iRequest = 5, New Byte() {8, 8, 1, 0, 0, 0, 0, 0, 0, 0, 0}, New Byte() {CByte(If(iRequest = 7, 9, 10)), 0, 8, 1, 0, 0, 0, 0, 0, 0, 0}))
                             Done(oReply, 0, 0)
-                        Case 1 ' SQL batch
-                            Dim sBatch As String = Encoding.Unicode.GetString(abMessage, iHeaders, abMessage.Length - iHeaders)
+                        Case 1, 3 ' SQL batch, or sp_executesql with the statement its first parameter
+                            Dim sBatch As String = If(bType = 1, Encoding.Unicode.GetString(abMessage, iHeaders, abMessage.Length - iHeaders), RpcStatement(abMessage, iHeaders))
                             Batches.Enqueue(sBatch)
-                            Dim sValue As String = If(sBatch.Contains("@@SERVERNAME"), Name, Nothing)
+                            Dim sKey As String = Values.Keys.FirstOrDefault(Function(sText) sBatch.Contains(sText))
+                            Dim sValue As String = If(sBatch.Contains("@@SERVERNAME"), Name, If(sKey Is Nothing, Nothing, Values(sKey)))
                             If sBatch.Contains("GETDATE()") Then Times.TryDequeue(sValue)
                             If sValue IsNot Nothing Then
                                 ' One nvarchar column without a name, one row.
@@ -121,6 +127,14 @@ Friend NotInheritable Class TdsResponder
             oBody.Write(abPart, 0, abPart.Length)
             If (abHeader(1) And 1) <> 0 Then Return oBody.ToArray()
         Loop
+    End Function
+
+    ' The procedure (0xFFFF and its number) and the option flags, then the first parameter: its name, status
+    ' and nvarchar type (maximum length, collation), then its text.
+    Private Shared Function RpcStatement(ByVal abMessage As Byte(), ByVal iOffset As Integer) As String
+        iOffset += 4 + 2
+        iOffset += 1 + 2 * abMessage(iOffset) + 1 + 8
+        Return Encoding.Unicode.GetString(abMessage, iOffset + 2, BitConverter.ToUInt16(abMessage, iOffset))
     End Function
 
     Private Shared Function ReadN(ByVal oStream As Stream, ByVal iCount As Integer) As Byte()

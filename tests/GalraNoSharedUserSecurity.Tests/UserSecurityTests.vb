@@ -97,8 +97,8 @@ Public Class UserSecurityTests
         Dim sPracticeID As String = Guid.NewGuid().ToString()
         Using oServer As New TdsResponder()
             oServer.Values("FROM patient WHERE") = "1"
-            If bInGroup Then oServer.Values("FROM security_groups sg join user_group_xref") = sEnterpriseID
-            UserSecurityDBClient.ConnectionString = oServer.ConnectionString
+            oServer.Values("FROM security_groups sg join user_group_xref") = If(bInGroup, sEnterpriseID, "")
+            UserSecurityDBClient.ConnectionString = "Data Source=" & oServer.Server & ";Initial Catalog=NGProd;User ID=sa;Password=pw"
             Try
                 Dim oToken As New NGCUserAccessToken() With {.GSMNGPersonID = Guid.NewGuid().ToString()}
                 GetType(NGCUserAccessToken).GetField("msGSMNGUserID", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(oToken, "42")
@@ -160,12 +160,15 @@ Public Class UserSecurityTests
     <Fact>
     Public Sub ASignificantEventLoggedWithoutATokenIsWritten()
         Using oServer As New TdsResponder()
-            UserSecurityDBClient.ConnectionString = oServer.ConnectionString
+            oServer.Values("FROM user_mstr where pin_id") = "Lee, Ann"
+            oServer.Values("FROM sig_events_mstr") = "1"
+            oServer.Empty.Add("INSERT INTO sig_events ")
+            UserSecurityDBClient.ConnectionString = "Data Source=" & oServer.Server & ";Initial Catalog=NGProd;User ID=sa;Password=pw"
             AppDomain.CurrentDomain.SetData("gcODBC", New NGEPMCDB())
             Try
                 modUtilityModule.LogSigEvents(EventIDConstants.ConcurrentLogonError, "1234", Nothing, "0001", "00001")
 
-                Assert.Contains(oServer.Statements, Function(sStatement) sStatement.StartsWith("INSERT INTO sig_events "))
+                Assert.Contains(oServer.Batches, Function(sStatement) sStatement.StartsWith("INSERT INTO sig_events "))
             Finally
                 AppDomain.CurrentDomain.SetData("gcODBC", Nothing)
                 AppDomain.CurrentDomain.SetData("gcMisc", Nothing)
