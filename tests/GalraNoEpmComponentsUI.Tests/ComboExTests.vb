@@ -3,6 +3,15 @@ Imports System.Reflection
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 Public Class ComboExTests
+    ''' <summary>The combo's private list grid and the drop-down combo that shows its text.</summary>
+    Private Shared Function GridOf(cbo As MITAREXComboEx) As Infragistics.Win.UltraWinGrid.UltraGrid
+        Return CType(GetType(MITAREXComboEx).GetProperty("mgrid", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(cbo), Infragistics.Win.UltraWinGrid.UltraGrid)
+    End Function
+
+    Private Shared Function ComboOf(cbo As MITAREXComboEx) As Infragistics.Win.UltraWinGrid.UltraCombo
+        Return CType(GetType(MITAREXComboEx).GetProperty("mcbo", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(cbo), Infragistics.Win.UltraWinGrid.UltraCombo)
+    End Function
+
     <Fact>
     Public Sub AddedItemsAreFoundAndSelectedByIndex()
         Using cbo As New MITAREXComboEx()
@@ -99,7 +108,7 @@ Public Class ComboExTests
                 cbo.AddItem(s)
             Next
             ' The list's check box cell is active, as after a click on it.
-            Dim grid = CType(GetType(MITAREXComboEx).GetProperty("mgrid", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(cbo), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim grid = GridOf(cbo)
             grid.EventManager.AllEventsEnabled = False
             grid.ActiveCell = grid.Rows(1).Cells("CheckBox")
             grid.EventManager.AllEventsEnabled = True
@@ -121,7 +130,7 @@ Public Class ComboExTests
                 cbo.AddItem(s)
             Next
             ' The user has just unchecked Alpha, the first of three entries in the text.
-            Dim combo = CType(GetType(MITAREXComboEx).GetProperty("mcbo", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(cbo), Infragistics.Win.UltraWinGrid.UltraCombo)
+            Dim combo = ComboOf(cbo)
             combo.EventManager.AllEventsEnabled = False
             combo.Text = "Alpha;Beta;Gamma"
             combo.ActiveRow = combo.Rows(0)
@@ -135,8 +144,6 @@ Public Class ComboExTests
 
     <Fact>
     Public Sub ACheckedEntryIsAddedToAGrandeListText()
-        Dim gridOf = Function(c As MITAREXComboEx) CType(GetType(MITAREXComboEx).GetProperty("mgrid", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(c), Infragistics.Win.UltraWinGrid.UltraGrid)
-        Dim comboOf = Function(c As MITAREXComboEx) CType(GetType(MITAREXComboEx).GetProperty("mcbo", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(c), Infragistics.Win.UltraWinGrid.UltraCombo)
         Dim process = GetType(MITAREXComboEx).GetMethod("ProcessActiveSelected", BindingFlags.Instance Or BindingFlags.NonPublic)
 
         ' Gamma is checked while the text holds an empty segment.
@@ -145,16 +152,16 @@ Public Class ComboExTests
             For Each s In {"Alpha", "Beta", "Gamma"}
                 cbo.AddItem(s)
             Next
-            Dim grid = gridOf(cbo)
+            Dim grid = GridOf(cbo)
             grid.EventManager.AllEventsEnabled = False
-            comboOf(cbo).Text = "Alpha;;Beta"
+            ComboOf(cbo).Text = "Alpha;;Beta"
             grid.Rows(2).Cells("CheckBox").Value = True
             grid.ActiveRow = grid.Rows(2)
             grid.EventManager.AllEventsEnabled = True
 
             process.Invoke(cbo, Nothing)
 
-            Assert.Equal("Alpha;Beta;Gamma", comboOf(cbo).Text)
+            Assert.Equal("Alpha;Beta;Gamma", ComboOf(cbo).Text)
         End Using
 
         ' Under the active parent, Child1 is unchecked and Child2 is checked.
@@ -164,16 +171,16 @@ Public Class ComboExTests
             cbo.ListItems.Add(, , "Parent")
             cbo.ListItems.Add(, , "Child1", , , 1)
             cbo.ListItems.Add(, , "Child2", , , 1)
-            Dim grid = gridOf(cbo)
+            Dim grid = GridOf(cbo)
             grid.EventManager.AllEventsEnabled = False
-            comboOf(cbo).Text = "Child1;Other"
+            ComboOf(cbo).Text = "Child1;Other"
             grid.Rows(1).ChildBands(0).Rows(1).Cells("CheckBox").Value = True
             grid.ActiveRow = grid.Rows(1)
             grid.EventManager.AllEventsEnabled = True
 
             process.Invoke(cbo, Nothing)
 
-            Assert.Equal("Other;Child2", comboOf(cbo).Text)
+            Assert.Equal("Other;Child2", ComboOf(cbo).Text)
         End Using
     End Sub
 
@@ -185,7 +192,7 @@ Public Class ComboExTests
             cbo.ListItems.Add(, , "Child", , , 1)
             cbo.ListItems.Add(, , "Appended", "pic")
 
-            Dim grid = CType(GetType(MITAREXComboEx).GetProperty("mgrid", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(cbo), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim grid = GridOf(cbo)
             Assert.Equal({"Parent", "Appended"}, grid.Rows.Select(Function(r) r.Cells("Text").Text))
             Assert.Equal({False, True}, grid.Rows.Select(Function(r) r.Appearance.Image Is pic))
         End Using
@@ -200,7 +207,7 @@ Public Class ComboExTests
             Next
             cbo.ListItems.Add(0, , "Inserted", "pic")
 
-            Dim grid = CType(GetType(MITAREXComboEx).GetProperty("mgrid", BindingFlags.Instance Or BindingFlags.NonPublic).GetValue(cbo), Infragistics.Win.UltraWinGrid.UltraGrid)
+            Dim grid = GridOf(cbo)
             Assert.Equal({"Inserted", "Alpha", "Beta", "Gamma"}, grid.Rows.Select(Function(r) r.Cells("Text").Text))
             Assert.Equal({True, False, False, False}, grid.Rows.Select(Function(r) r.Appearance.Image Is pic))
         End Using
