@@ -3,6 +3,8 @@ Imports GalraNo.Epm.Components.Odbc
 Imports System.Collections.Generic
 Imports System.Threading.Tasks
 
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ' The database start against TdsResponder on 127.0.0.1, with the INI the start reads: it names the error
 ' log and the data source (the server itself, with its login). The INI sits in the application folder,
 ' where 021 looks for the Windows folder's INI files off Windows.
