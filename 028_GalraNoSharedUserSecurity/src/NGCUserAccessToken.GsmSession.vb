@@ -301,7 +301,7 @@ ErrorHandler:
         GSMCrypto = True
 
         'Changed 10/17/05 to handle the change of time to minutes
-        mlTimeout = mlTimeout * 60
+        Dim lTimeout As Integer = mlTimeout * 60
 
         lRet = GsmInitializeCryptography(mlSessionHandleCrypto)
         If lRet = 0 Then

@@ -352,10 +352,7 @@ Partial Public Class NGCUserAccessToken
         Dim bResult As Boolean = True
         msErrorMsg = Nothing
 
-        ' The timeout is multiplied in place, so each call scales it again; a configured 20
-        ' minutes becomes 1200 seconds on the first call and 72000 on a second call on the same
-        ' token.
-        mlTimeout = mlTimeout * 60  'convert minutes to seconds
+        Dim lTimeout As Integer = mlTimeout * 60  'convert minutes to seconds
         lReturnCode = 0
 
         ' Modes 0 and 1 open a new parent session: initialize, open the session manager, start the
@@ -388,7 +385,7 @@ Partial Public Class NGCUserAccessToken
             End If
 
             lReturnCode = GsmStartSession(mlSessionHandleParent, "NG", _
-                                                "NG" & sSourceName, Nothing, Nothing, Nothing, mlTimeout, _
+                                                "NG" & sSourceName, Nothing, Nothing, Nothing, lTimeout, _
                                                           msGSMNGUserID, msGSMIDParent, msSessionKey)
             If lReturnCode <> 0 Then
                 GSMErrorMsg = CStr(lReturnCode)

@@ -132,6 +132,34 @@ Public Class UserSecurityTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub CreatingTheChildUrlAgainKeepsTheConfiguredTimeout()
+        Dim sIni As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NGConfig.ini")
+        File.WriteAllText(sIni, "[GSM]" & vbCrLf & "SessionAddress=127.0.0.1:28241" & vbCrLf)
+        Using oServer As New TdsResponder(), oTimer As New Timer() With {.Interval = 100}
+            oServer.Empty.Add("FROM external_system e")
+            oServer.Values("FROM external_user_xref") = "jsmith"
+            UserSecurityDBClient.ConnectionString = "Data Source=" & oServer.Server & ";Initial Catalog=NGProd;User ID=sa;Password=pw"
+            AddHandler oTimer.Tick, Sub()
+                                        For Each f As Form In Application.OpenForms
+                                            f.Close()
+                                            Exit For
+                                        Next
+                                    End Sub
+            oTimer.Start()
+            Try
+                Dim oToken As New NGCUserAccessToken() With {.UserID = "42", .GSMTimeout = 20, .GSMExtSystemSetupIDByVal = Guid.NewGuid().ToString()}
+                ' The session library is not here, so each attempt stops at its first call, after the timeout is taken.
+                Assert.False(oToken.CreateGSMChildURL())
+                Assert.False(oToken.CreateGSMChildURL())
+                Assert.Equal(20, oToken.GSMTimeout)
+            Finally
+                UserSecurityDBClient.ConnectionString = Nothing
+                File.Delete(sIni)
+            End Try
+        End Using
+    End Sub
+
     <Theory>
     <InlineData("http://sso.example/GatewaySSO.svc")>
     <InlineData("https://sso.example/GatewaySSO.svc")>
