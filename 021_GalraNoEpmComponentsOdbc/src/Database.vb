@@ -667,7 +667,7 @@ Public Class Database
     ' ##ModelId=32EDBB7805AB
     ' ##Documentation
     ' DESCRIPTION: DBExecAsync - Execute a SQLMoreResults command to synchronize app with server
-    Public Function DBExecAsync(ByVal sSQL As String, ByVal lRows As Integer, ByVal bInProgress As Boolean) As Short
+    Public Function DBExecAsync(ByVal sSQL As String, ByRef lRows As Integer, ByVal bInProgress As Boolean) As Short
         CheckMisc()
         Return moDB.DBExecAsync(sSQL, lRows, bInProgress)
     End Function

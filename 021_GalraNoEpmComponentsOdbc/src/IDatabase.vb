@@ -34,7 +34,7 @@ Public Interface IDatabase
     Function DBDropTempTable(ByVal sTableName As String) As Short
     Function DBDropTempTableNoExec(ByVal sTableName As String) As String
     Function DBEndTrans(ByVal Hdbc As Integer, ByVal Hstmt As Integer, ByVal sProc As String) As Short
-    Function DBExecAsync(ByVal sSQL As String, ByVal lRows As Integer, ByVal bInProgress As Boolean) As Short
+    Function DBExecAsync(ByVal sSQL As String, ByRef lRows As Integer, ByVal bInProgress As Boolean) As Short
     Function DBExecDirect(ByVal lHstmt As Integer, ByVal sSQL As String, ByVal sError As String) As Short
     Function DBExecDirectAsync(ByVal bInProgress As Boolean, ByVal lHstmt As Integer, ByVal sSQL As String, ByRef sError As String) As Short
     Function DBExecManyTS(ByRef acTransTS() As MITAREXTransTSType, Optional ByVal bShowStatus As Boolean = False, Optional ByVal bThrowEx As Boolean = False) As Short

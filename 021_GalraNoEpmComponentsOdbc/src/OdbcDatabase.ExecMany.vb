@@ -408,7 +408,7 @@ Partial Public Class OdbcDatabase
 
     End Function
 
-    Public Function DBExecAsync(ByVal sSQL As String, ByVal lRows As Integer, ByVal bInProgress As Boolean) As Short Implements IDatabase.DBExecAsync
+    Public Function DBExecAsync(ByVal sSQL As String, ByRef lRows As Integer, ByVal bInProgress As Boolean) As Short Implements IDatabase.DBExecAsync
         Dim lRet As Short
         Dim sTmp As String
         Dim ColumnSize As Integer

@@ -387,7 +387,7 @@ oops:
 		GoTo PROC_EXIT
 	End Function
 
-	Public Function DBExecAsync(ByVal sSQL As String, ByVal lRows As Integer, ByVal bInProgress As Boolean) As Short Implements IDatabase.DBExecAsync
+	Public Function DBExecAsync(ByVal sSQL As String, ByRef lRows As Integer, ByVal bInProgress As Boolean) As Short Implements IDatabase.DBExecAsync
 		Threading.Monitor.Enter(mobjLock)
 		Dim iRC As Short
 		Dim lRC As Short
