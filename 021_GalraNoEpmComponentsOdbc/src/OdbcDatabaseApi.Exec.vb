@@ -384,6 +384,7 @@ oops:
 			Call Attempt(SQLFreeStmt(lHstmt, SQL_DROP), "DBEndTrans SQLFreeStmt SQL_DROP", 1)
 			macConstants(meConnectionID).Hstmt = 0
 		End If
+		lRC = 0
 		GoTo PROC_EXIT
 	End Function
 
