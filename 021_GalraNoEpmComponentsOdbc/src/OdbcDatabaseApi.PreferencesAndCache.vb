@@ -563,9 +563,13 @@ GetPref_Error:
 
         End If
 
-        ' This runs whether or not the steps above succeeded, and on the normal path its result is
-        ' what the function returns.
-        iErrorCode = DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBWriteBinary")
+        ' This runs whether or not the steps above succeeded. Its result is what the function
+        ' returns only when they did, so a failed write is not reported as success.
+        If iErrorCode = -1 Then
+            iErrorCode = DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBWriteBinary")
+        Else
+            DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBWriteBinary")
+        End If
 
 DBWriteBinary_Exit:
         ' After a write through the alternate image DSN, later calls go back to the primary
@@ -587,9 +591,10 @@ DBWriteBinary_Error:
         ' instead of re-entering this handler.
         On Error GoTo 0
         ' This is the same closing SQLParamData and DBEndTrans as the normal path, so the
-        ' statement and transaction are ended after an error too.
+        ' statement and transaction are ended after an error too, and the write is reported as failed.
         iErrorCode = Attempt(SQLParamData(iHstmtImage, iRetVal), "DBWriteBinary SQLParamData", 1)
         iErrorCode = DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBWriteBinary")
+        iErrorCode = 0
         GoTo DBWriteBinary_Exit
 
     End Function
