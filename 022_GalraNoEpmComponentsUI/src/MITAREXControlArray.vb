@@ -197,11 +197,14 @@ Public Class MITAREXControlArray(Of T)
             ' Clean arrays mapping structures.
             If moKeysToObjectsHashtable.ContainsKey(iIndex) Then moKeysToObjectsHashtable.Remove(iIndex)
             If moObjectsToKeysHashtable.ContainsKey(objRemoveObject) Then moObjectsToKeysHashtable.Remove(objRemoveObject)
-            ' List.Remove drops the first matching element and shifts later ones down, but the key
-            ' table keeps its keys. After removing index 2 of members 0 to 4, Count is 4 and
-            ' UBound is 3. Item(4) still returns the last control through the key table, yet
-            ' writing Item(4) would throw because the list has only four slots.
-            MyBase.Remove(CType(objRemoveObject, T))
+            ' Only the last slot leaves the list. A slot below it is emptied instead, so the later
+            ' members keep their list positions and UBound still covers them: after unloading
+            ' index 2 of members 0 to 4, slot 2 holds Nothing and UBound stays 4.
+            If iIndex < Me.Count - 1 Then
+                MyBase.Item(iIndex) = Nothing
+            Else
+                MyBase.Remove(CType(objRemoveObject, T))
+            End If
         End If
     End Sub
     Public Sub Load(ByVal iIndex As Integer)

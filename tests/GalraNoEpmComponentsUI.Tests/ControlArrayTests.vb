@@ -13,6 +13,27 @@ Public Class ControlArrayTests
     End Sub
 
     <Fact>
+    Public Sub UnloadingAMiddleMemberLeavesTheOthersAtTheirIndexes()
+        Dim arr As New MITAREXControlArray(Of Label)(Nothing, Nothing)
+        Dim members = Enumerable.Range(0, 5).Select(Function(i) New Label()).ToArray()
+        For i As Integer = 0 To 4
+            arr.SetIndex(members(i), i)
+        Next
+
+        arr.Unload(2)
+
+        Assert.Equal(4, arr.UBound)
+        Dim slots As Collections.Generic.List(Of Label) = arr
+        Assert.Null(slots(2))
+        Assert.Same(members(3), slots(3))
+        Assert.Same(members(4), slots(4))
+
+        arr.Unload(4)
+
+        Assert.Equal(3, arr.UBound)
+    End Sub
+
+    <Fact>
     Public Sub AClickOnAComboBoxMemberIsRaisedOnce()
         Dim arr As New MITAREXControlArray(Of ComboBox)(Nothing, Nothing)
         Using cbo As New ComboBox()
