@@ -1,4 +1,7 @@
+using System;
 using System.Drawing;
+using System.Globalization;
+using System.Threading;
 using System.Windows.Forms;
 using GalraNo.Controls.Drawing;
 using GalraNo.Controls.Panels;
@@ -78,6 +81,32 @@ namespace GalraNo.Controls.Tests
                 box.Text = text;
                 box.SelectionStart = caret;
                 Assert.Equal(refused, box.Refuses(key));
+            }
+        }
+
+        [Fact]
+        public void NumericTextBox_TakesTheCommaAsDecimalSeparatorWhereTheCultureUsesOne()
+        {
+            CultureInfo before = Thread.CurrentThread.CurrentCulture;
+            Thread.CurrentThread.CurrentCulture = new CultureInfo("de-DE");
+            try
+            {
+                using (var box = new TypingNumericTextBox { AllowDecimal = true, DecimalPlaces = 2 })
+                {
+                    box.Text = "12";
+                    box.SelectionStart = 2;
+                    Message keyDown = Message.Create(IntPtr.Zero, 0x100, (IntPtr)(int)Keys.Oemcomma, IntPtr.Zero);
+                    Assert.False(box.PreProcessMessage(ref keyDown));
+                    Assert.False(box.Refuses(','));
+
+                    box.Text = "1,23";
+                    box.SelectionStart = 4;
+                    Assert.True(box.Refuses('4'));
+                }
+            }
+            finally
+            {
+                Thread.CurrentThread.CurrentCulture = before;
             }
         }
 

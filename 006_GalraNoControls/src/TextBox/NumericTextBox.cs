@@ -148,9 +148,10 @@ namespace GalraNo.Controls.TextBox
                         keyCode == Keys.Up || keyCode == Keys.Down || 
                         keyCode == Keys.End || keyCode == Keys.Home || 
                         keyCode == Keys.Prior || keyCode == Keys.Next);
-                    // OemPeriod passes only when decimals are allowed; the keypad Decimal key and
-                    // the minus keys are in no list and are consumed below.
-                    bool bIsPeriodAllowed = ((keyCode == Keys.OemPeriod && mbAllowDecimal) 
+                    // The key of the culture's decimal separator (Oemcomma where it is a comma,
+                    // else OemPeriod) passes only when decimals are allowed; the keypad Decimal key
+                    // and the minus keys are in no list and are consumed below.
+                    bool bIsPeriodAllowed = ((keyCode == (CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator == "," ? Keys.Oemcomma : Keys.OemPeriod) && mbAllowDecimal) 
                         | keyCode == Keys.Down | keyCode == Keys.Left | keyCode == Keys.Right);
                     bool bIsEnterKey = (keyCode == Keys.Return);
                     
@@ -276,10 +277,10 @@ namespace GalraNo.Controls.TextBox
             string ch = e.KeyChar.ToString();
 
             int position = this.SelectionStart;
-            int dotPos = this.Text.IndexOf(".");
+            int dotPos = this.Text.IndexOf(_period);
 
             // When decimals are off this branch leaves the key alone; PreProcessMessage has
-            // already consumed the period key.
+            // already consumed the decimal separator key.
             if (ch.Equals(_period))
             {
                 // Decimal point accepted if allowed
