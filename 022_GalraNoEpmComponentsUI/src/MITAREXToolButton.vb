@@ -141,8 +141,8 @@ Public Class MITAREXToolButton
                 Dim iLeft As Integer = CInt((Me.Width - moImageBitmap.Width) / 2)
                 Dim iTop As Integer = CInt((Me.Height - moImageBitmap.Height) / 2)
 
-                ' Images wider than 20 pixels count as large. They are centred, moved 5 pixels up
-                ' when there is a caption, and get the white highlight on hover.
+                ' Every image is centred. Images wider than 20 pixels count as large. They are
+                ' moved 5 pixels up when there is a caption, and get the white highlight on hover.
                 bIsLarge = moImageBitmap.Width > 20
 
                 Dim rLocation As Rectangle
@@ -155,7 +155,7 @@ Public Class MITAREXToolButton
                 If bIsLarge Then
                     rLocation = New Rectangle(iLeft, iTop, moImageBitmap.Width, moImageBitmap.Height)
                 Else
-                    rLocation = New Rectangle(-4, -4, moImageBitmap.Width, moImageBitmap.Height)
+                    rLocation = New Rectangle(iLeft, iTop, moImageBitmap.Width, moImageBitmap.Height)
                 End If
 
                 pe.Graphics.CompositingQuality = System.Drawing.Drawing2D.CompositingQuality.HighQuality
