@@ -122,7 +122,7 @@ Partial Public Class OdbcDatabase
       Dim oTransTS As New MITAREXTransTSType
       Dim iNumRows As Short
       Dim i, l As Long, sCurrentMstrListType As String, sMasterListArray(,) As String
-      Dim iCount As Integer, iNumCols As Integer
+      Dim iCount As Integer, iNumCols As Integer, bLockTaken As Boolean
 
       Dim sEnterpriseID As String = String.Empty
 
@@ -142,6 +142,11 @@ Partial Public Class OdbcDatabase
 
             Call DBLoadArray(oTrans, sMasterListArray, iNumRows, iNumCols, Nothing)
 
+            ' The shared index and rows are replaced under gobjSyncML, the lock MasterLists reads
+            ' them under. This instance's own lock is taken first, in the order DBSetMaxLengths
+            ' takes the two when it loads a code list.
+            Threading.Monitor.Enter(mobjLock, bLockTaken)
+            Threading.Monitor.Enter(gobjSyncML)      'to allow only one execution, to try cache load, at a time. others execution will wait until queue of this gobjSyncML object meet with this current execution and able to proceed in exclusive manner.
             If iNumRows = 0 AndAlso iNumCols = 0 Then
                mcMisc.ShowMessageBox("DBRefreshMasters: Error, the table mstr_lists does not exist or is set up improperly." & vbNewLine & vbNewLine & mcMisc.ErrorContactMsg(), MsgBoxStyle.Exclamation, "")
                Exit Sub
@@ -174,7 +179,7 @@ Partial Public Class OdbcDatabase
             If masMasterLists Is Nothing Then
                iRetryCount = iRetryCount + 1
                ' iRetryCount < 5 gives five loads in all, 500 ms apart. After that the exception
-               ' leaves the loop. Continue While passes through Finally before the lock is taken.
+               ' leaves the loop. Continue While passes through Finally, which releases the locks.
                If iRetryCount < 5 Then  'resend query if nothing is loaded to array and retry in five times.
                   Threading.Thread.Sleep(500)   'wait for half second before reprocess
                   Continue While
@@ -182,8 +187,6 @@ Partial Public Class OdbcDatabase
                   Throw New Exception("Failed to load master lists.")
                End If
             End If
-            ' Only the index rebuild is serialized; both queries above run outside the lock.
-            Threading.Monitor.Enter(gobjSyncML)      'to allow only one execution, to try cache load, at a time. others execution will wait until queue of this gobjSyncML object meet with this current execution and able to proceed in exclusive manner.
             sCurrentMstrListType = String.Empty
             i = 1
             If iNumCols > 0 Then
@@ -218,6 +221,7 @@ Partial Public Class OdbcDatabase
          Finally
             'exit queue and allow threads to enter for update cache to prior.
             If Threading.Monitor.IsEntered(gobjSyncML) Then Threading.Monitor.Exit(gobjSyncML)
+            If bLockTaken Then Threading.Monitor.Exit(mobjLock) : bLockTaken = False
          End Try
       End While
       #End If
@@ -230,7 +234,7 @@ Partial Public Class OdbcDatabase
       Dim oTransTS As New MITAREXTransTSType
       Dim iNumRows As Short
       Dim i, l As Short, sCurrentCodeType As String, sCodeTableArray(,) As String
-      Dim iCount As Integer, iNumCols As Integer
+      Dim iCount As Integer, iNumCols As Integer, bLockTaken As Boolean
 
       Try
          With oTrans
@@ -242,6 +246,9 @@ Partial Public Class OdbcDatabase
 
          Call DBLoadArray(oTrans, sCodeTableArray, iNumRows, iNumCols, Nothing)
 
+         ' The shared index and rows are replaced under gobjSyncCT, as in RefreshMasterLists.
+         Threading.Monitor.Enter(mobjLock, bLockTaken)
+         Threading.Monitor.Enter(gobjSyncCT)
          If iNumRows = 0 AndAlso iNumCols = 0 Then
             mcMisc.ShowMessageBox("DBRefreshMasters: Error, the table code_tables does not exist or is set up improperly." & vbNewLine & vbNewLine & mcMisc.ErrorContactMsg(), MsgBoxStyle.Exclamation, "")
             Exit Sub
@@ -261,7 +268,6 @@ Partial Public Class OdbcDatabase
 
          Call DBLoadArray(oTrans, masCodeTables, iNumRows, iNumCols, Nothing)
 
-         Threading.Monitor.Enter(gobjSyncCT)
          sCurrentCodeType = String.Empty
          i = 1
          If iNumCols > 0 Then
@@ -269,7 +275,7 @@ Partial Public Class OdbcDatabase
             matCTIndex(i).sName = UCase$(CodeTables(1, 1))
             matCTIndex(i).iStart = 1
             ' i and l are Short, so more than 32767 code rows makes CShort throw. The exception
-            ' propagates after Finally releases gobjSyncCT.
+            ' propagates after Finally releases the locks.
             For l = 1 To CShort(iNumCols)
                ' Case-sensitive comparison, unlike master lists; names are still stored upper
                ' case.
@@ -290,6 +296,7 @@ Partial Public Class OdbcDatabase
          End If
       Finally
          If Threading.Monitor.IsEntered(gobjSyncCT) Then Threading.Monitor.Exit(gobjSyncCT)
+         If bLockTaken Then Threading.Monitor.Exit(mobjLock)
       End Try
 
       #End If
