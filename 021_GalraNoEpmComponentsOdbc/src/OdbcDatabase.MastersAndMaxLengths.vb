@@ -402,6 +402,10 @@ Partial Public Class OdbcDatabase
 
                   dtSchema = New DataTable()
                   dtSchema = mDbReader.GetSchemaTable()
+               ElseIf dtSchema IsNot Nothing Then
+                  ' A distributed client counts the columns of the schema the server returned.
+                  iNumCols = dtSchema.Rows.Count
+                  ReDim iTransMax(iNumCols)
                End If
 
                If Not dtSchema Is Nothing Then
