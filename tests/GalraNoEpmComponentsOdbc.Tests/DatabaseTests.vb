@@ -1,5 +1,6 @@
 Imports GalraNo.Epm.Components.Misc
 Imports GalraNo.Epm.Components.Odbc
+Imports System.Collections.Generic
 Imports System.Threading.Tasks
 
 ' NGEPMCDB is the facade 010 and 028 use; the calls below go through it to OdbcDatabase. With
@@ -87,6 +88,31 @@ Public Class DatabaseTests
         Assert.Equal("'ART'", cSource.Item("product_id").ParmValue)
         Assert.Equal("'EHR'", cCopy(0).ParmValue)
         Assert.Null(cCopy.Parm("missing"))
+    End Sub
+
+    ' A combo the multi-select filter reads, by its type name: entries with their text, key fields
+    ' and selection.
+    Public Class NGEPMCComboEx
+        Public ReadOnly ListItems As New List(Of Entry)
+    End Class
+
+    Public Class Entry
+        Public Text As String
+        Public TagVariant As String
+        Public Selected As Boolean
+    End Class
+
+    ' The SELF entry puts no key in the list, so with only it selected no filter is made, not an IN
+    ' clause without its opening parenthesis.
+    <Fact>
+    Public Sub MultiSelectOfOnlySelfMakesNoFilter()
+        Dim oCombo As New NGEPMCComboEx()
+        oCombo.ListItems.Add(New Entry() With {.Text = "Mine", .TagVariant = "SELF", .Selected = True})
+        oCombo.ListItems.Add(New Entry() With {.Text = "North", .TagVariant = "0002"})
+        Assert.Null(NewDatabase().DBBuildMultiSelectSQL("practice_id", oCombo, 1))
+
+        oCombo.ListItems(1).Selected = True
+        Assert.Equal("practice_id IN ('0002')", NewDatabase().DBBuildMultiSelectSQL("practice_id", oCombo, 1))
     End Sub
 
     ' Formats work on the last three digits; 4xxx writes an empty value as NULL.
