@@ -75,14 +75,16 @@ Public Class DatabaseStartTests
     End Sub
 
     ' The deletes DBExecManyTS runs reach the server: asked to empty the table first, the import sends
-    ' the delete before any row, and an image's row is deleted.
+    ' the delete before any row, and where the delete fails it reports that and adds no row to the old
+    ' ones; an image's row is deleted.
     <Fact>
     Public Sub DeletesReachTheServer()
         Assert.Equal(-1S, moDB.DBInitDSN(moServer.Server, "sa", "pw"))
         File.WriteAllText(Path.Combine(msDir, "rows.txt"), "Smith" & vbNewLine)
 
-        moDB.DBBatchInsert("notes", Path.Combine(msDir, "rows.txt"), "name", "0", "10", "|", True)
+        Assert.NotEqual(-1S, moDB.DBBatchInsert("notes", Path.Combine(msDir, "rows.txt"), "name", "0", "10", "|", True))
         Assert.Contains("DELETE FROM notes", moServer.Batches)
+        Assert.DoesNotContain(moServer.Batches, Function(sBatch) sBatch.StartsWith("INSERT"))
         moServer.Empty.Add(" from images ")
         moDB.DBDeleteBinary("IMG1")
         Assert.Contains("DELETE FROM images WHERE image_id = 'IMG1'", moServer.Batches)
