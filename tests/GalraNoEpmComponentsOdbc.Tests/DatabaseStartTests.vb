@@ -111,6 +111,21 @@ Public Class DatabaseStartTests
         End Using
     End Sub
 
+    ' A transaction set whose transaction the server cannot begin, or whose commit it refuses, reports
+    ' the failure, so the caller does not take its rows as saved.
+    <Fact>
+    Public Sub ExecManyReportsATransactionTheServerRefuses()
+        Assert.Equal(-1S, moDB.DBInitDSN(moServer.Server, "sa", "pw"))
+        moServer.Empty.Add("UPDATE notes")
+        Dim acTrans As MITAREXTransTSType() = {Nothing, New MITAREXTransTSType() With {.Sql = "UPDATE notes SET name = 'Smith'"}}
+        Assert.Equal(-1S, moDB.DBExecManyTS(acTrans))
+
+        moServer.Refuse = 5
+        Assert.Equal(0S, moDB.DBExecManyTS(acTrans))
+        moServer.Refuse = 7
+        Assert.Equal(0S, moDB.DBExecManyTS(acTrans))
+    End Sub
+
     ' A procedure the server does not know leaves the database free for the next caller, on any thread.
     <Fact>
     Public Sub UnknownProcedureReleasesTheDatabase()

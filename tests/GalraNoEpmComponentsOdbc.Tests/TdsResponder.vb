@@ -8,9 +8,9 @@ Imports System.Threading
 ' Plays SQL Server's part on 127.0.0.1 for the SqlClient connections 021 and 028 open (TDS 7.4, no TLS,
 ' any SQL login): the server-name query gets one row with Name, GETDATE() one row with the next of Times,
 ' a statement (a batch or an sp_executesql call) that holds a text of Values one row with its value, a
-' transaction request its answer, a statement that holds a text of Empty one column and no row, and every
-' other statement the error of a missing table, as a core database that holds none of the start's tables
-' answers.
+' transaction request its answer, or an error where Refuse names it, a statement that holds a text of
+' Empty one column and no row, and every other statement the error of a missing table, as a core
+' database that holds none of the start's tables answers.
 Friend NotInheritable Class TdsResponder
     Implements IDisposable
 
@@ -27,6 +27,10 @@ Friend NotInheritable Class TdsResponder
 
     ''' <summary>Text that makes a statement that holds it a select of one column and no row.</summary>
     Public ReadOnly Empty As New ConcurrentBag(Of String)
+
+    ''' <summary>The transaction request answered with an error, as a server that has lost the session
+    ''' answers it: 5 begin, 7 commit, 8 rollback; 0 none.</summary>
+    Public Refuse As Integer
 
     ''' <summary>The text of every statement sent, in order.</summary>
     Public ReadOnly Batches As New ConcurrentQueue(Of String)
@@ -79,8 +83,13 @@ Friend NotInheritable Class TdsResponder
                             Done(oReply, 0, 0)
                         Case &HE ' transaction manager: begin (5) opens transaction 1, commit and rollback end it
                             Dim iRequest As Integer = BitConverter.ToUInt16(abMessage, iHeaders)
-                            Token(oReply, &HE3, If(iRequest = 5, New Byte() {8, 8, 1, 0, 0, 0, 0, 0, 0, 0, 0}, New Byte() {CByte(If(iRequest = 7, 9, 10)), 0, 8, 1, 0, 0, 0, 0, 0, 0, 0}))
-                            Done(oReply, 0, 0)
+                            If iRequest = Refuse Then
+                                Fault(oReply, 3971, "The server failed to resume the transaction.")
+                                Done(oReply, 2, 0)
+                            Else
+                                Token(oReply, &HE3, If(iRequest = 5, New Byte() {8, 8, 1, 0, 0, 0, 0, 0, 0, 0, 0}, New Byte() {CByte(If(iRequest = 7, 9, 10)), 0, 8, 1, 0, 0, 0, 0, 0, 0, 0}))
+                                Done(oReply, 0, 0)
+                            End If
                         Case 1, 3 ' SQL batch, or sp_executesql with the statement its first parameter
                             Dim sBatch As String = If(bType = 1, Encoding.Unicode.GetString(abMessage, iHeaders, abMessage.Length - iHeaders), RpcStatement(abMessage, iHeaders))
                             Batches.Enqueue(sBatch)
@@ -96,8 +105,7 @@ Friend NotInheritable Class TdsResponder
                                 oReply.Write(Bytes(New Byte() {&H81, 1, 0, 0, 0, 0, 0, 1, 0, &HE7, &H40, &H1F, 9, 4, &HD0, 0, &H34}, BVar("")), 0, 18)
                                 Done(oReply, &H10, 0)
                             Else
-                                Dim sText As String = "Invalid object name."
-                                Token(oReply, &HAA, Bytes(BitConverter.GetBytes(208), New Byte() {1, 16}, BitConverter.GetBytes(CUShort(sText.Length)), Encoding.Unicode.GetBytes(sText), BVar("STANDIN"), BVar(""), BitConverter.GetBytes(1)))
+                                Fault(oReply, 208, "Invalid object name.")
                                 Done(oReply, 2, 0)
                             End If
                         Case 6 ' attention
@@ -150,6 +158,10 @@ Friend NotInheritable Class TdsResponder
 
     Private Shared Sub Token(ByVal oReply As Stream, ByVal bToken As Byte, ByVal abBody As Byte())
         oReply.Write(Bytes(New Byte() {bToken}, BitConverter.GetBytes(CUShort(abBody.Length)), abBody), 0, abBody.Length + 3)
+    End Sub
+
+    Private Shared Sub Fault(ByVal oReply As Stream, ByVal iNumber As Integer, ByVal sText As String)
+        Token(oReply, &HAA, Bytes(BitConverter.GetBytes(iNumber), New Byte() {1, 16}, BitConverter.GetBytes(CUShort(sText.Length)), Encoding.Unicode.GetBytes(sText), BVar("STANDIN"), BVar(""), BitConverter.GetBytes(1)))
     End Sub
 
     Private Shared Sub Done(ByVal oReply As Stream, ByVal iStatus As UShort, ByVal lRows As Long)
