@@ -448,6 +448,11 @@ Partial Public Class OdbcDatabaseApi
 		If bTruncateTable Then
 			ngSQLTrans(1).Sql = "DELETE FROM " & sBatchInsertTable
 			iRetCode = DBExecManyTS(ngSQLTrans, False, False)
+			If iRetCode <> NG_SUCCESS Then
+				DBMousePointer(False, Cursor)
+				DBBatchInsert = iRetCode
+				Exit Function
+			End If
 		End If
 		
 		iFile = FreeFile()
