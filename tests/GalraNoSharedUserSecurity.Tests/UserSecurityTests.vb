@@ -112,19 +112,25 @@ Public Class UserSecurityTests
         End Using
     End Sub
 
+    ' A started timer that closes the first open window every 100 ms, as a user answers a message box.
+    Private Shared Function NewBoxCloser() As Timer
+        Dim oTimer As New Timer() With {.Interval = 100}
+        AddHandler oTimer.Tick, Sub()
+                                    For Each f As Form In Application.OpenForms
+                                        f.Close()
+                                        Exit For
+                                    Next
+                                End Sub
+        oTimer.Start()
+        Return oTimer
+    End Function
+
     <Fact>
     Public Sub LocationOverridesThatCannotBeReadFailTheLoad()
         UserSecurityDBClient.ConnectionString = "Data Source=127.0.0.1,1;Initial Catalog=NGProd;Connect Timeout=1"
         Try
             Dim oToken As New NGCUserAccessToken() With {.UserID = "42"}
-            Using oTimer As New Timer() With {.Interval = 100}
-                AddHandler oTimer.Tick, Sub()
-                                            For Each f As Form In Application.OpenForms
-                                                f.Close()
-                                                Exit For
-                                            Next
-                                        End Sub
-                oTimer.Start()
+            Using oTimer As Timer = NewBoxCloser()
                 Assert.IsType(Of SmartDBException)(Record.Exception(Sub() oToken.LoadLocationOverrides()))
             End Using
         Finally
@@ -136,17 +142,10 @@ Public Class UserSecurityTests
     Public Sub CreatingTheChildUrlAgainKeepsTheConfiguredTimeout()
         Dim sIni As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NGConfig.ini")
         File.WriteAllText(sIni, "[GSM]" & vbCrLf & "SessionAddress=127.0.0.1:28241" & vbCrLf)
-        Using oServer As New TdsResponder(), oTimer As New Timer() With {.Interval = 100}
+        Using oServer As New TdsResponder(), oTimer As Timer = NewBoxCloser()
             oServer.Empty.Add("FROM external_system e")
             oServer.Values("FROM external_user_xref") = "jsmith"
             UserSecurityDBClient.ConnectionString = "Data Source=" & oServer.Server & ";Initial Catalog=NGProd;User ID=sa;Password=pw"
-            AddHandler oTimer.Tick, Sub()
-                                        For Each f As Form In Application.OpenForms
-                                            f.Close()
-                                            Exit For
-                                        Next
-                                    End Sub
-            oTimer.Start()
             Try
                 Dim oToken As New NGCUserAccessToken() With {.UserID = "42", .GSMTimeout = 20, .GSMExtSystemSetupIDByVal = Guid.NewGuid().ToString()}
                 ' The session library is not here, so each attempt stops at its first call, after the timeout is taken.
