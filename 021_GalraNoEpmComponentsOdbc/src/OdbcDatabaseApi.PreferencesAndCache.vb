@@ -592,8 +592,8 @@ DBWriteBinary_Error:
         On Error GoTo 0
         ' This is the same closing SQLParamData and DBEndTrans as the normal path, so the
         ' statement and transaction are ended after an error too, and the write is reported as failed.
-        iErrorCode = Attempt(SQLParamData(iHstmtImage, iRetVal), "DBWriteBinary SQLParamData", 1)
-        iErrorCode = DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBWriteBinary")
+        Call Attempt(SQLParamData(iHstmtImage, iRetVal), "DBWriteBinary SQLParamData", 1)
+        Call DBEndTrans(macConstants(meConnectionID).Hdbc, macConstants(meConnectionID).Hstmt, "DBWriteBinary")
         iErrorCode = 0
         GoTo DBWriteBinary_Exit
 
